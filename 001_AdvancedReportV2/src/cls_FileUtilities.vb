@@ -72,31 +72,8 @@ Public Class cls_FileUtilities
     Private mFilename As String
     Private IniData As List(Of String)
 
-    Private Declare Function GetPrivateProfileString Lib "kernel32" _
-           Alias "GetPrivateProfileStringA" _
-           (ByVal lpApplicationName As String, _
-             ByVal lpKeyName As String, _
-             ByVal lpDefault As String, _
-             ByVal lpReturnedString As String, _
-             ByVal nSize As Integer, _
-             ByVal lpFileName As String) _
-             As Integer
 
-    Private Declare Function WritePrivateProfileString Lib "kernel32" _
-           Alias "WritePrivateProfileStringA" _
-           (ByVal lpApplicationName As String, _
-             ByVal lpKeyName As String, _
-             ByVal lpString As String, _
-             ByVal lpFileName As String) _
-             As Integer
 
-    Private Declare Function DeletePrivateProfileSection Lib "kernel32" _
-           Alias "WritePrivateProfileStringA" _
-           (ByVal Section As String, _
-             ByVal NoKey As Integer, _
-             ByVal NoSetting As Integer, _
-             ByVal FileName As String) _
-             As Integer
 
     Public Function OneGulp(ByVal mFile As String) As String
         Dim sr As StreamReader

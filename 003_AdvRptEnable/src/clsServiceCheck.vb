@@ -84,13 +84,7 @@ Public Class ClsServiceCheck
     ''' Every nonzero handle these return must be released with CloseServiceHandle; zero means the
     ''' call failed.
     ''' </summary>
-    Declare Auto Function OpenSCManager Lib "advapi32.dll" (ByVal sMachName As String, ByVal sDbName As String, ByVal iAccess As Integer) As Integer
-    Declare Auto Function CloseServiceHandle Lib "advapi32.dll" (ByVal sHandle As Integer) As Integer
-    Declare Auto Function CreateService Lib "advapi32.dll" (ByVal hSCM As Integer, ByVal sName As String, ByVal sDisplay As String, ByVal iAccess As Integer, ByVal iSvcType As Integer, ByVal iStartType As Integer, ByVal iError As Integer, ByVal sPath As String, ByVal sGroup As String, ByVal iTag As Integer, ByVal sDepends As String, ByVal sUser As String, ByVal sPass As String) As Integer
-    Declare Auto Function OpenService Lib "advapi32.dll" (ByVal hSCManager As Integer, ByVal lpServiceName As String, ByVal dwDesiredAccess As Integer) As Integer
-    Declare Auto Function DeleteService Lib "advapi32.dll" (ByVal hSvc As Integer) As Boolean
 
-    Declare Auto Function GetLastError Lib "KERNEL32" () As Integer
 
 
     ''' <summary>

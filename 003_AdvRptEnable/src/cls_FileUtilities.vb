@@ -95,25 +95,8 @@ Public Class cls_FileUtilities
     Private Const SelectionEnd As String = "]"
 
 
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" _
-        (ByVal lpApplicationName As String, _
-         ByVal lpKeyName As String, _
-         ByVal lpDefault As String, _
-         ByVal lpReturnedString As String, _
-         ByVal nSize As Integer, _
-         ByVal lpFileName As String) As Integer
 
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" _
-        (ByVal lpApplicationName As String, _
-         ByVal lpKeyName As String, _
-         ByVal lpString As String, _
-         ByVal lpFileName As String) As Integer
 
-    Private Declare Function DeletePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileStringA" _
-        (ByVal Section As String, _
-         ByVal NoKey As Integer, _
-         ByVal NoSetting As Integer, _
-         ByVal FileName As String) As Integer
 
 #End Region
 
