@@ -55,17 +55,6 @@ Public Class cls_MessageWindowDialog
         Dim Buttons As MessageWindowButton
     End Structure
 
-    Private Declare Auto Function TaskDialog Lib "comctl32.dll" ( _
-    ByVal hWndParent As IntPtr, _
-    ByVal hInstance As IntPtr, _
-    <System.Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef WindowTitle As String, _
-    <System.Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef Instruction As String, _
-    <System.Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef MessageContent As String, _
-    ByVal CommonButtons As Integer, _
-    ByVal Icon As Integer, _
-    ByRef PushedButton As Integer _
-    ) As Integer
-
     Public Function Show(ByVal Owner As IntPtr, ByVal WindowsTitle As String, ByVal Instruction As String, ByVal Content As String, ByVal Buttons As MessageWindowButton, ByVal Icon As MessageWindowIcon, ByVal iPopupdelaytime As Integer) As MessageWindowResult
         Dim _vData As New MessageWindowData
 

@@ -100,17 +100,17 @@ Public Class cls_Nlog
         logfile.MaxArchiveFiles = "20"
         logfile.ArchiveEvery = NLog.Targets.FileArchivePeriod.Day
 
-        Dim rule2 As New LoggingRule("*", m_iLogLevelFile, logfile)
+        ' One configuration holds both targets: LogManager.Configuration takes a single
+        ' configuration, so a second assignment would drop the file target. Each rule serves its
+        ' own logger, so an entry reaches each output once.
+        Dim rule2 As New LoggingRule("file", m_iLogLevelFile, logfile)
         config.LoggingRules.Add(rule2)
-        NLog.LogManager.Configuration = config
-        loggerfile = NLog.LogManager.GetCurrentClassLogger()
 
         '-------------------------------------------------------------------
         'logging in eventlog
 
-        Dim config2 As New LoggingConfiguration()
         Dim logeventlogtarget As New NLog.Targets.EventLogTarget()
-        config2.AddTarget("eventlog", logeventlogtarget)
+        config.AddTarget("eventlog", logeventlogtarget)
         logeventlogtarget.Layout = "${logger}: ${message}${exception:format=ToString}"
         ' The event source is the program name, not ApplicationName. Registering a new event
         ' source in Windows needs administrative rights.
@@ -121,10 +121,11 @@ Public Class cls_Nlog
         ' "." means the local machine.
         logeventlogtarget.MachineName = "."
         '--------------------------------------------------------------------------------------------------------------------------
-        Dim rule1 As New LoggingRule("*", m_iLogLevelEventLog, logeventlogtarget)
-        config2.LoggingRules.Add(rule1)
-        NLog.LogManager.Configuration = config2
-        logger = NLog.LogManager.GetCurrentClassLogger()
+        Dim rule1 As New LoggingRule("eventlog", m_iLogLevelEventLog, logeventlogtarget)
+        config.LoggingRules.Add(rule1)
+        NLog.LogManager.Configuration = config
+        loggerfile = NLog.LogManager.GetLogger("file")
+        logger = NLog.LogManager.GetLogger("eventlog")
 
     End Sub
 

@@ -224,12 +224,6 @@ Module mod_createziperror
 
     End Function
 
-    Private Declare Function CloseEventLog Lib "advapi32.dll" (ByVal hEventLog As IntPtr) As IntPtr
-
-    Private Declare Function OpenEventLog Lib "advapi32.dll" Alias "OpenEventLogA" (ByVal lpUNCServerName As String, ByVal lpSourceName As String) As IntPtr
-
-    Private Declare Function BackupEventLog Lib "advapi32.dll" Alias "BackupEventLogA" (ByVal hEventLog As IntPtr, ByVal lpBackupFileName As String) As Integer
-
     ''' <summary>
     ''' Packs every file under the folder, including subfolders, into one zip and then deletes the
     ''' loose files. Returns False on failure.

@@ -215,7 +215,9 @@ Module mod_main
                 ' loop starts.
                 gl_ApplicationMode = ApplicationModeStatus.Init
 730:
-                Application.Run(New frm_mdi_main)
+                ' The default instance is the window shown, so the forms that set frm_mdi_main.pic_lock
+                ' and lbl_DEMO reach it.
+                Application.Run(frm_mdi_main)
 
 740:
             End If
@@ -280,7 +282,7 @@ Module mod_main
 60:
                 gl_bStartFromSystray = True
 70:
-                PF = New frm_mdi_main
+                PF = frm_mdi_main
 80:
                 PF.Show()
 90:

@@ -23,6 +23,7 @@ Public Class cls_ApplicationStatus
     Friend ServiceInstalled As Boolean
 
     Friend Help As Boolean
+    Friend ErrorLog As Boolean
     Friend Debug As Boolean
     Friend Config As Boolean
 

@@ -1,0 +1,115 @@
+Imports System.Text
+
+''' <summary>
+''' The MDI main window. Its toolbar is the one of frm_mdic_tusreport; frm_mdic_main is the start
+''' page, and each toolbar button opens its MDI child. mod_main shows the default instance, so the
+''' forms that set frm_mdi_main.pic_lock and frm_mdi_main.lbl_DEMO reach the window shown.
+''' </summary>
+Public Class frm_mdi_main
+
+    ''' <summary>
+    ''' The tray icon of a window that was started without /AUTOSTART and then sent to the tray.
+    ''' </summary>
+    Private m_AppContext As cls_AppContext
+
+    Private Sub frm_mdi_main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Text = gl_sPrgName & " " & gl_sExeVersion
+        '--------------------------------------------------------------------------------------------------
+        'Password open?
+        AppStatus.PasswordLocked = fkt_PasswortRead()
+        pic_lock.Visible = AppStatus.PasswordLocked
+        lbl_DEMO.Visible = AppStatus.bDemoVersion
+        tsb_debugmenu.Visible = AppStatus.Debug
+        ' These buttons join their forms when those forms are in the build:
+        ' tsb_conversion -> frm_mdic_conversion, tsb_scan -> frm_mdic_scan,
+        ' tsb_prg_settings1 -> frm_mdic_prgsetting, tsb_events / tsb_scan_auto -> frm_status,
+        ' tsb_tusreport -> frm_mdic_tusmain. Until then they stay disabled.
+        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_scan, tsb_scan_auto, tsb_prg_settings1, tsb_events, tsb_tusreport}
+            tsb.Enabled = False
+        Next
+        TranslateForm(Me)
+        ShowChild(Of frm_mdic_main)()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the MDI child of type T, maximized; an open one is brought to the front.
+    ''' </summary>
+    Private Sub ShowChild(Of T As {Form, New})()
+        For Each frm As Form In Me.MdiChildren
+            If TypeOf frm Is T Then
+                frm.Activate()
+                Return
+            End If
+        Next
+        Dim frmChild As New T
+        frmChild.MdiParent = Me
+        frmChild.WindowState = FormWindowState.Maximized
+        frmChild.Show()
+    End Sub
+
+    Private Sub tsb_main_Click(sender As Object, e As EventArgs) Handles tsb_main.Click
+        ShowChild(Of frm_mdic_main)()
+    End Sub
+
+    Private Sub tsb_help_Click(sender As Object, e As EventArgs) Handles tsb_help.Click, tsb_mnu_help.ButtonClick
+        OpenDocument(gl_sPathApplication & "Advancedreportv2.pdf", "")
+    End Sub
+
+    Private Sub tsb_Errorhandling_Click(sender As Object, e As EventArgs) Handles tsb_Errorhandling.Click
+        fkt_createErrorLogZipFile()
+    End Sub
+
+    Private Sub tsb_about_Click(sender As Object, e As EventArgs) Handles tsb_about.Click
+        MessageBox.Show(Me, gl_sPrgName & " " & gl_sExeVersion & vbNewLine & gl_sWebsite, Translate("About", "About"),
+                        MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    Private Sub tsb_showExplorerApp_Click(sender As Object, e As EventArgs) Handles tsb_showExplorerApp.Click
+        OpenDocument(gl_sPathAllUserApplication, "Explorer.exe")
+    End Sub
+
+    ''' <summary>
+    ''' Ends the program. While exit is forbidden (locked program, no service), the password is
+    ''' asked first.
+    ''' </summary>
+    Private Sub tsb_close_Click(sender As Object, e As EventArgs) Handles tsb_close.Click
+        If AppStatus.ExitVerboten AndAlso LockedPrg() = False Then Return
+        mod_main.ExitApplication()
+    End Sub
+
+    ''' <summary>
+    ''' Sends the program to the tray, as /AUTOSTART starts it: the window hides, the scan timer
+    ''' runs again, and the tray icon brings the window back (mod_main.ShowDialog).
+    ''' </summary>
+    Private Sub tsb_ToTray_Click(sender As Object, e As EventArgs) Handles tsb_ToTray.Click
+        Dim sb As New StringBuilder
+        sb.Append("frm_mdi_main.tsb_ToTray_Click").AppendLine()
+        Try
+            ' A window started without /AUTOSTART has no tray icon yet.
+            If AppStatus.StartFromSystray = False AndAlso m_AppContext Is Nothing Then m_AppContext = New cls_AppContext
+            fkt_scanloadSettings(True)
+            tm_scantimer.Enabled = True
+            ' mod_main.ShowDialog opens the window again only while this flag is False.
+            gl_bStartFromSystray = False
+            Me.Hide()
+        Catch ex As Exception
+            sb.Append(ex.ToString).AppendLine()
+            clsLog.Eventlog(sb, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The close box sends a window that has a tray icon back to the tray; otherwise it ends the
+    ''' program, with the password asked first while exit is forbidden.
+    ''' </summary>
+    Private Sub frm_mdi_main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        If e.CloseReason <> CloseReason.UserClosing Then Return
+        If AppStatus.StartFromSystray OrElse m_AppContext IsNot Nothing Then
+            e.Cancel = True
+            tsb_ToTray.PerformClick()
+        ElseIf AppStatus.ExitVerboten AndAlso LockedPrg() = False Then
+            e.Cancel = True
+        End If
+    End Sub
+
+End Class
