@@ -61,7 +61,7 @@ Public Class frm_main
         AppStatus.PasswordLocked = fkt_PasswortRead()
         pic_lock.Visible = AppStatus.PasswordLocked
 
-        clsFU.INIRead(dy_sIniFile, "settings", "LastManuelScanProject", lbl_projectname.Text)
+        clsFU.INIRead(dy_sIniFile, "settings", "LastSelectedConvertionProject", lbl_projectname.Text)
 
         Return
     End Sub
@@ -122,7 +122,7 @@ Public Class frm_main
                 Next
 
                 lbl_projectcounter.Text = "Total:" & trv_projects.Nodes.Count.ToString
-190:            Dim sLastlProjectL As String = clsFU.INIRead(dy_sIniFile, "settings", "LastManuelScanProject", "")
+190:            Dim sLastlProjectL As String = clsFU.INIRead(dy_sIniFile, "settings", "LastSelectedConvertionProject", "")
 
 200:            Dim fndnodes() As TreeNode = trv_projects.Nodes.Find(sLastlProjectL, True)
 
@@ -268,14 +268,14 @@ Public Class frm_main
 
     Private Sub tsb_mnu_help_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsb_mnu_help.ButtonClick
 
-        Dim bAction As Boolean = OpenDocument(gl_sPathApplication & "Advancedreportv2.pdf", "")
+        Dim bAction As Boolean = clsFU.OpenDocument(gl_sPathApplication & "Advancedreportv2.pdf", "")
 
 
     End Sub
 
     Private Sub tsb_help_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsb_help.Click
 
-        Dim bAction As Boolean = OpenDocument(gl_sPathApplication & "Advancedreportv2.pdf", "")
+        Dim bAction As Boolean = clsFU.OpenDocument(gl_sPathApplication & "Advancedreportv2.pdf", "")
 
     End Sub
 
