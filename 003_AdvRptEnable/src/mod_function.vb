@@ -27,25 +27,23 @@ Module mod_function
 10:     Try
 20:         Dim oAppInfo As New clsThisApp
 30:         gl_sPathApplication = oAppInfo.AppPath
-40:         gl_sExeVersion = oAppInfo.ExeVersion
-50:         gl_sLocalPCName = oAppInfo.LocalPCName
-60:         gl_sPrgName = "AdvancedReportV2"
-70:         gl_sPathAllUserApplication = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & gl_sPrgName & "\"
-80:         If Not Directory.Exists(gl_sPathAllUserApplication) Then Directory.CreateDirectory(gl_sPathAllUserApplication)
-90:         gl_sIniFile = gl_sPathAllUserApplication & gl_sPrgName & ".ini"
-100:        gl_sCrcFile = gl_sPathAllUserApplication & gl_sPrgName & ".crc"
-110:        gl_sLanguageFile = clsFU.INIRead(gl_sIniFile, "Settings", "Lang.File", gl_sPathApplication & "english.lng")
+40:         gl_sPrgName = "AdvancedReportV2"
+50:         gl_sPathAllUserApplication = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & gl_sPrgName & "\"
+60:         If Not Directory.Exists(gl_sPathAllUserApplication) Then Directory.CreateDirectory(gl_sPathAllUserApplication)
+70:         gl_sIniFile = gl_sPathAllUserApplication & gl_sPrgName & ".ini"
+80:         gl_sCrcFile = gl_sPathAllUserApplication & gl_sPrgName & ".crc"
+90:         gl_sLanguageFile = clsFU.INIRead(gl_sIniFile, "Settings", "Lang.File", gl_sPathApplication & "english.lng")
             Return True
         Catch ex As Exception
-120:        dy_sErrorMessage = "Error line: " & Err.Erl
-130:        fkt_Eventlog("mod_function.fkt_MainRead", dy_sErrorMessage & vbCrLf & ex.ToString, EventPriority.Events0Main, EventLogEntryType.Error, True)
+100:        dy_sErrorMessage = "Error line: " & Err.Erl
+110:        fkt_Eventlog("mod_function.fkt_MainRead", dy_sErrorMessage & vbCrLf & ex.ToString, EventPriority.Events0Main, EventLogEntryType.Error, True)
             Return False
         End Try
     End Function
 
     ''' <summary>
-    ''' Only the switch that this program reads is parsed: /STARTSFROMSERVICE, which keeps the
-    ''' logger from showing messages. Element 0 is the exe and is skipped.
+    ''' Only the switch whose flag this program reads is parsed: /STARTSFROMSERVICE sets
+    ''' AppStatus.StartFromService, which the logger reads. Element 0 is the exe and is skipped.
     ''' </summary>
     Friend Function ProcessCommandArgs(ByVal cmdArgs As String()) As Boolean
         If IsNothing(cmdArgs) Then Return False
