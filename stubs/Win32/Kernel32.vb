@@ -109,7 +109,7 @@ Public Module Kernel32
                     lines.Insert(iLast + 1, lpKeyName & "=" & lpString)
                 End If
             End If
-            File.WriteAllText(lpFileName, String.Concat(lines.Select(Function(l) l & vbCrLf)), Encoding.Default)
+            File.WriteAllText(lpFileName, String.Concat(lines.Select(Function(l) l & vbCrLf)), If(Encoding.Default.CodePage = 65001, New UTF8Encoding(False), Encoding.Default))
             Return 1
         Catch ex As Exception When TypeOf ex Is IOException Or TypeOf ex Is UnauthorizedAccessException
             Return 0
