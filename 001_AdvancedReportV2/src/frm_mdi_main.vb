@@ -22,9 +22,9 @@ Public Class frm_mdi_main
         tsb_debugmenu.Visible = AppStatus.Debug
         ' These buttons join their forms when those forms are in the build:
         ' tsb_conversion -> frm_mdic_conversion, tsb_scan -> frm_mdic_scan,
-        ' tsb_prg_settings1 -> frm_mdic_prgsetting, tsb_events / tsb_scan_auto -> frm_status,
-        ' tsb_tusreport -> frm_mdic_tusmain. Until then they stay disabled.
-        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_scan, tsb_scan_auto, tsb_prg_settings1, tsb_events, tsb_tusreport}
+        ' tsb_prg_settings1 -> frm_mdic_prgsetting, tsb_tusreport -> frm_mdic_tusmain.
+        ' tsb_events has no form that fits it. Until then they stay disabled.
+        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_scan, tsb_prg_settings1, tsb_events, tsb_tusreport}
             tsb.Enabled = False
         Next
         TranslateForm(Me)
@@ -51,6 +51,14 @@ Public Class frm_mdi_main
         ShowChild(Of frm_mdic_main)()
     End Sub
 
+    ''' <summary>
+    ''' The status of the automatic scan, as the service writes it (gl_sFileStatus).
+    ''' </summary>
+    Private Sub tsb_scan_auto_Click(sender As Object, e As EventArgs) Handles tsb_scan_auto.Click
+        frm_status.Show(Me)
+        frm_status.Activate()
+    End Sub
+
     Private Sub tsb_help_Click(sender As Object, e As EventArgs) Handles tsb_help.Click, tsb_mnu_help.ButtonClick
         OpenDocument(gl_sPathApplication & "Advancedreportv2.pdf", "")
     End Sub
@@ -60,8 +68,10 @@ Public Class frm_mdi_main
     End Sub
 
     Private Sub tsb_about_Click(sender As Object, e As EventArgs) Handles tsb_about.Click
-        MessageBox.Show(Me, gl_sPrgName & " " & gl_sExeVersion & vbNewLine & gl_sWebsite, Translate("About", "About"),
-                        MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Dim AboutBox1 As New AboutBox
+        AboutBox1.AppMoreInfo = gl_sWebsite
+        AboutBox1.AppDetailsButton = True
+        AboutBox1.ShowDialog(Me)
     End Sub
 
     Private Sub tsb_showExplorerApp_Click(sender As Object, e As EventArgs) Handles tsb_showExplorerApp.Click
