@@ -6,8 +6,9 @@ Imports AdvancedReportV2
 ''' <summary>
 ''' The start jobs of 001: the main window, the command-line help, the error-log package, the
 ''' tray start and the info text. Jobs that end in a message box run the program as a process
-''' and are read from their side effects; the rest run in this process with the program's
-''' dialogs switched off as for its service start (AppStatus.StartFromService).
+''' and are read from their side effects; the rest run in this process, with the program's error
+''' dialogs switched off as for its service start (AppStatus.StartFromService) where they would
+''' only get in the way. Each test restores the program's INI and .crc files.
 ''' </summary>
 Public Class StartTests
     Implements IDisposable
@@ -191,8 +192,9 @@ Public Class StartTests
         Try
             frm.Show()
             tm.Start()
-            ' The info picture opens frm_info as a dialog; the timer reads and closes it.
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.pic_info, {EventArgs.Empty})
+            ' The link opens frm_info as a dialog; the timer reads and closes it.
+            GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(
+                frm.lbl_whatsnew, {New LinkLabelLinkClickedEventArgs(frm.lbl_whatsnew.Links(0))})
         Finally
             tm.Dispose()
             frm.Dispose()
