@@ -358,7 +358,7 @@ Public Class Name
         End Get
     End Property
 
-    ''' <summary>"=Sheet1!$B$2", or the name's formula.</summary>
+    ''' <summary>"=Sheet1!$B$2"; a name of a formula or constant gives "=" and the name (EPPlus does not show its formula).</summary>
     Public ReadOnly Property RefersTo As String
         Get
             If _defined.Worksheet Is Nothing Then Return "=" & _defined.Address
@@ -372,7 +372,7 @@ Public Class Name
         End Get
     End Property
 
-    ''' <summary>"=Sheet1!R2C2", or the name's formula.</summary>
+    ''' <summary>"=Sheet1!R2C2"; a name of a formula or constant as RefersTo.</summary>
     Public ReadOnly Property RefersToR1C1 As String
         Get
             If _defined.Worksheet Is Nothing Then Return "=" & _defined.Address
