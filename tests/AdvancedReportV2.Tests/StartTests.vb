@@ -20,6 +20,8 @@ Public Class StartTests
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
     Private ReadOnly sIniBackup As String
     Private ReadOnly sCrcBackup As String
+    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
+    Private ReadOnly lLogLength As Long = -1
     Private oProgram As Process
 
     Public Sub New()
@@ -27,6 +29,7 @@ Public Class StartTests
         Directory.CreateDirectory(sAppData)
         If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
         If File.Exists(sCrc) Then sCrcBackup = File.ReadAllText(sCrc)
+        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
         File.Delete(sCrc)
         AppStatus.StartFromService = True
     End Sub
@@ -86,8 +89,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub HelpShowsTheUsageAndLogsItOnce()
-        Dim sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
-        Dim lStart As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
+        Dim lStart As Long = Math.Max(lLogLength, 0)
         Dim sAdded As String = ""
         StartProgram("/HELP")
         Assert.True(WaitFor(Function()
@@ -211,6 +213,14 @@ Public Class StartTests
         End If
         If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
         If sCrcBackup Is Nothing Then File.Delete(sCrc) Else File.WriteAllText(sCrc, sCrcBackup)
+        ' The program's error log loses what the test runs added.
+        If lLogLength < 0 Then
+            File.Delete(sLog)
+        ElseIf File.Exists(sLog) Then
+            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
+                fs.SetLength(lLogLength)
+            End Using
+        End If
         Directory.Delete(sDir, True)
     End Sub
 End Class
