@@ -209,7 +209,7 @@ Partial Module mod_convert
     'iFileFormat: 0-CSV
     '             1-EXCEL
 
-    Public Function fkt_convertsetvalue(ByRef iFileFormat As Int16, ByRef iColum As Integer, ByRef iRow As Integer, ByRef vValue As Object, ByRef bCrLf As Boolean) As Boolean
+    Public Function fkt_convertsetvalue(ByRef iFileFormat As Int16, ByRef iColum As Integer, ByRef iRow As Integer, ByRef vValue As Object, Optional ByRef bCrLf As Boolean = False) As Boolean
 
         ' Only CSV (format 0) is handled. Cells collect in gl_sPrintListArr until bCrLf is True.
         ' The row is then joined into gl_sbCSVFileData. vValue is ByRef, so the caller's variable

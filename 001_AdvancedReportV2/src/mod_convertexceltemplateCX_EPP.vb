@@ -1181,49 +1181,49 @@ ErrorHandle:
 270:            yAdvData.cCXGetAlarmInfo(lHandle, sSourceFile, i, lAlarmChannelNo, lAlarmStartNo, sAlarmStartDate, sAlarmStartTime, sAlarmType, sAlarmTypeShort, lAlarmLevel, sAlarmAction, lAlarmEndNo, sAlarmEndDate, sAlarmEndTime, lAlarmAckNo, sAlarmAckDate, sAlarmAckTime, sAlarmAckAction, sAlarmAckUserFlag)
 
                 '<alchannelno>
-280:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
+280:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                 '<allevel>
-290:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
+290:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                 '<altype>
-300:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
+300:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                 '<altypeshort>
-310:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, i + 1, 0, dy_ArrayAlrmChannelSheet(4))
+310:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, i + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                 '<alstartdate>
-320:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, i + 1, 0, dy_ArrayAlrmChannelSheet(5))
+320:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, i + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                 '<alstarttime>
-330:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, i + 1, 0, dy_ArrayAlrmChannelSheet(6))
+330:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, i + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                 '<alstartno>
-340:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, i + 1, 0, dy_ArrayAlrmChannelSheet(7))
+340:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, i + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                 '<alenddate>
-350:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, i + 1, 0, dy_ArrayAlrmChannelSheet(8))
+350:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, i + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
                 '<alendtime>
-360:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, i + 1, 0, dy_ArrayAlrmChannelSheet(9))
+360:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, i + 1, 0, dy_ArrayAlrmChannelSheet(9))
 
                 '<alendno>
-370:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, i + 1, 0, dy_ArrayAlrmChannelSheet(10))
+370:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, i + 1, 0, dy_ArrayAlrmChannelSheet(10))
 
                 '<alackdate>
-380:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, i + 1, 0, dy_ArrayAlrmChannelSheet(11))
+380:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, i + 1, 0, dy_ArrayAlrmChannelSheet(11))
 
                 '<alacktime>
-390:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), sAlarmAckTime, i + 1, 0, dy_ArrayAlrmChannelSheet(12))
+390:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), sAlarmAckTime, i + 1, 0, dy_ArrayAlrmChannelSheet(12))
 
                 '<alackno>
-400:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), lAlarmAckNo, i + 1, 0, dy_ArrayAlrmChannelSheet(13))
+400:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), lAlarmAckNo, i + 1, 0, dy_ArrayAlrmChannelSheet(13))
 
                 '<alackaction>
-410:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), sAlarmAckAction, i + 1, 0, dy_ArrayAlrmChannelSheet(14))
+410:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), sAlarmAckAction, i + 1, 0, dy_ArrayAlrmChannelSheet(14))
 
                 '<alaction>
-420:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), sAlarmAction, i + 1, 0, dy_ArrayAlrmChannelSheet(15))
+420:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), sAlarmAction, i + 1, 0, dy_ArrayAlrmChannelSheet(15))
 
 430:
             Next i
@@ -1297,28 +1297,28 @@ ErrorHandle:
 630:            yAdvData.cCXGetEventInfo(lHandle, sSourceFile, i, lEventScanNo, sEventDate, sEventTime, sEventDataType, lEventMessageNo, sEventStr, sEventUser, lEventGroupNo)
 
                 '<evscanno>
-640:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
+640:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                 '<evdate>
-650:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
+650:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                 '<evtime>
-660:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
+660:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                 '<evmessageno>
-670:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, i + 1, 0, dy_ArrayAlrmChannelSheet(4))
+670:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, i + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                 '<evmessage>
-680:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, i + 1, 0, dy_ArrayAlrmChannelSheet(5))
+680:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, i + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                 '<evuser>
-690:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, i + 1, 0, dy_ArrayAlrmChannelSheet(6))
+690:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, i + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                 '<evtype>
-700:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, i + 1, 0, dy_ArrayAlrmChannelSheet(7))
+700:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, i + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                 '<evgroupno>
-710:            fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), lEventGroupNo, i + 1, 0, dy_ArrayAlrmChannelSheet(8))
+710:            fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), lEventGroupNo, i + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
 720:
             Next i

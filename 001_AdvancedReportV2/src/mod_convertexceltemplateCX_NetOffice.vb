@@ -953,7 +953,7 @@ L0:
 
     ''' <summary>
     ''' Writes alarms and events as lists. Each column's start cell comes from its marker through
-    ''' fkt_excelChanneldef_NetOffice, and fkt_excelinsertfest receives the 1-based entry number
+    ''' fkt_excelChanneldef_NetOffice, and fkt_excelinsertfest_NetOffice receives the 1-based entry number
     ''' with each value. "eventcount" is written whenever this runs, even when events are off. The
     ''' error handler exists only in DEBUG builds; in other builds errors pass to the caller's
     ''' handler.
@@ -999,26 +999,26 @@ L0:
 270:            yAdvData.cCXGetAlarmInfo(lHandle _
                       , sSourceFile, iAlarm, lAlarmChannelNo, lAlarmStartNo, sAlarmStartDate, sAlarmStartTime, sAlarmType, sAlarmTypeShort, lAlarmLevel, sAlarmAction, lAlarmEndNo, sAlarmEndDate, sAlarmEndTime, lAlarmAckNo, sAlarmAckDate, sAlarmAckTime, sAlarmAckAction, sAlarmAckUserFlag)
 
-280:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(1))
-290:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(2))
-300:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(3))
-310:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(4))
+280:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(1))
+290:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(2))
+300:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(3))
+310:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
 
-320:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(5))
-330:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(6))
-340:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(7))
+320:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(5))
+330:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(6))
+340:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
-350:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(8))
-360:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(9))
-370:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(10))
+350:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(8))
+360:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(9))
+370:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(10))
 
-380:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(11))
-390:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), sAlarmAckTime, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(12))
-400:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), lAlarmAckNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(13))
+380:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(11))
+390:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), sAlarmAckTime, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(12))
+400:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), lAlarmAckNo, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(13))
 
-410:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), sAlarmAckAction, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(14))
-420:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), sAlarmAction, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(15))
+410:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), sAlarmAckAction, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(14))
+420:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), sAlarmAction, iAlarm + 1, 0, dy_ArrayAlrmChannelSheet(15))
 
 430:        Next iAlarm
 
@@ -1059,14 +1059,14 @@ L0:
 620:            dy_lineno = dy_lineno + 1
 630:            yAdvData.cCXGetEventInfo(lHandle, sSourceFile, iEvent, lEventScanNo, sEventDate, sEventTime, sEventDataType, _
                                         lEventMessageNo, sEventStr, sEventUser, lEventGroupNo)
-640:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(1))
-650:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(2))
-660:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(3))
-670:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(4))
-680:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(5))
-690:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(6))
-700:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(7))
-710:            fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), lEventGroupNo, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(8))
+640:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(1))
+650:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(2))
+660:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(3))
+670:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(4))
+680:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(5))
+690:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(6))
+700:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(7))
+710:            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), lEventGroupNo, iEvent + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
 720:        Next iEvent
 730:    End If

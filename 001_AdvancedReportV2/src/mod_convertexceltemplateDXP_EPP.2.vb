@@ -531,13 +531,13 @@ Partial Module mod_convertexceltemplateDXP_EPP
 1520:
                     plMeasValueCh = gl_ListMeasurementValueFile.FindAll(AddressOf arrvalues.Find_list_measurmentchannel)
 1530:
-                    aMeaDate = plMeasValueCh.Select(Function(td) td.timevaluewithdate).ToArray
+                    aMeaDate = plMeasValueCh.Select(Function(td) td.sDateTime).ToArray
 1540:
-                    aMeaTimeeasy = plMeasValueCh.Select(Function(td) td.timevalueeasy(3)).ToArray
+                    aMeaTimeeasy = plMeasValueCh.Select(Function(td) td.sTimeEasy).ToArray
 1550:
-                    aMeaTime = plMeasValueCh.Select(Function(td) td.timevalue).ToArray
+                    aMeaTime = plMeasValueCh.Select(Function(td) td.sTime).ToArray
 1560:
-                    aMeaTimemsec = plMeasValueCh.Select(Function(td) td.timevaluemsec).ToArray
+                    aMeaTimemsec = plMeasValueCh.Select(Function(td) td.sTimeMsec).ToArray
 1570:
                     lValidDataCountGl = aMeaDate.Length
 1580:
@@ -548,7 +548,7 @@ Partial Module mod_convertexceltemplateDXP_EPP
                     ' aMeaTimewd holds the same timevaluewithdate strings as aMeaDate.
                     ' measdatetime and measdate therefore receive identical text, and differ only
                     ' after the Date conversion below.
-                    aMeaTimewd = plMeasValueCh.Select(Function(td) td.timevaluewithdate).ToArray
+                    aMeaTimewd = plMeasValueCh.Select(Function(td) td.sDateTime).ToArray
 1600:
                     Call fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "measdatetime", aMeaTimewd)
 
@@ -633,9 +633,9 @@ Partial Module mod_convertexceltemplateDXP_EPP
 1820:
                         plMeasValueCh = gl_ListMeasurementValueFile.FindAll(AddressOf arrvalues.Find_list_measurmentchannel)
 1830:
-                        dMValue = plMeasValueCh.Select(Function(td) td.value).ToArray
+                        dMValue = plMeasValueCh.Select(Function(td) td.ValueMin).ToArray
 1840:
-                        dTMValue = plMeasValueCh.Select(Function(td) td.valuet).ToArray
+                        dTMValue = plMeasValueCh.Select(Function(td) td.ValueMax).ToArray
 
 1850:
                         ' plMeasValueCh(0) throws when a channel has no rows in the file. The
@@ -736,5 +736,14 @@ Partial Module mod_convertexceltemplateDXP_EPP
         End Try
 
     End Function
+
+    ' Selects the measured values of one channel: the ChannelIndex set in refto_mr.
+    Private Class WithEvents_Classes
+        Public refto_mr As Integer
+
+        Public Function Find_list_measurmentchannel(ByVal x As yadvdata.cls_ListMeasurementValues) As Boolean
+            Return x.ChannelIndex = refto_mr
+        End Function
+    End Class
 
 End Module

@@ -128,48 +128,48 @@ Partial Module mod_convertexceltemplateDXP_EPP
                     If AppStatus.bDemoVersion And (Right(Str(kk), 1) = "0" Or Right(Str(kk), 1) = "5") Then
 
                         lErr = 260
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                         lErr = 270
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                         lErr = 280
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                         lErr = 290
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                         lErr = 300
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                         lErr = 310
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                         lErr = 320
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                         lErr = 330
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
                         lErr = 340
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
 
                         lErr = 350
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
 
                         lErr = 360
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(11))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(11))
 
                         lErr = 370
                         ' Only the acknowledge time, number and user (slots 12 to 14) are masked.
                         ' The acknowledge date in slot 11 is still written.
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(12))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(12))
 
                         lErr = 380
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(13))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(13))
 
                         lErr = 390
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(14))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(14))
 
                         lErr = 400
                     Else
@@ -177,46 +177,46 @@ Partial Module mod_convertexceltemplateDXP_EPP
                         lErr = 410
                         ' This branch must stay in step with the demo branch above. Both write the
                         ' same 14 slots, and they differ only in slots 12 to 14.
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                         lErr = 420
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lAlarmLevel, kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                         lErr = 430
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                         lErr = 440
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                         lErr = 450
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sAlarmStartDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                         lErr = 460
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sAlarmStartTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                         lErr = 470
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lAlarmStartNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                         lErr = 480
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), sAlarmEndDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
                         lErr = 490
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), sAlarmEndTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
 
                         lErr = 500
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lAlarmEndNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
 
                         lErr = 510
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(11))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(11), dy_ArrayAlrmChannelCol(11), sAlarmAckDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(11))
 
                         lErr = 520
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), sAlarmAckTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(12))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(12), dy_ArrayAlrmChannelCol(12), sAlarmAckTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(12))
 
                         lErr = 530
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), lAlarmAckNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(13))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(13), dy_ArrayAlrmChannelCol(13), lAlarmAckNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(13))
 
                         lErr = 540
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), sAlarmAckUser, kk + 1, 0, dy_ArrayAlrmChannelSheet(14))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(14), dy_ArrayAlrmChannelCol(14), sAlarmAckUser, kk + 1, 0, dy_ArrayAlrmChannelSheet(14))
 
                         lErr = 550
                     End If
@@ -282,25 +282,25 @@ Partial Module mod_convertexceltemplateDXP_EPP
                     yAdvData.cDXPGetEventInfo(lHandle, sSourceFile, kk, lEventScanNo, sEventDate, sEventTime, sEventDataType, lEventMessageNo, lEventUserInfo, sEventStr, sEventUser)
 
                     lErr = 730
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                     lErr = 740
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                     lErr = 750
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                     lErr = 760
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                     lErr = 770
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                     lErr = 780
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                     lErr = 790
-                    Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
+                    Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                     lErr = 800
                 Next kk
@@ -396,36 +396,36 @@ Partial Module mod_convertexceltemplateDXP_EPP
                     If AppStatus.bDemoVersion And (Right(Str(kk), 1) = "0" Or Right(Str(kk), 1) = "5") Then
 
                         lErr = 1090
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lScanno3(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lScanno3(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                         lErr = 1100
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lScanno4(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lScanno4(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                         lErr = 1110
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), lScanno5(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), lScanno5(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                         lErr = 1120
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lScanno6(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lScanno6(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                         lErr = 1130
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), lScanno(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), lScanno(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                         lErr = 1140
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), lScanno2(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), lScanno2(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                         lErr = 1150
                         ' In demo mode, slots 7 to 10 (input type, action, short action and user
                         ' name) are replaced. Slots 1 to 6 keep their real values.
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                         lErr = 1160
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
                         lErr = 1170
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
 
                         lErr = 1180
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), "DEMO", kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
 
                         lErr = 1190
                     Else
@@ -433,34 +433,34 @@ Partial Module mod_convertexceltemplateDXP_EPP
                         lErr = 1200
                         ' This branch must write the same ten slots from the same arrays as the
                         ' demo branch. Only slots 7 to 10 differ.
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lScanno3(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lScanno3(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
                         lErr = 1210
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lScanno4(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), lScanno4(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
                         lErr = 1220
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), lScanno5(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), lScanno5(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
                         lErr = 1230
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lScanno6(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lScanno6(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
                         lErr = 1240
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), lScanno(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), lScanno(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
                         lErr = 1250
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), lScanno2(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), lScanno2(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
                         lErr = 1260
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lScanno7(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), lScanno7(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
                         lErr = 1270
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), lScanno8(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), lScanno8(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
                         lErr = 1280
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), lScanno9(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), lScanno9(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(9))
 
                         lErr = 1290
-                        Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lScanno10(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
+                        Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(10), dy_ArrayAlrmChannelCol(10), lScanno10(kk), kk + 1, 0, dy_ArrayAlrmChannelSheet(10))
 
                         lErr = 1300
                     End If

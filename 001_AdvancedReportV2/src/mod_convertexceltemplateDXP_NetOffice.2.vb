@@ -521,13 +521,13 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
                     dy_linecounter = 1530
                     ' Date and time columns are taken from the records selected for sub-channel
                     ' index 0, and every record yields one array element.
-                    sa30 = ListMeasValuesRec.Select(Function(x) CStr(x.Date_)).ToArray()
+                    sa30 = ListMeasValuesRec.Select(Function(x) CStr(x.sDate)).ToArray()
                     dy_linecounter = 1540
-                    sa31 = ListMeasValuesRec.Select(Function(x) CStr(x.TimeEasy)).ToArray()
+                    sa31 = ListMeasValuesRec.Select(Function(x) CStr(x.sTimeEasy)).ToArray()
                     dy_linecounter = 1550
-                    sa32 = ListMeasValuesRec.Select(Function(x) CStr(x.Time)).ToArray()
+                    sa32 = ListMeasValuesRec.Select(Function(x) CStr(x.sTime)).ToArray()
                     dy_linecounter = 1560
-                    sa33 = ListMeasValuesRec.Select(Function(x) CStr(x.Time_msec)).ToArray()
+                    sa33 = ListMeasValuesRec.Select(Function(x) CStr(x.sTimeMsec)).ToArray()
 
                     dy_linecounter = 1570
                     lArrayCount = sa30.Length
@@ -542,7 +542,7 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
                     dy_linecounter = 1580
                     ' MmntDateTime
                     dy_linecounter = 1590
-                    sa48 = ListMeasValuesRec.Select(Function(x) CStr(x.DateTime)).ToArray()
+                    sa48 = ListMeasValuesRec.Select(Function(x) CStr(x.sDateTime)).ToArray()
                     dy_linecounter = 1600
                     fkt_excelInsertArrayAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "measdatetime", sa48)
                     dy_linecounter = 1610
@@ -600,11 +600,11 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
                         ' --------------------------------------------
                         ' Measdata MIN
                         dy_linecounter = 1830
-                        dla9 = ListMeasValuesRec.Select(Function(x) CDbl(x.MinData)).ToArray()
+                        dla9 = ListMeasValuesRec.Select(Function(x) CDbl(x.ValueMin)).ToArray()
                         ' --------------------------------------------
                         ' Measdata MAX
                         dy_linecounter = 1840
-                        dla10 = ListMeasValuesRec.Select(Function(x) CDbl(x.MaxData)).ToArray()
+                        dla10 = ListMeasValuesRec.Select(Function(x) CDbl(x.ValueMax)).ToArray()
 
                         ' ------------------------------------
                         ' Messdatenspalte einfügen.
@@ -708,6 +708,13 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
             dy_linecounter = 2160
         End Try
 
+    End Function
+
+    ' The channel (ChannelIndex) that ListMeasValuesRec_Predicate selects from the measured values.
+    Private dy_SubChannelIndex As Integer
+
+    Private Function ListMeasValuesRec_Predicate(ByVal x As cls_ListMeasurementValues) As Boolean
+        Return x.ChannelIndex = dy_SubChannelIndex
     End Function
 
 End Module

@@ -1200,19 +1200,19 @@ L0:
 
                 'Schreiben der Daten jedes Records in die Tabelle
                 '----------------------------------------------
-520:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(1))
+520:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(1))
 
-530:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(2))
+530:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(2))
 
-540:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(3))
+540:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(3))
 
-550:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(4))
+550:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(4))
 
-560:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(5))
+560:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
-570:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(6))
+570:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(6))
 
-580:            Call fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(7))
+580:            Call fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, iLoopCount + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
 590:
             Next iLoopCount

@@ -1048,13 +1048,13 @@ L0:
 490:        For i = 0 To lEventNum - 1
 500:            dy_lineno = dy_lineno + 1
 510:            yAdvData.cDXGetEventInfo(lHandle, sSourceFile, i, lEventScanNo, sEventDate, sEventTime, sEventDataType, lEventMessageNo, lEventUserInfo, sEventStr, sEventUser)
-520:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
-530:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
-540:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
-550:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, i + 1, 0, dy_ArrayAlrmChannelSheet(4))
-560:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, i + 1, 0, dy_ArrayAlrmChannelSheet(5))
-570:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, i + 1, 0, dy_ArrayAlrmChannelSheet(6))
-580:            Call fkt_excelinsertfest(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, i + 1, 0, dy_ArrayAlrmChannelSheet(7))
+520:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
+530:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
+540:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
+550:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), lEventMessageNo, i + 1, 0, dy_ArrayAlrmChannelSheet(4))
+560:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sEventStr, i + 1, 0, dy_ArrayAlrmChannelSheet(5))
+570:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(6), dy_ArrayAlrmChannelCol(6), sEventUser, i + 1, 0, dy_ArrayAlrmChannelSheet(6))
+580:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sEventDataType, i + 1, 0, dy_ArrayAlrmChannelSheet(7))
 590:
             Next
 600:

@@ -851,11 +851,11 @@ lSilentError:
                 ' The alarm fields are overwritten for each entry. Nothing is kept from the
                 ' previous alarm.
                 yAdvData.cMXGetAlarmInfo(lHandle, sSourceFile, i, lAlarmChannelNo, sAlarmType, sAlarmTypeShort, dAlarmOnValue, dAlarmOffValue)
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, i + 1, , dy_ArrayAlrmChannelSheet(1))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, i + 1, , dy_ArrayAlrmChannelSheet(3))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, i + 1, , dy_ArrayAlrmChannelSheet(4))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), dAlarmOnValue, i + 1, , dy_ArrayAlrmChannelSheet(15))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(16), dy_ArrayAlrmChannelCol(16), dAlarmOffValue, i + 1, , dy_ArrayAlrmChannelSheet(16))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, i + 1, , dy_ArrayAlrmChannelSheet(1))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, i + 1, , dy_ArrayAlrmChannelSheet(3))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, i + 1, , dy_ArrayAlrmChannelSheet(4))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), dAlarmOnValue, i + 1, , dy_ArrayAlrmChannelSheet(15))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(16), dy_ArrayAlrmChannelCol(16), dAlarmOffValue, i + 1, , dy_ArrayAlrmChannelSheet(16))
 
             Next i
         End If
@@ -885,10 +885,10 @@ lSilentError:
                 dy_lineno = dy_lineno + 1
                 yAdvData.cMXGetMarkInfo(lHandle, sSourceFile, i, lMarkColor, sMarkDataType, iMarkGroup, sMarkMessage)
 
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sMarkMessage, i + 1, , dy_ArrayAlrmChannelSheet(5))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sMarkDataType, i + 1, , dy_ArrayAlrmChannelSheet(7))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), iMarkGroup, i + 1, , dy_ArrayAlrmChannelSheet(8))
-                fkt_excelinsertfest(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), lMarkColor, i + 1, , dy_ArrayAlrmChannelSheet(9))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sMarkMessage, i + 1, , dy_ArrayAlrmChannelSheet(5))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sMarkDataType, i + 1, , dy_ArrayAlrmChannelSheet(7))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), iMarkGroup, i + 1, , dy_ArrayAlrmChannelSheet(8))
+                fkt_excelinsertfest_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), lMarkColor, i + 1, , dy_ArrayAlrmChannelSheet(9))
 
             Next i
         End If

@@ -1084,11 +1084,11 @@ L0:
          For dy_ilMarkcounter = 0 To lAlarmNum - 1
             yAdvData.cMXGetAlarmInfo(lHandle, sSourceFile, dy_ilMarkcounter, lAlarmChannelNo, sAlarmType, sAlarmTypeShort, dAlarmOnValue, dAlarmOffValue)
 
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(1))
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(3))
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(4))
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), dAlarmOnValue, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(15))
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(16), dy_ArrayAlrmChannelCol(16), dAlarmOffValue, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(16))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lAlarmChannelNo, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(1))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sAlarmType, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(3))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(4), dy_ArrayAlrmChannelCol(4), sAlarmTypeShort, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(4))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(15), dy_ArrayAlrmChannelCol(15), dAlarmOnValue, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(15))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(16), dy_ArrayAlrmChannelCol(16), dAlarmOffValue, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(16))
 
          Next
       End If
@@ -1111,13 +1111,13 @@ L0:
             dy_lineno = dy_lineno + 1
             yAdvData.cMXGetMarkInfo(lHandle, sSourceFile, dy_ilMarkcounter, lMarkColor, sMarkDataType, iMarkGroup, sMarkMessage)
 
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sMarkMessage, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(5))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(5), dy_ArrayAlrmChannelCol(5), sMarkMessage, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(5))
 
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sMarkDataType, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(7))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(7), dy_ArrayAlrmChannelCol(7), sMarkDataType, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(7))
 
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), iMarkGroup, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(8))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(8), dy_ArrayAlrmChannelCol(8), iMarkGroup, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(8))
 
-            fkt_excelinsertfest(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), lMarkColor, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(9))
+            fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBKNO, ExcelWSNO, dy_ArrayAlrmChannelRow(9), dy_ArrayAlrmChannelCol(9), lMarkColor, dy_ilMarkcounter + 1, 0, dy_ArrayAlrmChannelSheet(9))
          Next
 
       End If
