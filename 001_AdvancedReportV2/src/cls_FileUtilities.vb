@@ -467,7 +467,8 @@ Public Class cls_FileUtilities
             sCleaning = GetFileNameOnly(sFilename)
             sCleaning = Regex.Replace(sCleaning, "[\\/:?*^""<>|]", sChar)
             Dim sPath As String = GetPathOnly(sFilename)
-            sPath = Regex.Replace(sPath, "[/?*^""<>|]", sChar)
+            ' The folder part keeps its separators: "\" and the "/" that Mono's GetDirectoryName gives.
+            sPath = Regex.Replace(sPath, "[?*^""<>|]", sChar)
             Return sPath & sCleaning
         ElseIf bIsFolder = True Then
             Return Regex.Replace(sCleaning, "[/:?*^""<>|]", sChar)
