@@ -562,7 +562,7 @@ Partial Module mod_convert
                 Call fkt_convertsetvalue(dy_format, dy_col + 6, dy_row + dy_userdefrow + dy_lineno, "Time")
 
 1660:
-                Call fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, "Serial no. occurence")
+                Call fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, "Serial no. occurence", True)
 
 1670:
                 dy_readpos = 320 + (gl_noofchannels * 64)
@@ -576,7 +576,7 @@ Partial Module mod_convert
                     dy_lineno = dy_lineno + 1
 
 1710:
-                    Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, dy_ArrayChNo(lAlarmChannelNo))
+                    Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, lAlarmChannelNo)
 
 1720:
                     Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, sAlarmStatus)

@@ -718,10 +718,10 @@ Partial Module mod_convert
                                 dy_lineno = dy_lineno + 1
                                 Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, dy_messdatearray(dy_autonummer - 1), False)
                                 Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, dy_messtimearrayeasy(dy_autonummer - 1), False)
-                                ' The millisecond timestamp goes to the same column as the plain
-                                ' time, dy_col + 1, and is written after it.
+                                ' The time with milliseconds goes to the same column as the plain
+                                ' time, dy_col + 1, and replaces it.
                                 If gl_bMsectimestamp = True Then
-                                    Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, dy_messtimearraymsec(dy_autonummer - 1), False)
+                                    Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, dy_messtimearray(dy_autonummer - 1), False)
                                 End If
 
                                 ' The value loop starts at 1, so the caption in slot 0 is never
@@ -899,7 +899,7 @@ Partial Module mod_convert
                                 dy_lineno = dy_lineno + 1
                                 Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, dy_messdatearray(dy_autonummer - 1), False)
                                 Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, dy_messtimearrayeasy(dy_autonummer - 1), False)
-                                If gl_bMsectimestamp = True Then Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, dy_messtimearraymsec(dy_autonummer - 1), False)
+                                If gl_bMsectimestamp = True Then Call fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, dy_messtimearray(dy_autonummer - 1), False)
                                 For iLjj = 1 To lMathChannelCount + lMeasChannelCount
                                     If Val(dy_ArrayChNo(iLjj)) = dy_maxChannel Then dy_bool = True
                                     If fkt_showchannel(CInt(Val(dy_ArrayChNo(iLjj)))) = True Then
