@@ -194,7 +194,7 @@ Module mod_convert_main
 60:         Dim sTargetFile As String = ""
 70:         Dim sTargetnameonly As String = ""
 80:         Dim sBinfilename As String
-90:         Dim sBinfilenameonly As String = ""
+90:         Dim sBinfilenameonly As String = clsFU.GetFileNameOnly(sFile, True) ' its entry in ErrorFileDB.db (every mode) and the source-file db
 100:        Dim strMessage As String = ""
 110:        Dim iResult As Integer
 120:        Dim sTargetPathnameWOext As String = ""
