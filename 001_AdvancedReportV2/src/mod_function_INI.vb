@@ -404,7 +404,9 @@ Module mod_function_INI
         Dim sIndex As String
 
 
-        ' Reads dy_sIniFile, not gl_sIniFile.
+        ' dy_sIniFile took gl_sIniFile before fkt_ReadIniSettings set it, so it is set here as in
+        ' fkt_ReadConversionElement.
+        dy_sIniFile = gl_sIniFile
         If clsFU.FileExists(dy_sIniFile) = False Then
             Return ""
         End If
