@@ -22,8 +22,8 @@ Public Class frm_mdi_main
         tsb_debugmenu.Visible = AppStatus.Debug
         ' These buttons join their forms when those forms are in the build:
         ' tsb_conversion -> frm_mdic_conversion, tsb_tusreport -> frm_mdic_tusmain.
-        ' tsb_events has no form that fits it. Until then they stay disabled.
-        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_events, tsb_tusreport}
+        ' tsb_scan_auto has no form that fits it. Until then they stay disabled.
+        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_scan_auto, tsb_tusreport}
             tsb.Enabled = False
         Next
         TranslateForm(Me)
@@ -59,9 +59,9 @@ Public Class frm_mdi_main
     End Sub
 
     ''' <summary>
-    ''' The status of the automatic scan, as the service writes it (gl_sFileStatus).
+    ''' The events of the service, as it writes them to gl_sFileStatus.
     ''' </summary>
-    Private Sub tsb_scan_auto_Click(sender As Object, e As EventArgs) Handles tsb_scan_auto.Click
+    Private Sub tsb_events_Click(sender As Object, e As EventArgs) Handles tsb_events.Click
         frm_status.Show(Me)
         frm_status.Activate()
     End Sub

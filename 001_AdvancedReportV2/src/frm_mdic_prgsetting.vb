@@ -36,7 +36,7 @@ Public Class frm_mdic_prgsetting
         fkt_SetServiceStatus(gl_sServiceName, gl_sLocalPCName, EServiceStatus.SContinuose)
     End Sub
 
-    Private Sub lbl_StatusService_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lbl_StatusService_MouseClick(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles lbl_StatusService.MouseClick
         If e.Button = MouseButtons.Right Then
             mnu_service.Show(MousePosition.X, MousePosition.Y)
         End If
@@ -69,8 +69,8 @@ Public Class frm_mdic_prgsetting
 
 70:
 160:
-            ' Built with an empty user name.
-            clsSvcCtrl = New ClsServiceCheck(sUser)
+            ' Built for the host whose service is changed.
+            clsSvcCtrl = New ClsServiceCheck(sHosts)
 170:
             ' On a connection error no service call is made and the result is False.
             If clsSvcCtrl.ConnError() = False Then
@@ -252,10 +252,12 @@ Public Class frm_mdic_prgsetting
             Try
 510:
                 ' A failed create or an exception both show the path in dark red and offer
-                ' cmd_createpath.
-                If clsFU.FolderExists(sCheckPaths) = False Then
+                ' cmd_createpath. sCheckPaths joins the folders for the message; each is checked
+                ' on its own.
+                For Each sCheckPath As String In sCheckPaths.Split({" & "}, StringSplitOptions.None)
+                If clsFU.FolderExists(sCheckPath) = False Then
 520:
-                    If clsFU.CreatePath(sCheckPaths) = False Then
+                    If clsFU.CreatePath(sCheckPath) = False Then
 530:
                         lbl_checkpathMessage.Text = sCheckPaths
 540:
@@ -268,6 +270,7 @@ Public Class frm_mdic_prgsetting
                     End If
 580:
                 End If
+                Next
 590:
             Catch ex As Exception
 600:
@@ -1032,7 +1035,7 @@ Public Class frm_mdic_prgsetting
                         ' An earlier ".old" backup is deleted before the new one is made.
                         bback = clsFU.DeleteFile(gl_sIniFile & ".old", True)
 180:
-                        bback = clsFU.RenameFile(gl_sIniFileDALSATRO, gl_sIniFile & ".old")
+                        bback = clsFU.RenameFile(gl_sIniFile, gl_sIniFile & ".old")
 190:
                     End If
 200:
