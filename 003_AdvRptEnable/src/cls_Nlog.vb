@@ -110,21 +110,18 @@ Public Class cls_Nlog
 
 
         ' * Step 4. Define rules 
-        Dim rule1 As New NLog.Config.LoggingRule("*", m_iLogLevelFile, fileTarget)
+        ' One configuration holds both targets: LogManager.Configuration takes a single
+        ' configuration, so a second assignment would drop the file target. Each rule serves its
+        ' own logger, so an entry reaches each output once.
+        Dim rule1 As New NLog.Config.LoggingRule("file", m_iLogLevelFile, fileTarget)
         config.LoggingRules.Add(rule1)
-        ' = Step 5. Activate the configuration 
-        LogManager.Configuration = config
-        loggerfile = LogManager.GetCurrentClassLogger()
 
 
         '#######################################################################
         '*Parametrikopoiisi tou EventLogTarget
-        '* Step 1. Create configuration object 
-        Dim eventlogconfig As New NLog.Config.LoggingConfiguration()
-
         ' * Step 2. Create targets and add them to the configuration 
         Dim eventTarget As New NLog.Targets.EventLogTarget()
-        eventlogconfig.AddTarget("eventlog", eventTarget)
+        config.AddTarget("eventlog", eventTarget)
 
         ' Step 3. Set target properties 
         eventTarget.Layout = "${logger}: ${message}${exception:format=ToString}"
@@ -136,11 +133,12 @@ Public Class cls_Nlog
         ' "." means the local machine.
         eventTarget.MachineName = "."
         ' * Step 4. Define rules 
-        Dim rule2 As New NLog.Config.LoggingRule("*", m_iLogLevelEventLog, eventTarget)
-        eventlogconfig.LoggingRules.Add(rule2)
+        Dim rule2 As New NLog.Config.LoggingRule("eventlog", m_iLogLevelEventLog, eventTarget)
+        config.LoggingRules.Add(rule2)
         ' = Step 5. Activate the configuration 
-        LogManager.Configuration = eventlogconfig
-        logger = LogManager.GetCurrentClassLogger()
+        LogManager.Configuration = config
+        loggerfile = LogManager.GetLogger("file")
+        logger = LogManager.GetLogger("eventlog")
 
 
     End Sub
