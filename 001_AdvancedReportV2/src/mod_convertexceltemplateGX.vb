@@ -237,8 +237,8 @@ Module mod_convertexceltemplateGX
     ''' <summary>
     ''' Main template conversion. It opens the copy of the template, sTargetFile &amp;
     ''' gl_sFileExtStr, in ExcelApp and hands it and its first worksheet back through ExcelWBk and
-    ''' ExcelWS. It returns 0, 1 after a CRC abort, or 1 after an exception. The workbook is saved on every path unless gl_bOptionOnlyPrintNotSave
-    ''' is set.
+    ''' ExcelWS. It returns 0, 1 after a CRC abort, or 1 after an exception. The workbook is saved
+    ''' on every path unless gl_bOptionOnlyPrintNotSave is set.
     ''' </summary>
     Public Function fkt_GXconvertXLSTPL(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, ByRef ExcelWS As Microsoft.Office.Interop.Excel.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
         ' Runs over channel slots 1 to total; slot 0 holds the labels.
