@@ -244,4 +244,18 @@ Module mod_main
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Reads the program's environment at start: its names, version and PC name (004's
+    ''' fkt_ReadVersion), its own folder, where the service programs it installs lie, and whether it
+    ''' runs with administrative rights, which the stop, start and restart commands ask before the
+    ''' window is loaded. It stands here because 004's mod_function, which brings Wait and
+    ''' OpenDocument, has its own fkt_MainRead, which takes the folder from the INI's AppFolder.
+    ''' </summary>
+    Public Function fkt_MainRead() As Boolean
+        Dim bRetValue As Boolean = fkt_ReadVersion()
+        gl_sPathApplication = clsTAp.AppPath
+        gl_bAdmin = New WindowsPrincipal(WindowsIdentity.GetCurrent()).IsInRole(WindowsBuiltInRole.Administrator)
+        Return bRetValue
+    End Function
+
 End Module

@@ -12,6 +12,7 @@ Module mod_restart
     ''' loops poll it.
     ''' </summary>
     Private dy_bTimerElapsed As Boolean = False
+    Private mtShellAndWait As mod_ShellAndWait.udtShellAndWait
 
     ''' <summary>
     ''' Returns 1 when both phases ran through and 0 when an exception was logged. Example: 20 s
@@ -86,7 +87,7 @@ Module mod_restart
 
             dy_objClsServiceCheck.StartService(gl_sServiceName)
 
-300:        While dy_objClsServiceCheck.GetServiceState(gl_sServiceName) = 4 'Started
+300:        While dy_objClsServiceCheck.GetServiceState(gl_sServiceName) <> 4 'not started yet
 310:            Select Case dy_bTimerElapsed
                     Case True
                         dy_objClsServiceCheck.StartService(gl_sServiceName)
