@@ -27,7 +27,6 @@ Public Class ServiceControlTests
 
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(sCommonData, sApp))
-        gl_sCommandUsername = "" : gl_sCommandPasswort = "" : gl_sCommandServiceName = ""
     End Sub
 
     Private ReadOnly Property CrcFile As String
@@ -84,6 +83,7 @@ Public Class ServiceControlTests
         gl_sServiceName = sService
         oWindow = New frm_main
         oWindow.Show()
+        Answer()
         Return oWindow
     End Function
 
@@ -102,7 +102,7 @@ Public Class ServiceControlTests
 
     ''' <summary>
     ''' Each dialog that opens from now on gets the next answer; one with no answer left is closed
-    ''' and noted in oUnexpected.
+    ''' and fails the test.
     ''' </summary>
     Private Sub Answer(ParamArray answers As Action(Of Form)())
         For Each a In answers
@@ -219,7 +219,6 @@ Public Class ServiceControlTests
         mod_main.main()
         Assert.Contains("No Service Name as Command.", said.Single)
         Assert.True(bWindow)
-        Assert.Empty(oUnexpected)
     End Sub
 
     '---------------------------------------------------------------- window
@@ -274,7 +273,6 @@ Public Class ServiceControlTests
         Assert.Equal("stopped", StatusShows("stopped"))
         Assert.Equal(".\winuser", oWindow.lbl_serviceusernameset.Text)
         Assert.Equal("Secret2", New cls_FileUtilities().INIRead(CrcFile, "settings", "ServiceStartPW"))
-        Assert.Empty(oUnexpected)
     End Sub
 
     <Fact>
@@ -290,7 +288,6 @@ Public Class ServiceControlTests
         Assert.Null(Row())
         Assert.Equal("Status unkown", StatusShows("Status unkown"))
         Assert.All(said, Sub(s) Assert.Contains("Do you realy want to uninstall the service?", s))
-        Assert.Empty(oUnexpected)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -302,5 +299,6 @@ Public Class ServiceControlTests
         Win32.Advapi32.CloseServiceHandle(hSCM)
         Directory.Delete(Path.Combine(sCommonData, sApp), True)
         If Directory.Exists(sTemp) Then Directory.Delete(sTemp, True)
+        Assert.Empty(oUnexpected)
     End Sub
 End Class
