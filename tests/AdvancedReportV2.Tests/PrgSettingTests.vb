@@ -5,7 +5,7 @@ Imports AdvancedReportV2
 ''' The program settings (frm_mdic_prgsetting, from the main window's settings button) and the
 ''' service status viewer (frm_status, from its events button). A timer answers the dialogs the
 ''' jobs open; the program's error dialogs are off as for its service start. Each test restores
-''' the program's INI, .crc and Status.ini (and Mono's file-dialog memory), removes its own
+''' the program's INI, .crc and Status.ini (and Mono's list of recent files), removes its own
 ''' service from the service table and the system-profile folders that the form made.
 ''' </summary>
 Public Class PrgSettingTests
@@ -22,14 +22,14 @@ Public Class PrgSettingTests
     Private ReadOnly dicFolders As New Dictionary(Of String, Boolean)
     Private ReadOnly sServiceName As String = gl_sServiceName
     Private ReadOnly sLanguageFile As String
+    Private ReadOnly sPathApplication As String
 
     Public Sub New()
         Directory.CreateDirectory(sDir)
         Directory.CreateDirectory(sAppData)
-        ' Mono's file dialog keeps its last folder and files in the home folder.
-        Dim sHome As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        ' Mono's file dialog lists the files it gave in the home folder's .recently-used.
         For Each sFile As String In {sIni, sCrc, sIni & ".old", Path.Combine(sAppData, "Status.ini"), Path.Combine(sAppData, "AdvancedReportV2_DALSATRO.ini"),
-                                     Path.Combine(sHome, ".mono", "mwf_config"), Path.Combine(sHome, ".recently-used")}
+                                     Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used")}
             dicFiles(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
         Next
         ' The folders that the form's check and its button create, from the top down.
@@ -47,6 +47,7 @@ Public Class PrgSettingTests
         AppStatus.StartFromService = True
         fkt_MainRead()
         sLanguageFile = gl_sLanguageFile
+        sPathApplication = gl_sPathApplication
     End Sub
 
     Private ReadOnly Property MainWindow As frm_mdi_main
@@ -131,6 +132,34 @@ Public Class PrgSettingTests
             oStep.Item1.PerformClick()
             Assert.True(WaitFor(Function() frm.lbl_StatusService.Text = oStep.Item2), oStep.Item1.Text)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ServiceControlButtonRunsPart002WithTheServiceAndItsAccount()
+        gl_sServiceName = sService
+        ' The test host runs a shadow copy of the program; 002 lies beside the built one.
+        gl_sPathApplication = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"
+        File.WriteAllText(sCrc, "[settings]" & vbCrLf & "ServiceStartName=prg001user" & vbCrLf & "ServiceStartPW=prg001pw" & vbCrLf)
+        Dim frm As frm_mdic_prgsetting = OpenSettings()
+        frm.cmd_servicectrl.PerformClick()
+        Dim oCtrl As Process = mod_StartAndWait.dy_oExterneAnwendung
+        Dim sCmdLine As String = ""
+        Try
+            ' The command line of the started process, once Mono has handed it to 002.
+            Assert.True(WaitFor(Function()
+                                    sCmdLine = File.ReadAllText("/proc/" & oCtrl.Id & "/cmdline").Replace(ChrW(0), " ")
+                                    Return sCmdLine.Contains("AdvancedSVCCtrl2.exe")
+                                End Function))
+            Assert.Contains(gl_sPathApplication & "AdvancedSVCCtrl2.exe /SERVICENAME:" & sService & " /APPLICATION:AdvancedReportV2 /USERNAME:prg001user /PASSWORT:prg001pw", sCmdLine)
+            ' 002 waits in its window for the service.
+            Assert.False(oCtrl.WaitForExit(3000))
+        Finally
+            Try
+                oCtrl.Kill()
+            Catch
+                ' Not started, or ended already.
+            End Try
+        End Try
     End Sub
 
     <Fact>
@@ -291,6 +320,7 @@ Public Class PrgSettingTests
         Dim oServices As New ClsServiceCheck(".")
         If oServices.ServiceInstalled(sService) Then oServices.UninstallService(sService)
         gl_sServiceName = sServiceName
+        gl_sPathApplication = sPathApplication
         gl_sLanguageFile = sLanguageFile
         AppStatus.PasswordLocked = False
         AppStatus.ExitVerboten = False
