@@ -42,8 +42,10 @@ Public Class frm_mdi_main
         Next
         Dim frmChild As New T
         frmChild.MdiParent = Me
-        frmChild.WindowState = FormWindowState.Maximized
+        ' Shown before it is maximized: Mono activates a child maximized before Show ahead of its
+        ' Load, and the children's Activated reads what their Load sets up.
         frmChild.Show()
+        frmChild.WindowState = FormWindowState.Maximized
     End Sub
 
     Private Sub tsb_main_Click(sender As Object, e As EventArgs) Handles tsb_main.Click

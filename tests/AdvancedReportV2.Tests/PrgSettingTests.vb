@@ -258,13 +258,16 @@ Public Class PrgSettingTests
 
     <Fact>
     Public Sub SaveWritesTheSettingsAndUndoReadsThemBack()
+        ' The last event-log item, which the form's Load adds, is read when the form opens.
+        File.AppendAllText(sIni, "EventlogRateBit=0|4" & vbCrLf)
         Dim frm As frm_mdic_prgsetting = OpenSettings()
         Assert.True(WaitFor(Function() frm.txt_ErrorCountMAXService.Value = 20))
+        Assert.True(frm.clb_eventlograte.GetItemChecked(4))
         frm.txt_ErrorCountMAXService.Value = 33
         frm.clb_eventlograte.SetItemChecked(2, True)
         frm.tsb_save.PerformClick()
         Assert.Equal("33", clsFU.INIRead(gl_sIniFile, "Settings", "ErrorCountMAXService", ""))
-        Assert.Equal("0|2", clsFU.INIRead(gl_sIniFile, "Settings", "EventlogRateBit", ""))
+        Assert.Equal("0|2|4", clsFU.INIRead(gl_sIniFile, "Settings", "EventlogRateBit", ""))
         Assert.Equal("1", clsFU.INIRead(gl_sIniFile, "Settings", "savetogglesvc", ""))
         frm.txt_ErrorCountMAXService.Value = 44
         frm.tsb_undo.PerformClick()
