@@ -8,7 +8,8 @@ Imports AdvancedReportV2
 ''' ErrorFileDB.db. The recorder files are written in the yadvdata stand-in's text format. Jobs
 ''' that the program starts from its command line run it as a process; the rest run in this
 ''' process, with the program's error dialogs off as for its service start. Each test restores the
-''' program's INI, ErrorFileDB.db and error log, and removes its project's source-file list.
+''' program's INI, ErrorFileDB.db and error log and Mono's file-dialog memory, and removes its
+''' project's source-file list.
 ''' </summary>
 Public Class ConversionTests
     Implements IDisposable
@@ -24,6 +25,9 @@ Public Class ConversionTests
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
     Private ReadOnly sIniBackup, sErrorDbBackup As String
+    ' Mono's file dialog keeps its last folder and files in these; a last folder that is gone
+    ' makes the next dialog stop on a message.
+    Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
     Private ReadOnly lLogLength As Long = -1
     Private oProgram As Process
 
@@ -34,6 +38,10 @@ Public Class ConversionTests
         If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
         If File.Exists(sErrorDb) Then sErrorDbBackup = File.ReadAllText(sErrorDb)
         If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
+        Dim sHome As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        For Each sFile As String In {Path.Combine(sHome, ".mono", "mwf_config"), Path.Combine(sHome, ".recently-used")}
+            dicDialogFiles(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
+        Next
         WriteProject()
         AppStatus.StartFromService = True
         fkt_MainRead()
@@ -280,6 +288,9 @@ Public Class ConversionTests
         If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
         If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
         File.Delete(Path.Combine(sAppData, sProject & "_Sourcefile.db"))
+        For Each kv In dicDialogFiles
+            If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
+        Next
         If lLogLength < 0 Then
             File.Delete(sLog)
         ElseIf File.Exists(sLog) Then
