@@ -25,9 +25,11 @@ Public Class ConversionTests
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
     Private ReadOnly sIniBackup, sErrorDbBackup As String
-    ' Mono's file dialog keeps its last folder and files in these; a last folder that is gone
-    ' makes the next dialog stop on a message.
+    ' Mono's file dialog keeps its last folder (in memory and in these files) and its files; a
+    ' last folder that is gone makes the next dialog stop on a message.
     Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
+    Private Shared ReadOnly tDialogConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+    Private ReadOnly oLastFolder As Object = tDialogConfig.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
     Private ReadOnly lLogLength As Long = -1
     Private oProgram As Process
 
@@ -288,6 +290,11 @@ Public Class ConversionTests
         If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
         If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
         File.Delete(Path.Combine(sAppData, sProject & "_Sourcefile.db"))
+        If oLastFolder Is Nothing Then
+            tDialogConfig.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+        Else
+            tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", oLastFolder})
+        End If
         For Each kv In dicDialogFiles
             If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
         Next
