@@ -747,8 +747,8 @@ Module mod_convert_main
 
 3120:                   If gl_bExcelsourcefileAlEvSeparate And (gl_bInsertEvents Or gl_bInsertAlarm) Then
 
-                            ' Here the package is read straight from the template file, not from a
-                            ' copy. The result is written to a separate file by SaveAs.
+                            ' Here the package is read straight from the alarm/event template, not
+                            ' from a copy. The result is written beside the report by SaveAs.
                             Dim sTargetname_org As String
 3130:                       sTargetname_org = fkt_FormatName(gl_sTargetnameAlEv, False)
 
@@ -758,10 +758,12 @@ Module mod_convert_main
 
 3170:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
-3180:                       Using fsAlEv As New System.IO.FileStream(gl_sExcelsourcefile, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
+3180:                       Using fsAlEv As New System.IO.FileStream(gl_sExcelsourcefileAlEv, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
 3190:                           Using objPackageAlEv As New OfficeOpenXml.ExcelPackage(fsAlEv)
 3200:                               Dim objWorkbookAlEv As OfficeOpenXml.ExcelWorkbook = objPackageAlEv.Workbook
 3210:                               Dim objSheetAlEv As OfficeOpenXml.ExcelWorksheet = objWorkbookAlEv.Worksheets(1)
+                                    ' The converters below write to the names of this workbook, not the report's.
+                                    fkt_ExcelFindAllCellName_EPP(objPackageAlEv, objWorkbookAlEv, objSheetAlEv)
 
 3220:                               Select Case UCase(gl_sSourceFileExt)
                                         Case "DEV", "DDS"
@@ -787,7 +789,7 @@ Module mod_convert_main
 3290:                               End Select
 
 3300:                               objPackageAlEv.Workbook.Worksheets(1).Select()
-3310:                               objPackageAlEv.SaveAs(New System.IO.FileInfo(sTargetpath & sSubfolder & sTargetname_org & gl_sFileExtStr))
+3310:                               objPackageAlEv.SaveAs(New System.IO.FileInfo(sTargetFile & sTargetname_org & "." & gl_sFileExtStr))
 3320:                           End Using
 3330:                       End Using
 

@@ -45,9 +45,10 @@ Module mod_convertexcelmainEPPlus
 
             ' The value goes to the shifted cell, while the comment is removed from the named
             ' cell's own address. Example: a name at row 4, column 2 with offsets 2 and 1 writes
-            ' to row 6, column 3, but clears the comment at row 4, column 2.
+            ' to row 6, column 3, but clears the comment at row 4, column 2. A named cell without
+            ' a comment (or one already filled) has none to remove, here and below.
             ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(vRow, vCol).Value() = vValue
-            ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
+            If ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment IsNot Nothing Then ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
 
 
             ' Only the first match in list order is written, even if several names share the
@@ -77,9 +78,11 @@ Module mod_convertexcelmainEPPlus
                 tNamedCellDef = New CellNameDefinition
                 tNamedCellDef.CellName = myNamed.Name
                 tNamedCellDef.Address = myNamed.Address
-                ' The sheet name is taken as the text before "!" in the name's address.
+                ' The sheet name is taken as the text before "!" in the name's address, without
+                ' the quotes that Excel and EPPlus put around it ('Sheet 1'!$B$2).
                 sCellName = myNamed.Address.Split("!")
-                tNamedCellDef.SheetName = sCellName(0)
+                tNamedCellDef.SheetName = sCellName(0).Trim("'"c)
+                tNamedCellDef.SheetNumber = myNamed.Worksheet.Index
                 tNamedCellDef.Cell = myNamed.Start.Address
                 tNamedCellDef.Column = myNamed.Start.Column
                 tNamedCellDef.Row = myNamed.Start.Row
@@ -149,7 +152,7 @@ Module mod_convertexcelmainEPPlus
                         ' value. The replacement then holds for all later matches.
                         If IsNothing(vValue) Then vValue = vAlternativValue
                         ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Value() = vValue
-                        ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
+                        If ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment IsNot Nothing Then ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
                     End If
                 Next
             Next
@@ -191,7 +194,7 @@ Module mod_convertexcelmainEPPlus
             ' LoadFromArrays fills one row per list entry, starting at the named cell. Cells to
             ' the right and below are overwritten.
             ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(lRow, lCol).LoadFromArrays(lArray)
-            ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
+            If ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment IsNot Nothing Then ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
         Next
         Return True
     End Function
@@ -223,7 +226,7 @@ Module mod_convertexcelmainEPPlus
             lRow = CInt(tCellNameDefinition.Row)
             lCol = CInt(tCellNameDefinition.Column)
             ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(lRow, lCol).LoadFromArrays(lArray)
-            ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
+            If ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment IsNot Nothing Then ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
         Next
         Return True
     End Function
@@ -257,7 +260,7 @@ Module mod_convertexcelmainEPPlus
             lRow = CInt(tCellNameDefinition.Row)
             lCol = CInt(tCellNameDefinition.Column)
             ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(lRow, lCol).LoadFromArrays(lArray)
-            ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
+            If ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment IsNot Nothing Then ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
         Next
 
         Return True
@@ -292,7 +295,7 @@ Module mod_convertexcelmainEPPlus
             lRow = CInt(tCellNameDefinition.Row)
             lCol = CInt(tCellNameDefinition.Column)
             ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(lRow, lCol).LoadFromArrays(lArray)
-            ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
+            If ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment IsNot Nothing Then ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Comments.Remove(ExcelWBk.Worksheets(tCellNameDefinition.SheetName).Cells(tCellNameDefinition.Address).Comment())
         Next
         Return True
     End Function
@@ -366,14 +369,14 @@ Module mod_convertexcelmainEPPlus
         If lRow <= 0 Then Exit Function
         If vSheet <= 0 Then Exit Function
 
-        ' In demo mode, nothing is written when Row is above 17, but True is still returned.
-        If (AppStatus.bDemoVersion And Row > 17) Then Return True
+        ' In demo mode, nothing is written when lRow is above 17, but True is still returned.
+        If (AppStatus.bDemoVersion And lRow > 17) Then Return True
 
         With ExcelAppEpp.Workbook
 
 
-            ' Activating the sheet makes it the selected sheet when the workbook is saved.
-            .Worksheets(vSheet).Activate()
+            ' Selecting the sheet makes it the selected sheet when the workbook is saved.
+            .Worksheets(vSheet).Select()
 
             If lOffsetRow > 0 Then
                 ' Unlike the column, the row offset counts from 1, so the offset is reduced by
@@ -381,9 +384,9 @@ Module mod_convertexcelmainEPPlus
                 ' lOffsetCol 3 writes to column 5.
                 vRow = (lRow + lOffsetRow - 1)
                 vCol = (lCol + lOffsetCol)
-                .Worksheets(vSheet).Cells(vRow, vCol) = vValue
+                .Worksheets(vSheet).Cells(vRow, vCol).Value = vValue
             Else
-                .Worksheets(vSheet).Cells(lRow, lCol) = vValue
+                .Worksheets(vSheet).Cells(lRow, lCol).Value = vValue
             End If
 
 

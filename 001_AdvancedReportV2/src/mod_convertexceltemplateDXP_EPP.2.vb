@@ -531,7 +531,7 @@ Partial Module mod_convertexceltemplateDXP_EPP
 1520:
                     plMeasValueCh = gl_ListMeasurementValueFile.FindAll(AddressOf arrvalues.Find_list_measurmentchannel)
 1530:
-                    aMeaDate = plMeasValueCh.Select(Function(td) td.sDateTime).ToArray
+                    aMeaDate = plMeasValueCh.Select(Function(td) td.sDate).ToArray
 1540:
                     aMeaTimeeasy = plMeasValueCh.Select(Function(td) td.sTimeEasy).ToArray
 1550:
@@ -545,9 +545,6 @@ Partial Module mod_convertexceltemplateDXP_EPP
                     '########################################################
                     'Messzeitpunkt Datum und Zeit
 1590:
-                    ' aMeaTimewd holds the same timevaluewithdate strings as aMeaDate.
-                    ' measdatetime and measdate therefore receive identical text, and differ only
-                    ' after the Date conversion below.
                     aMeaTimewd = plMeasValueCh.Select(Function(td) td.sDateTime).ToArray
 1600:
                     Call fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "measdatetime", aMeaTimewd)

@@ -18,10 +18,10 @@ Public Class ConversionTests
     Private ReadOnly sIni As String = Path.Combine(sAppData, "AdvancedReportV2.ini")
     Private ReadOnly sErrorDb As String = Path.Combine(sAppData, "ErrorFileDB.db")
     Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
-    Private ReadOnly sProject As String = "cnv001_" & Guid.NewGuid.ToString("N").Substring(0, 8)
-    Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "cnv001_" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly sIn As String = Path.Combine(sDir, "in")
-    Private ReadOnly sOut As String = Path.Combine(sDir, "out")
+    Friend ReadOnly sProject As String = "cnv001_" & Guid.NewGuid.ToString("N").Substring(0, 8)
+    Friend ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "cnv001_" & Guid.NewGuid.ToString("N"))
+    Friend ReadOnly sIn As String = Path.Combine(sDir, "in")
+    Friend ReadOnly sOut As String = Path.Combine(sDir, "out")
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
     Private ReadOnly sIniBackup, sErrorDbBackup As String
@@ -52,20 +52,20 @@ Public Class ConversionTests
     ''' <summary>
     ''' The program INI with this test's project alone: text reports (.csv) of all channels with
     ''' their measured values, alarms and events from sIn into sOut, the source file moved to sDone, scanned on every
-    ''' tick of the tray's scan timer.
+    ''' tick of the tray's scan timer. sFormat takes the place of the text report's settings.
     ''' </summary>
-    Private Sub WriteProject(Optional ByVal iBinfilemodus As Integer = 0)
-        File.WriteAllText(sIni, String.Join(vbCrLf, "[Settings]", "savetogglesvc=1", "[Projects]", sProject & "=1", "[" & sProject & "]",
+    Friend Sub WriteProject(Optional ByVal iBinfilemodus As Integer = 0, Optional ByVal sFormat() As String = Nothing)
+        File.WriteAllText(sIni, String.Join(vbCrLf, {"[Settings]", "savetogglesvc=1", "[Projects]", sProject & "=1", "[" & sProject & "]",
                                             "ProjectActive=1", "sourcepath=" & sIn, "targetpath=" & sOut, "targetpathsourcefile=" & sDone,
                                             "binfilemodusMOVEnoconversion=0", "binfilemodus=" & iBinfilemodus, "formatfile=*.*", "targetname=$O",
-                                            "targetformat=0", "targetfileextension=csv", "mesurementdata=1", "channelcsv=ALL", "alarm=1", "events=1", "intervalindex=3") & vbCrLf)
+                                            "mesurementdata=1", "channelcsv=ALL", "alarm=1", "events=1", "intervalindex=3"}.Concat(If(sFormat, {"targetformat=0", "targetfileextension=csv"}))) & vbCrLf)
     End Sub
 
     ''' <summary>
     ''' A recorder file: two channels, three rows, an alarm and an event. MX files hold one value a
     ''' row (file type DATA); the other families' display files hold min/max pairs.
     ''' </summary>
-    Private Function WriteRecorderFile(ByVal sName As String) As String
+    Friend Function WriteRecorderFile(ByVal sName As String) As String
         Dim bMX As Boolean = sName.ToUpper.EndsWith(".MXD")
         Dim sRows() As String = {"2024/03/01;10:00:00;0;21.1/21.4;31.8/32.0", "2024/03/01;10:00:01;0;22.5/22.9;32.1/32.6", "2024/03/01;10:00:02;0;23.5/23.9;33.1/33.6"}
         If bMX Then sRows = sRows.Select(Function(r) Text.RegularExpressions.Regex.Replace(r, "(?<=\d\.\d)/[0-9.]+", "")).ToArray
