@@ -170,6 +170,8 @@ Module mod_convertexcelmain
 100:            oCellName.SheetNumber = .Range(ExelName.name).Worksheet.Index
 110:            oCellName.Row = .Range(ExelName.name).Row
 120:            oCellName.Column = .Range(ExelName.name).Column
+                ' fkt_excelinsertAdvanced writes to the name's cell through Cell
+125:            oCellName.Cell = .Range(ExelName.name).Address
 130:            gl_ListCellNameDefinition.Add(oCellName)
 
 140:        Next
@@ -589,7 +591,12 @@ ErrorHandler:
             ' Delete comment in actual sheet
             '-------------------------------------------------------------------
 70:         With ExcelWS
-                lFindRow = .Range(sCellName).Row
+                ' a name that the sheet does not hold is looked for with its adv<n> prefix below
+                Try
+                    lFindRow = .Range(sCellName).Row
+                Catch ex As Exception
+                    bFound = False
+                End Try
 90:             If bFound = True Then
                     lFindCol = .Range(sCellName).Column
 110:                lFindSheet = 1
@@ -679,7 +686,7 @@ ErrorHandler:
 20:     If lRow <= 0 Then Exit Function
         If vSheet <= 0 Then Exit Function
 
-40:     If AppStatus.bDemoVersion = True And Row > 17 Then
+40:     If AppStatus.bDemoVersion = True And lRow > 17 Then
 
 50:         fkt_excelinsertfest = True
 60:         Exit Function

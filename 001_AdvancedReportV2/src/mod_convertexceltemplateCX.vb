@@ -411,7 +411,8 @@ Module mod_convertexceltemplateCX
 120:  ExcelApp.EnableEvents = False
 
       'open excelsheet
-130:  ExcelApp.Workbooks.Open((sTargetFile & ".xls"))
+      ' the report has the template's extension, as the other families open it
+130:  ExcelApp.Workbooks.Open(sTargetFile & gl_sFileExtStr)
 140:  ExcelWBk = ExcelApp.ActiveWorkbook
 150:  ExcelWS = ExcelWBk.Worksheets(1)
 160:  dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
@@ -819,7 +820,7 @@ Module mod_convertexceltemplateCX
     ExcelApp.EnableEvents = False
 
     'open excelsheet
-    ExcelWBk = ExcelApp.Workbooks.Open((sTargetFile & ".xls"))
+    ExcelWBk = ExcelApp.Workbooks.Open(sTargetFile & gl_sFileExtStr)
     ExcelWS = ExcelWBk.Worksheets(1)
     dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
 

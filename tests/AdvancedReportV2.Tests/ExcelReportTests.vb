@@ -1,0 +1,152 @@
+Imports AdvancedReportV2
+Imports OfficeOpenXml
+
+''' <summary>
+''' The Excel reports of 001 through the Excel stand-in: NetOffice ("Excel", targetformat 1) and
+''' Interop ("Excel Classic", targetformat 3). A recorder file of each family is converted with
+''' fkt_convertmain into a copy of a template built here with EPPlus, whose defined names mark
+''' where the values go; the report is read back with EPPlus. Each test restores the program's INI,
+''' ErrorFileDB.db and error log, and the registry keys it makes.
+''' </summary>
+Public Class ExcelReportTests
+    Implements IDisposable
+
+    Private ReadOnly sAppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AdvancedReportV2")
+    Private ReadOnly sIni As String = Path.Combine(sAppData, "AdvancedReportV2.ini")
+    Private ReadOnly sErrorDb As String = Path.Combine(sAppData, "ErrorFileDB.db")
+    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
+    Private ReadOnly sProject As String = "xl001_" & Guid.NewGuid.ToString("N").Substring(0, 8)
+    Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "xl001_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly sIn As String = Path.Combine(sDir, "in")
+    Private ReadOnly sOut As String = Path.Combine(sDir, "out")
+    Private ReadOnly sDone As String = Path.Combine(sDir, "done")
+    Private ReadOnly sIniBackup, sErrorDbBackup As String
+    Private ReadOnly lLogLength As Long = -1
+
+    Public Sub New()
+        For Each sFolder As String In {sIn, sOut, sDone, sAppData}
+            Directory.CreateDirectory(sFolder)
+        Next
+        If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
+        If File.Exists(sErrorDb) Then sErrorDbBackup = File.ReadAllText(sErrorDb)
+        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
+        AppStatus.StartFromService = True
+        fkt_MainRead()
+    End Sub
+
+    ''' <summary>The program INI with this test's project alone: an Excel report of sTemplate, with measured values, alarms and events.</summary>
+    Private Sub WriteProject(ByVal iTargetformat As Integer, ByVal sTemplate As String, ParamArray sMore() As String)
+        File.WriteAllText(sIni, String.Join(vbCrLf, {"[Settings]", "savetogglesvc=1", "[Projects]", sProject & "=1", "[" & sProject & "]",
+                                            "ProjectActive=1", "sourcepath=" & sIn, "targetpath=" & sOut, "targetpathsourcefile=" & sDone,
+                                            "binfilemodusMOVEnoconversion=0", "binfilemodus=0", "formatfile=*.*", "targetname=$O",
+                                            "targetformat=" & iTargetformat, "excelsourcefile=" & sTemplate, "mesurementdata=1", "channelcsv=ALL",
+                                            "alarm=1", "events=1"}.Concat(sMore)) & vbCrLf)
+        Assert.True(fkt_ReadConversionElement(sProject))
+    End Sub
+
+    ''' <summary>
+    ''' A recorder file: two channels, three rows, an alarm and an event. MX files hold one value a
+    ''' row (file type DATA); the other families' display files hold min/max pairs.
+    ''' </summary>
+    Private Function WriteRecorderFile(ByVal sName As String) As String
+        Dim bMX As Boolean = sName.ToUpper.EndsWith(".MXD")
+        Dim sRows() As String = {"2024/03/01;10:00:00;0;21.1/21.4;31.8/32.0", "2024/03/01;10:00:01;0;22.5/22.9;32.1/32.6", "2024/03/01;10:00:02;0;23.5/23.9;33.1/33.6"}
+        If bMX Then sRows = sRows.Select(Function(r) Text.RegularExpressions.Regex.Replace(r, "(?<=\d\.\d)/[0-9.]+", "")).ToArray
+        Dim sFile As String = Path.Combine(sIn, sName)
+        File.WriteAllText(sFile, String.Join(vbLf, "[Header]", "sFileType=" & If(bMX, "DATA", "DISPLAY FILE"), "sDeviceType=REC-1", "sSerialNo=SN4711",
+                                             "sSampleRate=1", "sBatchName=Charge A", "lBatchNo=17",
+                                             "[Channels]", "No;Name;Tag;Unit;DecPoint;Min;Max", "1;TC1;Left;degC;1;0;1200", "2;TC2;Right;degC;1;0;1200",
+                                             "[Groups]", "Name;Channels", "Furnace;1,2",
+                                             "[Data]", "Date;Time;Msec;1;2", String.Join(vbLf, sRows),
+                                             "[Alarms]", "Channel;Level;Type;TypeShort;StartNo;StartDate;StartTime", "2;1;High limit;H;2;2024/03/01;10:00:01",
+                                             "[Events]", "ScanNo;Date;Time;Message;User", "3;2024/03/01;10:00:02;Door open;ann") & vbLf)
+        Return sFile
+    End Function
+
+    ''' <summary>
+    ''' A template: the header values at the top of sheet "Report", the alarm and event table beside
+    ''' them, the channel names in row 7 and the measured values from row 8; a second sheet "Notes".
+    ''' </summary>
+    Private Function WriteTemplate(ByVal sName As String) As String
+        Dim sFile As String = Path.Combine(sDir, sName)
+        Using pck As New ExcelPackage()
+            Dim ws As ExcelWorksheet = pck.Workbook.Worksheets.Add("Report")
+            pck.Workbook.Worksheets.Add("Notes").Cells("A1").Value = "notes"
+            For Each kv In {"filename=B1", "serialno=B2", "recordertype=B3", "starttime=B4", "alchannelno=E1", "altype=F1", "evmessage=G1",
+                            "ch1name=C7", "ch2name=D7", "measdate=A8", "meastime=B8", "ch1data=C8", "ch2data=D8"}
+                Dim sPart() As String = kv.Split("="c)
+                pck.Workbook.Names.Add("adv1" & sPart(0), ws.Cells(sPart(1)))
+            Next
+            pck.SaveAs(New FileInfo(sFile))
+        End Using
+        Return sFile
+    End Function
+
+    ''' <summary>
+    ''' Checks that the report holds the file's values: file name, serial number, recorder, start,
+    ''' the alarm's channel and type, the event, the channel tags and the measured values of the
+    ''' row of 10:00:02 (the demo mode masks other rows).
+    ''' </summary>
+    Private Sub AssertReport(ByVal sReport As String, ByVal sName As String)
+        Assert.True(File.Exists(sReport), sReport)
+        Using pck As New ExcelPackage(New FileInfo(sReport))
+            Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
+            Dim cell = Function(a As String) Convert.ToString(ws.Cells(a).Value)
+            Assert.Equal(sName, cell("B1"))
+            Assert.Equal("SN4711", cell("B2"))
+            Assert.Equal("REC-1", cell("B3"))
+            Assert.StartsWith("2024/03/01 10:00:00", cell("B4"))
+            Assert.Equal("2", cell("E1"))
+            Assert.Equal("High limit", cell("F1"))
+            Assert.Equal("Door open", cell("G1"))
+            Assert.Equal({"Left", "Right"}, {cell("C7"), cell("D7")})
+            Assert.Equal("2024/03/01", cell("A10"))
+            Assert.Contains("10:00:02", cell("B10"))
+            Assert.Equal({23.5, 33.1}, {Convert.ToDouble(ws.Cells("C10").Value), Convert.ToDouble(ws.Cells("D10").Value)})
+        End Using
+    End Sub
+
+    Private Function LogAdded() As String
+        If Not File.Exists(sLog) Then Return ""
+        Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), sr As New StreamReader(fs)
+            fs.Seek(Math.Max(lLogLength, 0), SeekOrigin.Begin)
+            Return sr.ReadToEnd
+        End Using
+    End Function
+
+    <Theory>
+    <InlineData(1, "dx.dev")>
+    <InlineData(1, "dxadv.dae")>
+    <InlineData(1, "dxp.dbd")>
+    <InlineData(1, "mx.mxd")>
+    <InlineData(1, "cx.cds")>
+    <InlineData(1, "gx.gds")>
+    <InlineData(3, "dx.dev")>
+    <InlineData(3, "dxadv.dae")>
+    <InlineData(3, "dxp.dbd")>
+    <InlineData(3, "mx.mxd")>
+    <InlineData(3, "cx.cds")>
+    <InlineData(3, "gx.gds")>
+    Public Sub EachRecorderFamilyBecomesAWorkbookWithTheValuesOfItsFile(ByVal iTargetformat As Integer, ByVal sName As String)
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx"))
+        Dim sFile As String = WriteRecorderFile(sName)
+        Assert.Equal(0, fkt_convertmain(sFile))
+        Dim sLogAdded As String = LogAdded()
+        Assert.True(sLogAdded = "", sLogAdded)
+        AssertReport(Path.Combine(sOut, Path.GetFileNameWithoutExtension(sName) & ".xlsx"), sName)
+        Assert.True(File.Exists(Path.Combine(sDone, sName)))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
+        If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
+        If lLogLength < 0 Then
+            File.Delete(sLog)
+        ElseIf File.Exists(sLog) Then
+            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
+                fs.SetLength(lLogLength)
+            End Using
+        End If
+        If Environment.GetEnvironmentVariable("XLKEEP") Is Nothing Then Directory.Delete(sDir, True) Else Console.WriteLine("KEPT " & sDir)
+    End Sub
+End Class
