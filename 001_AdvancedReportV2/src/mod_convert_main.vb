@@ -542,7 +542,8 @@ Module mod_convert_main
 1920:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
 1930:                       sFileAlarms = sTargetname_org & "." & gl_sFileExtStr
-1940:                       sFileAlarmsFull = sFileAlarms
+                            ' beside the report, under the name the converters and format 3 give it
+1940:                       sFileAlarmsFull = sTargetFile & sFileAlarms
 
 1950:                       AddStatus(">>> Create separate Alarm Sheet " & sFileAlarms & "...", True)
 
@@ -595,7 +596,8 @@ Module mod_convert_main
 
 2170:                               objExcel = New NetOffice.ExcelApi.Application
 2180:                               objExcel.DisplayAlerts = False
-2190:                               objBook = objExcel.Workbooks.Open(sTargetFileExt)
+                                    ' the alarm/event workbook, not the main report
+2190:                               objBook = objExcel.Workbooks.Open(sFileAlarmsFull)
 2200:                               objSheet = objBook.Worksheets.Item(1)
 
 2210:                               If gl_bRunExcelMacro Then
@@ -945,7 +947,8 @@ Module mod_convert_main
 
 4180:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
-4190:                       fkt_CreateExcelFileFromTemplate(objExcel, objWorkbook, objSheet, gl_sExcelsourcefileAlEv, sTargetpath & sSubfolder & sTargetname_org & gl_sFileExtStr)  'copy template
+                            ' beside the report, where the converters below open it (sTargetpath stays "")
+4190:                       fkt_CreateExcelFileFromTemplate(objExcel, objWorkbook, objSheet, gl_sExcelsourcefileAlEv, sTargetFile & sTargetname_org & gl_sFileExtStr)  'copy template
 
 4200:                       Select Case (UCase(gl_sSourceFileExt))
                                 Case "DEV", "DDS" ''CORRECT

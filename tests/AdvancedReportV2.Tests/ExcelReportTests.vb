@@ -137,6 +137,24 @@ Public Class ExcelReportTests
         Assert.True(File.Exists(Path.Combine(sDone, sName)))
     End Sub
 
+    <Theory>
+    <InlineData(1)>
+    <InlineData(3)>
+    Public Sub TheAlarmsAndEventsGetTheirOwnWorkbookBesideTheReport(ByVal iTargetformat As Integer)
+        Dim sTemplate As String = WriteTemplate("template.xlsx")
+        WriteProject(iTargetformat, sTemplate, "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & sTemplate, "targetnameAlEv=_AL_ML")
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("sep.cds")))
+        Dim sLogAdded As String = LogAdded()
+        Assert.True(sLogAdded = "", sLogAdded)
+        AssertReport(Path.Combine(sOut, "sep.xlsx"), "sep.cds")
+        Using pck As New ExcelPackage(New FileInfo(Path.Combine(sOut, "sep_AL_ML.xlsx")))
+            Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
+            Assert.Equal({"sep.cds", "2", "High limit", "Door open"}, {"B1", "E1", "F1", "G1"}.Select(Function(a) Convert.ToString(ws.Cells(a).Value)))
+            ' It holds no measured values.
+            Assert.Null(ws.Cells("C10").Value)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
         If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
