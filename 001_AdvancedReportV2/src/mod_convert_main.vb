@@ -1196,9 +1196,8 @@ Module mod_convert_main
             Select Case (UCase(FileExtention))
                 Case "DEV", "DDS"
                     ' Each reader result must be a two-dimensional String array; DirectCast throws
-                    ' for any other type and the error is logged. For an extension without a Case,
-                    ' arelements stays Nothing and the Length test below throws, so the function
-                    ' returns False.
+                    ' for any other type and the error is logged. An extension without a Case (an
+                    ' Excel file as source) has no tags; its name still gives ti_O and ti_C.
                     arelements = DirectCast(yAdvData.cDXGetFileElements(iLCID, sOrgFileNamePath), String(,))
 80:             Case "DSE", "DSD", "DAE", "DAD"
                     arelements = DirectCast(yAdvData.cDXADVGetFileElements(iLCID, sOrgFileNamePath), String(,))
@@ -1211,6 +1210,7 @@ Module mod_convert_main
 112:            Case "GEV", "GDS", "GSE", "GSD"
                     arelements = DirectCast(yAdvData.cGXGetFileElements(iLCID, sOrgFileNamePath), String(,))
 120:            Case Else
+                    arelements = New String(,) {}
 
 130:        End Select
 

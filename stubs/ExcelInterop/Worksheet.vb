@@ -84,13 +84,20 @@ Public MustInherit Class SheetBase
         Activate()
     End Sub
 
-    ''' <summary>Copies the sheet, named like Excel's copies ("Data (2)"), before or after the given sheet; the copy becomes active.</summary>
+    ''' <summary>
+    ''' Copies the sheet before or after the given sheet, which may lie in another workbook; the copy becomes
+    ''' active. It keeps its name where that is free, else it is named like Excel's copies ("Data (2)").
+    ''' </summary>
     Public Sub Copy(Optional Before As Object = Nothing, Optional After As Object = Nothing)
+        Dim target As SheetBase = TryCast(If(Workbook.Given(After), After, Before), SheetBase)
+        Dim toBook As Workbook = If(target Is Nothing, Book, target.Book)
+        Dim copyName As String = Name
         Dim number As Integer = 2
-        While Book.FindSheet(Name & " (" & number & ")") IsNot Nothing
+        While toBook.FindSheet(copyName) IsNot Nothing
+            copyName = Name & " (" & number & ")"
             number += 1
         End While
-        Dim copied As SheetBase = Book.Wrap(Book.Package.Workbook.Worksheets.Copy(Name, Name & " (" & number & ")"))
+        Dim copied As SheetBase = toBook.Wrap(toBook.Package.Workbook.Worksheets.Add(copyName, Ws))
         copied.Place(Before, After, Nothing)
         copied.Activate()
     End Sub

@@ -106,6 +106,11 @@ Public Class ExcelReportTests
         End Using
     End Sub
 
+    Private Sub AssertNoErrorLogged()
+        Dim sLogAdded As String = LogAdded()
+        Assert.True(sLogAdded = "", sLogAdded)
+    End Sub
+
     Private Function LogAdded() As String
         If Not File.Exists(sLog) Then Return ""
         Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), sr As New StreamReader(fs)
@@ -131,8 +136,7 @@ Public Class ExcelReportTests
         WriteProject(iTargetformat, WriteTemplate("template.xlsx"))
         Dim sFile As String = WriteRecorderFile(sName)
         Assert.Equal(0, fkt_convertmain(sFile))
-        Dim sLogAdded As String = LogAdded()
-        Assert.True(sLogAdded = "", sLogAdded)
+        AssertNoErrorLogged()
         AssertReport(Path.Combine(sOut, Path.GetFileNameWithoutExtension(sName) & ".xlsx"), sName)
         Assert.True(File.Exists(Path.Combine(sDone, sName)))
     End Sub
@@ -144,8 +148,7 @@ Public Class ExcelReportTests
         Dim sTemplate As String = WriteTemplate("template.xlsx")
         WriteProject(iTargetformat, sTemplate, "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & sTemplate, "targetnameAlEv=_AL_ML")
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("sep.cds")))
-        Dim sLogAdded As String = LogAdded()
-        Assert.True(sLogAdded = "", sLogAdded)
+        AssertNoErrorLogged()
         AssertReport(Path.Combine(sOut, "sep.xlsx"), "sep.cds")
         Using pck As New ExcelPackage(New FileInfo(Path.Combine(sOut, "sep_AL_ML.xlsx")))
             Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
@@ -153,6 +156,29 @@ Public Class ExcelReportTests
             ' It holds no measured values.
             Assert.Null(ws.Cells("C10").Value)
         End Using
+    End Sub
+
+    <Theory>
+    <InlineData(1)>
+    <InlineData(3)>
+    Public Sub AnExcelFileAsSourceFollowsTheTemplateInTheReport(ByVal iTargetformat As Integer)
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx"))
+        Dim sFile As String = Path.Combine(sIn, "lab.xlsx")
+        Using pck As New ExcelPackage()
+            With pck.Workbook.Worksheets.Add("Measured")
+                .Cells("A1").Value = "TC1"
+                .Cells("A2").Value = 21.5
+            End With
+            pck.SaveAs(New FileInfo(sFile))
+        End Using
+        Assert.Equal(0, fkt_convertmain(sFile))
+        AssertNoErrorLogged()
+        Using pck As New ExcelPackage(New FileInfo(Path.Combine(sOut, "lab.xlsx")))
+            Assert.Equal({"Report", "Notes", "Measured"}, pck.Workbook.Worksheets.Select(Function(w) w.Name))
+            Assert.Equal("lab.xlsx", pck.Workbook.Worksheets("Report").Cells("B1").Value)
+            Assert.Equal({"TC1", "21.5"}, {"A1", "A2"}.Select(Function(a) Convert.ToString(pck.Workbook.Worksheets("Measured").Cells(a).Value, Globalization.CultureInfo.InvariantCulture)))
+        End Using
+        Assert.True(File.Exists(Path.Combine(sDone, "lab.xlsx")))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
