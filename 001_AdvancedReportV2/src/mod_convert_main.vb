@@ -521,7 +521,8 @@ Module mod_convert_main
 
 1840:                       End If
                             ' delete source file after moving it
-1850:                       If gl_bDelreportfile Then clsFU.DeleteFile(sTargetFile & gl_sFileExtStr, True)
+                            ' the report's own name: gl_sFileExtStr has no dot in this format
+1850:                       If gl_bDelreportfile Then clsFU.DeleteFile(sTargetFileExt, True)
 
 1860:                   End If
 
@@ -669,7 +670,7 @@ Module mod_convert_main
 
 2690:                           End If
                                 ' delete source file after moving it
-2700:                           If gl_bDelreportfile Then clsFU.DeleteFile(sTargetFile & sTargetname_org & gl_sFileExtStr, True)
+2700:                           If gl_bDelreportfile Then clsFU.DeleteFile(sFileAlarmsFull, True)
 
 2710:                       End If
 

@@ -494,8 +494,9 @@ Module mod_function_EXCEL
         Try
 70:
             ' This printer name is a marker that routes to the PDF export. Its result, 0 or 10, is
-            ' returned unchanged.
-            If sPrinterName = "EXCEL-PDF-FILE (EXCEL 2010 or newer)" Then
+            ' returned unchanged. The project editor offers it as "EXCEL-PDF-FILE"; the NetOffice
+            ' print tests it the same way.
+            If sPrinterName.Contains("EXCEL-PDF-FILE") Then
                 '----------------------------
 80:
                 Dim iResult As Integer

@@ -1,4 +1,5 @@
 Imports AdvancedReportV2
+Imports Microsoft.Win32
 Imports OfficeOpenXml
 
 ''' <summary>
@@ -6,7 +7,7 @@ Imports OfficeOpenXml
 ''' Interop ("Excel Classic", targetformat 3). A recorder file of each family is converted with
 ''' fkt_convertmain into a copy of a template built here with EPPlus, whose defined names mark
 ''' where the values go; the report is read back with EPPlus. Each test restores the program's INI,
-''' ErrorFileDB.db and error log, and the registry keys it makes.
+''' ErrorFileDB.db and error log, and removes the registry keys it makes.
 ''' </summary>
 Public Class ExcelReportTests
     Implements IDisposable
@@ -22,6 +23,9 @@ Public Class ExcelReportTests
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sIniBackup, sErrorDbBackup As String
     Private ReadOnly lLogLength As Long = -1
+    ' Where an Office of this user keeps Excel's trusted locations, and the first of its keys that the test made.
+    Private Const sTrusted As String = "Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations"
+    Private sTrustedMade As String
 
     Public Sub New()
         For Each sFolder As String In {sIn, sOut, sDone, sAppData}
@@ -181,7 +185,43 @@ Public Class ExcelReportTests
         Assert.True(File.Exists(Path.Combine(sDone, "lab.xlsx")))
     End Sub
 
+    <Theory>
+    <InlineData(1)>
+    <InlineData(3)>
+    Public Sub TheMacroAndTheSheetProtectionReachExcel(ByVal iTargetformat As Integer)
+        sTrustedMade = sTrusted
+        While Registry.CurrentUser.OpenSubKey(sTrustedMade.Substring(0, sTrustedMade.LastIndexOf("\"c))) Is Nothing
+            sTrustedMade = sTrustedMade.Substring(0, sTrustedMade.LastIndexOf("\"c))
+        End While
+        If Registry.CurrentUser.OpenSubKey(sTrusted) Is Nothing Then Registry.CurrentUser.CreateSubKey(sTrusted).Close() Else sTrustedMade = Nothing
+        WriteProject(iTargetformat, WriteTemplate("template.xlsm"), "runexcelMacro=1", "protectsheets=1")
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("opt.cds")))
+        AssertNoErrorLogged()
+        Dim sReport As String = Path.Combine(sOut, "opt.xlsm")
+        AssertReport(sReport, "opt.cds")
+        ' Before the macro runs, the project's place is made a trusted location of Excel.
+        Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(sTrusted)
+            Assert.Contains(key.GetSubKeyNames, Function(n) key.OpenSubKey(n).GetValue("Description").Equals("AdvancedReport Project: AdvancedReportV2 Project"))
+        End Using
+        ' The protection goes through the sheets one by one and saves the report, which then opens on the last.
+        Using pck As New ExcelPackage(New FileInfo(sReport))
+            Assert.Equal(1, pck.Workbook.View.ActiveTab)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(1)>
+    <InlineData(3)>
+    Public Sub TheReportIsPrintedAsPdfAndThenDeleted(ByVal iTargetformat As Integer)
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Notes", "delreportfile=1")
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("pdf.cds")))
+        AssertNoErrorLogged()
+        Assert.False(File.Exists(Path.Combine(sOut, "pdf.xlsx")))
+        Assert.True(File.Exists(Path.Combine(sDone, "pdf.cds")))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If sTrustedMade IsNot Nothing Then Registry.CurrentUser.DeleteSubKeyTree(sTrustedMade)
         If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
         If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
         If lLogLength < 0 Then
