@@ -809,8 +809,6 @@ Module mod_convertexceltemplateCX
     dy_strfkt = "fkt_CXconvertXLSTPLALML" & "(" & sSourceFile & " " & sTargetFile & ")"
     dy_errorstrfkt = dy_strfkt
     dy_format = gl_iTargetformat
-    ' Sets the list separator to ";" before any cell is written.
-    gl_sListSeparator = ";"
 
     bSetObject = 1
 

@@ -793,8 +793,6 @@ L999:
         dy_strfkt = "fkt_CXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
         dy_errorstrfkt = dy_strfkt
         dy_format = gl_iTargetformat
-        ' Global setting that stays at ";" for all later code, not only this call.
-        gl_sListSeparator = ";"
 
         bSetObject = True
 

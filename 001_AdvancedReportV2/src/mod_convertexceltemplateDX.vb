@@ -770,7 +770,7 @@ Module mod_convertexceltemplateDX
 90:     dy_errorstrfkt = dy_strfkt
 100:    dy_format = gl_iTargetformat 'bugfix Untemplate
 
-110:    gl_sListSeparator = ";"
+110:
 120:
 130:    bSetObject = True
 140:    ExcelApp = CreateObject("Excel.Application")

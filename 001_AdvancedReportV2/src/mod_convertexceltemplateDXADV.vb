@@ -553,7 +553,7 @@ LDY_M_XLSFILE_END:
 80:         dy_strfkt = "fkt_DXADVconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
 90:         dy_errorstrfkt = dy_strfkt
 100:        dy_format = gl_iTargetformat
-110:        gl_sListSeparator = ";"
+110:
 130:        bSetObject = True
 170:        ExcelApp.Visible = False
             ExcelApp.EnableEvents = False

@@ -1036,9 +1036,6 @@ LDY_M_XLSFILE_END:
 100:
             dy_format = gl_iTargetformat
 110:
-            ' The list separator is a global, so ";" also stays in effect for code that runs after
-            ' this converter.
-            gl_sListSeparator = ";"
 130:
             bSetObject = True
 

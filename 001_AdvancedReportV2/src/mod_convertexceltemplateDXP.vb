@@ -1053,8 +1053,6 @@ Module mod_convertexceltemplateDXP
             dy_format = gl_iTargetformat
 
 80:
-            ' Sets the global list separator to ";" for everything that runs after this call.
-            gl_sListSeparator = ";"
 
             ExcelApp.Visible = False
             ExcelApp.EnableEvents = False

@@ -52,7 +52,7 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
 50:         dy_strfkt = "fkt_DXPconvertXLSTPLALML_NetOffice(" & sSourceFile & " " & sTargetFile & ")"
 60:         dy_errorstrfkt = dy_strfkt
 70:         dy_format = gl_iTargetformat
-80:         gl_sListSeparator = ";"
+80:
 90:         ExcelAppNO.Visible = False
 100:        ExcelAppNO.EnableEvents = False
 110:        ExcelWSNO = ExcelWBkNO.Worksheets(1)

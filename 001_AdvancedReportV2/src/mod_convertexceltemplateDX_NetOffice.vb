@@ -829,7 +829,7 @@ Module mod_convertexceltemplateDX_NetOffice
 
     ''' <summary>
     ''' This is a variant that writes the same header cells plus alarms and events but no channel or
-    ''' measurement data. It sets gl_sListSeparator to ";" for the run. Unlike the main conversion
+    ''' measurement data. Unlike the main conversion
     ''' it does not write eventcount itself, because fkt_DXconvertXLSALML_NetOffice writes it.
     ''' Whether alarms and events are written depends only on the gl_bInsertAlarm and
     ''' gl_bInsertEvents checks inside that call.
@@ -848,7 +848,7 @@ Module mod_convertexceltemplateDX_NetOffice
 90:     dy_errorstrfkt = dy_strfkt
 100:    dy_format = gl_iTargetformat
 
-110:    gl_sListSeparator = ";"
+110:
 
 170:    ExcelAppNO.Visible = False
         ' With events off, workbook event handlers in the template do not fire while cells are

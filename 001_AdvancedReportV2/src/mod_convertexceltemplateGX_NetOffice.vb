@@ -506,7 +506,7 @@ L999:
 30:         dy_strfkt = "fkt_GXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
 40:         dy_errorstrfkt = dy_strfkt
 50:         dy_format = gl_iTargetformat
-60:         gl_sListSeparator = ";"
+60:
 70:         bSetObject = True
 
 80:         ExcelAppNO.Visible = False

@@ -318,7 +318,7 @@ Module mod_convertexceltemplateMX
 80:         dy_errorstrfkt = dy_strfkt
 90:         dy_format = gl_iTargetformat
 
-100:        gl_sListSeparator = ";"
+100:
 
 120:        bSetObject = True
 
@@ -696,7 +696,7 @@ Module mod_convertexceltemplateMX
 80:     dy_strfkt = "fkt_MXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
 90:     dy_errorstrfkt = dy_strfkt
 100:    dy_format = gl_iTargetformat
-110:    gl_sListSeparator = ";"
+110:
 120:
 130:    bSetObject = True
 

@@ -315,7 +315,6 @@ Module mod_convertexceltemplateMX_Netoffice
          dy_lineno = 110
          dy_format = CShort(gl_iTargetformat)
          dy_lineno = 120
-         gl_sListSeparator = ";"
          dy_lineno = 130
          bSetObject = True
 
@@ -923,7 +922,7 @@ Module mod_convertexceltemplateMX_Netoffice
 80:   dy_strfkt = "fkt_MXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
 90:   dy_errorstrfkt = dy_strfkt
 100:  dy_format = CShort(gl_iTargetformat)
-110:  gl_sListSeparator = ";"
+110:
 120:
 130:  bSetObject = True
 170:  ExcelAppNO.Visible = False

@@ -150,6 +150,8 @@ Public Class ExcelReportTests
     <InlineData(3)>
     Public Sub TheAlarmsAndEventsGetTheirOwnWorkbookBesideTheReport(ByVal iTargetformat As Integer)
         Dim sTemplate As String = WriteTemplate("template.xlsx")
+        Dim sSeparator As String = Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator
+        gl_sListSeparator = sSeparator ' as the program starts
         WriteProject(iTargetformat, sTemplate, "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & sTemplate, "targetnameAlEv=_AL_ML")
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("sep.cds")))
         AssertNoErrorLogged()
@@ -160,6 +162,10 @@ Public Class ExcelReportTests
             ' It holds no measured values.
             Assert.Null(ws.Cells("C10").Value)
         End Using
+        ' A text report that follows in the same run keeps the culture's list separator.
+        WriteProject(0, "", "targetfileextension=csv")
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("next.cds")))
+        Assert.Contains("Filename" & sSeparator & "next.cds", File.ReadAllLines(Path.Combine(sOut, "next.csv")))
     End Sub
 
     <Theory>
