@@ -49,7 +49,7 @@ Public Class ExcelReportTests
     End Sub
 
     ''' <summary>
-    ''' A recorder file: two channels, three rows, an alarm and an event. MX files hold one value a
+    ''' A recorder file: two channels, three rows, two alarms and an event. MX files hold one value a
     ''' row (file type DATA); the other families' display files hold min/max pairs.
     ''' </summary>
     Private Function WriteRecorderFile(ByVal sName As String) As String
@@ -62,21 +62,22 @@ Public Class ExcelReportTests
                                              "[Channels]", "No;Name;Tag;Unit;DecPoint;Min;Max", "1;TC1;Left;degC;1;0;1200", "2;TC2;Right;degC;1;0;1200",
                                              "[Groups]", "Name;Channels", "Furnace;1,2",
                                              "[Data]", "Date;Time;Msec;1;2", String.Join(vbLf, sRows),
-                                             "[Alarms]", "Channel;Level;Type;TypeShort;StartNo;StartDate;StartTime", "2;1;High limit;H;2;2024/03/01;10:00:01",
+                                             "[Alarms]", "Channel;Level;Type;TypeShort;StartNo;StartDate;StartTime", "2;1;High limit;H;2;2024/03/01;10:00:01", "1;2;Low limit;L;3;2024/03/01;10:00:02",
                                              "[Events]", "ScanNo;Date;Time;Message;User", "3;2024/03/01;10:00:02;Door open;ann") & vbLf)
         Return sFile
     End Function
 
     ''' <summary>
     ''' A template: the header values at the top of sheet "Report", the alarm and event table beside
-    ''' them, the channel names in row 7 and the measured values from row 8; a second sheet "Notes".
+    ''' them (from row iAlarmRow), the channel names in row 7 and the measured values from row 8; a
+    ''' second sheet "Notes".
     ''' </summary>
-    Private Function WriteTemplate(ByVal sName As String) As String
+    Private Function WriteTemplate(ByVal sName As String, Optional ByVal iAlarmRow As Integer = 1) As String
         Dim sFile As String = Path.Combine(sDir, sName)
         Using pck As New ExcelPackage()
             Dim ws As ExcelWorksheet = pck.Workbook.Worksheets.Add("Report")
             pck.Workbook.Worksheets.Add("Notes").Cells("A1").Value = "notes"
-            For Each kv In {"filename=B1", "serialno=B2", "recordertype=B3", "starttime=B4", "alchannelno=E1", "altype=F1", "evmessage=G1",
+            For Each kv In {"filename=B1", "serialno=B2", "recordertype=B3", "starttime=B4", "alchannelno=E" & iAlarmRow, "altype=F" & iAlarmRow, "evmessage=G" & iAlarmRow,
                             "ch1name=C7", "ch2name=D7", "measdate=A8", "meastime=B8", "ch1data=C8", "ch2data=D8"}
                 Dim sPart() As String = kv.Split("="c)
                 pck.Workbook.Names.Add("adv1" & sPart(0), ws.Cells(sPart(1)))
@@ -224,6 +225,20 @@ Public Class ExcelReportTests
         AssertNoErrorLogged()
         Assert.False(File.Exists(Path.Combine(sOut, "pdf.xlsx")))
         Assert.True(File.Exists(Path.Combine(sDone, "pdf.cds")))
+    End Sub
+
+    <Theory>
+    <InlineData(1)>
+    <InlineData(3)>
+    Public Sub TheDemoModeFillsNoAlarmTableBelowRow17(ByVal iTargetformat As Integer)
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx", 18))
+        Assert.True(AppStatus.bDemoVersion)
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("demo.cds")))
+        Using pck As New ExcelPackage(New FileInfo(Path.Combine(sOut, "demo.xlsx")))
+            Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
+            Assert.Equal("SN4711", ws.Cells("B2").Value)
+            Assert.Null(ws.Cells("F18").Value)
+        End Using
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
