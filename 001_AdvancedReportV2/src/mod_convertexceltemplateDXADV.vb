@@ -533,8 +533,8 @@ LDY_M_XLSFILE_END:
 
     ''' <summary>
     ''' The variant for the separate alarm/event workbook: it opens sTargetFile &amp;
-    ''' gl_sFileExtStr in ExcelApp and writes only the header cells and "alarmcount", as the
-    ''' NetOffice and EPPlus variants do.
+    ''' gl_sFileExtStr in ExcelApp and writes the header cells, "alarmcount" and the alarm and
+    ''' event lists, as the NetOffice variant does.
     ''' </summary>
     Function fkt_DXADVconvertXLSTPLALML(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, _
                                         ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, _
@@ -615,6 +615,8 @@ LDY_M_XLSFILE_END:
 810:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "groupname", sGroupName)
 820:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "filetype", sFileType)
 830:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "alarmcount", lAlarmNum)
+            ' the alarm and event lists, for which this workbook is made (as in the other families)
+            fkt_DXADVconvertXLSALML(ExcelApp, ExcelWBk, ExcelWS, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
 
 ' Both the normal end and the CRC abort arrive here.
 LDY_M_XLSAML_END:

@@ -996,8 +996,8 @@ LDY_M_XLSFILE_END:
     End Function
 
     ''' <summary>
-    ''' A lighter variant that writes only the header cells and "alarmcount". It fills no batch,
-    ''' channel, measurement or list cells. It uses the workbook passed in as is, instead of taking
+    ''' A lighter variant that writes the header cells, "alarmcount" and the alarm and event lists.
+    ''' It fills no batch, channel or measurement cells. It uses the workbook passed in as is, instead of taking
     ''' the active workbook.
     ''' </summary>
     Function fkt_DXADVconvertXLSTPLALML_NetOffice(ByRef ExcelAppNO As Application, _
@@ -1201,6 +1201,8 @@ LDY_M_XLSFILE_END:
             fkt_excelInsertAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "filetype", sFileType)
 830:
             fkt_excelInsertAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "alarmcount", lAlarmNum)
+            ' the alarm and event lists, for which this workbook is made (as in the other families)
+            fkt_DXADVconvertXLSALML_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
 
 ' Both the normal end and the CRC abort arrive here, so the handle is closed and the workbook
 ' saved on both paths.

@@ -154,12 +154,12 @@ Public Class ExcelReportTests
         Dim sSeparator As String = Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator
         gl_sListSeparator = sSeparator ' as the program starts
         WriteProject(iTargetformat, sTemplate, "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & sTemplate, "targetnameAlEv=_AL_ML")
-        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("sep.cds")))
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("sep.dae")))
         AssertNoErrorLogged()
-        AssertReport(Path.Combine(sOut, "sep.xlsx"), "sep.cds")
+        AssertReport(Path.Combine(sOut, "sep.xlsx"), "sep.dae")
         Using pck As New ExcelPackage(New FileInfo(Path.Combine(sOut, "sep_AL_ML.xlsx")))
             Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
-            Assert.Equal({"sep.cds", "2", "High limit", "Door open"}, {"B1", "E1", "F1", "G1"}.Select(Function(a) Convert.ToString(ws.Cells(a).Value)))
+            Assert.Equal({"sep.dae", "2", "High limit", "Door open"}, {"B1", "E1", "F1", "G1"}.Select(Function(a) Convert.ToString(ws.Cells(a).Value)))
             ' It holds no measured values.
             Assert.Null(ws.Cells("C10").Value)
         End Using
