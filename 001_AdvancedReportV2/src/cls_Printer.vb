@@ -177,7 +177,8 @@ Public Class cls_Printer
                 Return False
             End If
         Catch ex As Exception
-            objDefaultPrinter.SetDefaultPrinter(strOldPrinter)
+            ' Without Windows Script Host there is no WScript.Network to put the old printer back with.
+            If objDefaultPrinter IsNot Nothing Then objDefaultPrinter.SetDefaultPrinter(strOldPrinter)
             Return False
         Finally
             objDefaultPrinter = Nothing

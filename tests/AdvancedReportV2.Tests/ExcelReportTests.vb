@@ -219,12 +219,17 @@ Public Class ExcelReportTests
     <Theory>
     <InlineData(1)>
     <InlineData(3)>
-    Public Sub TheReportIsPrintedAsPdfAndThenDeleted(ByVal iTargetformat As Integer)
-        WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Notes", "delreportfile=1")
+    Public Sub TheReportIsPrintedAsPdfAndOnAPrinterAndThenDeleted(ByVal iTargetformat As Integer)
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Notes",
+                     "enableprinter2=1", "printer2=Office", "delreportfile=1")
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("pdf.cds")))
         AssertNoErrorLogged()
         Assert.False(File.Exists(Path.Combine(sOut, "pdf.xlsx")))
         Assert.True(File.Exists(Path.Combine(sDone, "pdf.cds")))
+        ' The PDF export is asked for the pages named: one that the report lacks fails it with its own code.
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Summary")
+        Assert.Equal(10, fkt_convertmain(WriteRecorderFile("nopage.cds")))
+        Assert.Contains("SaveWorksheetAsPDF", LogAdded())
     End Sub
 
     <Theory>
