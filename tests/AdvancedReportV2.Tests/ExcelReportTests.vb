@@ -6,8 +6,10 @@ Imports OfficeOpenXml
 ''' The Excel reports of 001 through the Excel stand-in: NetOffice ("Excel", targetformat 1) and
 ''' Interop ("Excel Classic", targetformat 3). A recorder file of each family is converted with
 ''' fkt_convertmain into a copy of a template built here with EPPlus, whose defined names mark
-''' where the values go; the report is read back with EPPlus. Each test restores the program's INI,
-''' ErrorFileDB.db and error log, and removes the registry keys it makes.
+''' where the values go; the report is read back with EPPlus. Then the separate alarm/event
+''' workbook, an Excel file as source, and the macro, protection, print and demo rules that the
+''' reports rest on. Each test restores the program's INI, ErrorFileDB.db and error log, and
+''' removes the registry keys it makes.
 ''' </summary>
 Public Class ExcelReportTests
     Implements IDisposable
@@ -23,7 +25,7 @@ Public Class ExcelReportTests
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sIniBackup, sErrorDbBackup As String
     Private ReadOnly lLogLength As Long = -1
-    ' Where an Office of this user keeps Excel's trusted locations, and the first of its keys that the test made.
+    ' Where an Office of this user keeps Excel's trusted locations, and the first key that the test or the program made there.
     Private Const sTrusted As String = "Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations"
     Private sTrustedMade As String
 
@@ -196,17 +198,18 @@ Public Class ExcelReportTests
     <InlineData(1)>
     <InlineData(3)>
     Public Sub TheMacroAndTheSheetProtectionReachExcel(ByVal iTargetformat As Integer)
+        ' An Office of this user, as the program looks for it.
         sTrustedMade = sTrusted
-        While Registry.CurrentUser.OpenSubKey(sTrustedMade.Substring(0, sTrustedMade.LastIndexOf("\"c))) Is Nothing
+        While sTrustedMade.Contains("\") AndAlso Registry.CurrentUser.OpenSubKey(sTrustedMade.Substring(0, sTrustedMade.LastIndexOf("\"c))) Is Nothing
             sTrustedMade = sTrustedMade.Substring(0, sTrustedMade.LastIndexOf("\"c))
         End While
-        If Registry.CurrentUser.OpenSubKey(sTrusted) Is Nothing Then Registry.CurrentUser.CreateSubKey(sTrusted).Close() Else sTrustedMade = Nothing
+        If Registry.CurrentUser.OpenSubKey(sTrusted) Is Nothing Then Registry.CurrentUser.CreateSubKey(sTrusted).Close() Else sTrustedMade = sTrusted & "\Location" & Registry.CurrentUser.OpenSubKey(sTrusted).SubKeyCount
         WriteProject(iTargetformat, WriteTemplate("template.xlsm"), "runexcelMacro=1", "protectsheets=1")
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("opt.cds")))
         AssertNoErrorLogged()
         Dim sReport As String = Path.Combine(sOut, "opt.xlsm")
         AssertReport(sReport, "opt.cds")
-        ' Before the macro runs, the project's place is made a trusted location of Excel.
+        ' Before the macro runs, a trusted location of Excel is registered for the project.
         Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(sTrusted)
             Assert.Contains(key.GetSubKeyNames, Function(n) key.OpenSubKey(n).GetValue("Description").Equals("AdvancedReport Project: AdvancedReportV2 Project"))
         End Using
@@ -247,7 +250,7 @@ Public Class ExcelReportTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If sTrustedMade IsNot Nothing Then Registry.CurrentUser.DeleteSubKeyTree(sTrustedMade)
+        If sTrustedMade IsNot Nothing Then Registry.CurrentUser.DeleteSubKeyTree(sTrustedMade, False)
         If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
         If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
         If lLogLength < 0 Then
@@ -257,6 +260,6 @@ Public Class ExcelReportTests
                 fs.SetLength(lLogLength)
             End Using
         End If
-        If Environment.GetEnvironmentVariable("XLKEEP") Is Nothing Then Directory.Delete(sDir, True) Else Console.WriteLine("KEPT " & sDir)
+        Directory.Delete(sDir, True)
     End Sub
 End Class
