@@ -521,7 +521,8 @@ Module mod_convert_main
 
 1840:                       End If
                             ' delete source file after moving it
-1850:                       If gl_bDelreportfile Then clsFU.DeleteFile(sTargetFile & gl_sFileExtStr, True)
+                            ' the report's own name: gl_sFileExtStr has no dot in this format
+1850:                       If gl_bDelreportfile Then clsFU.DeleteFile(sTargetFileExt, True)
 
 1860:                   End If
 
@@ -542,7 +543,8 @@ Module mod_convert_main
 1920:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
 1930:                       sFileAlarms = sTargetname_org & "." & gl_sFileExtStr
-1940:                       sFileAlarmsFull = sFileAlarms
+                            ' beside the report, under the name the converters and format 3 give it
+1940:                       sFileAlarmsFull = sTargetFile & sFileAlarms
 
 1950:                       AddStatus(">>> Create separate Alarm Sheet " & sFileAlarms & "...", True)
 
@@ -595,7 +597,8 @@ Module mod_convert_main
 
 2170:                               objExcel = New NetOffice.ExcelApi.Application
 2180:                               objExcel.DisplayAlerts = False
-2190:                               objBook = objExcel.Workbooks.Open(sTargetFileExt)
+                                    ' the alarm/event workbook, not the main report
+2190:                               objBook = objExcel.Workbooks.Open(sFileAlarmsFull)
 2200:                               objSheet = objBook.Worksheets.Item(1)
 
 2210:                               If gl_bRunExcelMacro Then
@@ -667,7 +670,7 @@ Module mod_convert_main
 
 2690:                           End If
                                 ' delete source file after moving it
-2700:                           If gl_bDelreportfile Then clsFU.DeleteFile(sTargetFile & sTargetname_org & gl_sFileExtStr, True)
+2700:                           If gl_bDelreportfile Then clsFU.DeleteFile(sFileAlarmsFull, True)
 
 2710:                       End If
 
@@ -947,7 +950,8 @@ Module mod_convert_main
 
 4180:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
-4190:                       fkt_CreateExcelFileFromTemplate(objExcel, objWorkbook, objSheet, gl_sExcelsourcefileAlEv, sTargetpath & sSubfolder & sTargetname_org & gl_sFileExtStr)  'copy template
+                            ' beside the report, where the converters below open it (sTargetpath stays "")
+4190:                       fkt_CreateExcelFileFromTemplate(objExcel, objWorkbook, objSheet, gl_sExcelsourcefileAlEv, sTargetFile & sTargetname_org & gl_sFileExtStr)  'copy template
 
 4200:                       Select Case (UCase(gl_sSourceFileExt))
                                 Case "DEV", "DDS" ''CORRECT
@@ -1195,9 +1199,8 @@ Module mod_convert_main
             Select Case (UCase(FileExtention))
                 Case "DEV", "DDS"
                     ' Each reader result must be a two-dimensional String array; DirectCast throws
-                    ' for any other type and the error is logged. For an extension without a Case,
-                    ' arelements stays Nothing and the Length test below throws, so the function
-                    ' returns False.
+                    ' for any other type and the error is logged. An extension without a Case (an
+                    ' Excel file as source) has no tags; its name still gives ti_O and ti_C.
                     arelements = DirectCast(yAdvData.cDXGetFileElements(iLCID, sOrgFileNamePath), String(,))
 80:             Case "DSE", "DSD", "DAE", "DAD"
                     arelements = DirectCast(yAdvData.cDXADVGetFileElements(iLCID, sOrgFileNamePath), String(,))
@@ -1210,6 +1213,7 @@ Module mod_convert_main
 112:            Case "GEV", "GDS", "GSE", "GSD"
                     arelements = DirectCast(yAdvData.cGXGetFileElements(iLCID, sOrgFileNamePath), String(,))
 120:            Case Else
+                    arelements = New String(,) {}
 
 130:        End Select
 
