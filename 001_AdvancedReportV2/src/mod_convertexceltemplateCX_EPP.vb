@@ -902,9 +902,6 @@ Module mod_convertexceltemplateCX_EPP
         dy_strfkt = "fkt_CXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
         dy_errorstrfkt = dy_strfkt
         dy_format = CShort(gl_iTargetformat)
-        ' Global list separator, set to ";" on every call of this function and left at that value
-        ' after it returns.
-        gl_sListSeparator = ";"
 
         bSetObject = True
         ' Set to  default worksheet.

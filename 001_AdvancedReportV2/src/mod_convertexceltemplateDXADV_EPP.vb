@@ -816,11 +816,11 @@ jump_closefile:
     End Function
 
     ''' <summary>
-    ''' Header-only variant. It writes the file and device cells up to "alarmcount", but no batch,
-    ''' channel, scale, measurement, alarm or event cells. The easy start and end times, log count
-    ''' and signature count are passed as literals, so this call leaves the module's values for them
-    ''' as they were. It sets gl_sListSeparator to ";", which stays set after it returns. The return
-    ''' codes are the same as for fkt_DXADVconvertXLSTPL_EPP.
+    ''' Variant for the alarm/event workbook. It writes the file and device cells up to
+    ''' "alarmcount" and the alarm and event lists, but no batch, channel, scale or measurement
+    ''' cells. The easy start and end times, log count and signature count are passed as literals,
+    ''' so this call leaves the module's values for them as they were. The return codes are the
+    ''' same as for fkt_DXADVconvertXLSTPL_EPP.
     ''' </summary>
     Public Function fkt_DXADVconvertXLSTPLALML_EPP(ByRef ExcelAppEPP As ExcelPackage, ByRef ExcelWBk As ExcelWorkbook, ByRef ExcelWS As ExcelWorksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
 
@@ -850,7 +850,7 @@ jump_closefile:
             '
 90:         dy_errorstrfkt = dy_strfkt
 100:        dy_format = CShort(gl_iTargetformat)
-110:        gl_sListSeparator = ";"
+110:
 
 130:        bSetObject = True
 
@@ -994,6 +994,8 @@ jump_closefile:
 
             'Write alarmcount
 830:        fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "alarmcount", lAlarmNum, Nothing)
+            ' the alarm and event lists, for which this workbook is made (as in the other families)
+            fkt_DXADVconvertXLSALML_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
 
 ' On the checksum skip, everything from "recordertype" on is left unwritten. Filename, user fields
 ' and software are already in the sheet at that point.

@@ -47,8 +47,6 @@ Partial Module mod_convertexceltemplateDXP_EPP
             i = 70
             dy_format = gl_iTargetformat
             i = 80
-            ' This is a global setting, so it holds for all later code, not just this report.
-            gl_sListSeparator = ";"
 
             i = 110
             ' The placeholders are looked up on the first worksheet only. EPPlus counts worksheets

@@ -998,7 +998,7 @@ Module mod_convertexceltemplateDX_EPP
         'Variable die den Formatcode für die Zieldatei enthällt
 100:    dy_format = gl_iTargetformat
 
-110:    gl_sListSeparator = ";"
+110:
 
         ' From here the flow matches fkt_DXconvertXLSTPL_EPP up to the alarm count. No batch,
         ' channel or measurement cells are written here; the alarm and event helper follows

@@ -460,7 +460,7 @@ Module mod_convertexceltemplateGX_EPP
 50:         dy_strfkt = "fkt_GXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
 60:         dy_errorstrfkt = dy_strfkt
 70:         dy_format = CShort(gl_iTargetformat)
-80:         gl_sListSeparator = ";"
+80:
 90:         bSetObject = True
 100:        ExcelWS = ExcelWBk.Worksheets(1)
 110:        dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."

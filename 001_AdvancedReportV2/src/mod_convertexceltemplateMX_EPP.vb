@@ -291,7 +291,7 @@ Module mod_convertexceltemplateMX_EPP
 70:         dy_strfkt = "fkt_MXconvertXLSTPL(" & sSourceFile & " " & sTargetFile & ")"
 80:         dy_errorstrfkt = dy_strfkt
 90:         dy_format = gl_iTargetformat
-100:        gl_sListSeparator = ";"
+100:
             'Set-BCheck
 120:        bSetObject = True
 
@@ -650,7 +650,7 @@ Module mod_convertexceltemplateMX_EPP
 80:     dy_strfkt = "fkt_MXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
 90:     dy_errorstrfkt = dy_strfkt
 100:    dy_format = gl_iTargetformat
-110:    gl_sListSeparator = ";"
+110:
 120:    'Set-BCheck
 130:    bSetObject = True
 

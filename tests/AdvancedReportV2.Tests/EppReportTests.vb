@@ -87,11 +87,12 @@ Public Class EppReportTests
     End Sub
 
     ''' <summary>
-    ''' The alarm/event workbook is made from its own template. (DXADV's holds the file's header
-    ''' values alone: its tables go into the report.)
+    ''' The alarm/event workbook is made from its own template. (DXADV writes its tables as blocks,
+    ''' so the demo row limit does not reach them.)
     ''' </summary>
     <Theory>
     <InlineData("dxev.dev")>
+    <InlineData("dxadvev.dae")>
     <InlineData("dxpev.dbd")>
     <InlineData("mxev.mxd")>
     <InlineData("cxev.cds")>
@@ -107,7 +108,7 @@ Public Class EppReportTests
             Assert.Equal("SN4711", pck.Workbook.Worksheets("Alarm list").Cells("C1").Text)
             AssertAlarmsAndEvents(pck)
             ' In the demo mode no table is written below row 17.
-            Assert.Equal("", pck.Workbook.Worksheets("Alarms and events").Cells("E18").Text)
+            If Not sName.StartsWith("dxadv") Then Assert.Equal("", pck.Workbook.Worksheets("Alarms and events").Cells("E18").Text)
         End Using
     End Sub
 
