@@ -14,6 +14,17 @@ Partial Public Class frm_furnace
 	Private dy_sProjectName As String = ""
 	Dim dy_settingschanged As Boolean = False
 
+	' The form's control arrays (index = the number in the control's name, 0 unused) and the group
+	' name of the data file chosen in the group finder.
+	Private mlbl_fieldlabel() As Label
+	Private mtxt_fieldtext() As TextBox
+	Private mlbl_temp() As Label
+	Private mtxt_temp() As TextBox
+	Private mtxt_uniformity() As TextBox
+	Private mtxt_controllersetpoint() As TextBox
+	Private mcbx_recoverytest() As CheckBox
+	Private dy_sGroups As String = ""
+
 	Public Sub New()
 		InitializeComponent()
 	End Sub

@@ -15,7 +15,7 @@ Partial Public Class frm_mdic_tusmain
    ''' which is the numeric label of the failing line, so the labels must stay unique and in order.
    ''' A failure is only logged, so the form can open half-initialised.
    ''' </summary>
-   Private Sub frm_main_Load(sender As Object, e As System.EventArgs)
+   Private Sub frm_main_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
 10:   Dim Err As New StringBuilder
       Dim i As Integer
 20:   Err.Append("frm_main.frm_main_Load").AppendLine()

@@ -43,6 +43,33 @@ Partial Public Class frm_mdic_tusmain
     Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents cmd_saveprojecttemplate3 As System.Windows.Forms.ToolStripButton
 
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' The wizard step shown (tab_menu's index), the tab returned to by Back, and the guard that
+    ''' keeps the three synced project boxes from re-entering their SelectedIndexChanged.
+    ''' </summary>
+    Private dy_iActiveTab As Integer
+    Private dy_sActiveBox As String
+    Private dy_bcmb_projects_SelectedIndexChanged As Boolean
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' This is the edit-control message that sets grey hint text in an empty text box.
     ''' </summary>

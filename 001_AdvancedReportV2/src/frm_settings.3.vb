@@ -671,7 +671,7 @@ Partial Public Class frm_settings
 
             ' The copy happens only on OK; Cancel writes nothing.
             If res = Windows.Forms.DialogResult.OK Then
-                clsFU.CopyFile(gl_sIniFile, filename_new)
+                clsFU.CopyFile(gl_sIniFileDALSATRO, filename_new)
             End If
         End With
     End Sub

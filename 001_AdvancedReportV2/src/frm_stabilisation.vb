@@ -112,7 +112,7 @@ Partial Public Class frm_stabilisation
                 Case "DBD", "DBE"
                     FSxml = gl_sDefaultviewer
                 Case "MXD", "MXS"
-                    FSxml = gl_sDefaultviewerMW()
+                    FSxml = gl_sDefaultviewerMW
                 Case "CEV", "CDS"
                     FSxml = gl_sDefaultviewer
                 Case "GEV", "GDS", "GSE", "GSD"

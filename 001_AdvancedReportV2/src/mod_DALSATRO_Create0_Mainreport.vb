@@ -228,7 +228,7 @@ Module mod_DALSATRO_Create0_Mainreport
             Dim MEasurementTimeEndItem As yadvdata.cls_ListMeasurementValues
             ' ListMeasurementValueTemp is a new List, so RemoveAll below leaves
             ' gl_ListMeasurementValueAllData at its length.
-            Dim ListMeasurementValueTemp As New List(Of yadvdata.cls_ListMeasurementValues)(yadvdata.cls_data.CloneMeasurementValues(gl_ListMeasurementValueAllData))
+            Dim ListMeasurementValueTemp As New List(Of yadvdata.cls_ListMeasurementValues)(Global.yadvdata.cls_data.CloneMeasurementValues(gl_ListMeasurementValueAllData))
             Dim iTestTemp As Integer
 
             For iCountTestTemp = gl_ListTestTemperatur.Count - 1 To 0 Step -1
@@ -326,7 +326,7 @@ Module mod_DALSATRO_Create0_Mainreport
             Dim MeasurementTimeEndItem As yadvdata.cls_ListMeasurementValues
             ' The working list is a new List, so the RemoveAll calls below do not shrink
             ' gl_ListMeasurementValueAllData.
-            Dim ListMeasurementValueTemp As New List(Of yadvdata.cls_ListMeasurementValues)(yadvdata.cls_data.CloneMeasurementValues(gl_ListMeasurementValueAllData))
+            Dim ListMeasurementValueTemp As New List(Of yadvdata.cls_ListMeasurementValues)(Global.yadvdata.cls_data.CloneMeasurementValues(gl_ListMeasurementValueAllData))
 
 100:
 

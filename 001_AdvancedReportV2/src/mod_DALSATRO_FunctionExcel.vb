@@ -3,6 +3,11 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 Imports ExcelApi = Microsoft.Office.Interop.Excel
 Imports Microsoft.Win32
+Imports Microsoft.Office.Interop.Excel.Constants
+Imports Microsoft.Office.Interop.Excel.XlLineStyle
+Imports Microsoft.Office.Interop.Excel.XlBorderWeight
+Imports Microsoft.Office.Interop.Excel.XlBordersIndex
+Imports Microsoft.Office.Interop.Excel.XlSheetVisibility
 
 Module mod_DALSATRO_FunctionExcel
     ''' <summary>

@@ -404,7 +404,7 @@ Module mod_DALSATRO_create1_1_FirstSheet
                     conn.ActiveCell.Offset(0 + iCLoop, 0) = gl_ListFieldText.Item(iRLoop).FieldLabel.Substring(0, gl_ListFieldText.Item(iRLoop).FieldLabel.Length - 4)
 
                     iError = 1360
-                    conn.ActiveCell.Offset(0 + iCLoop, 1) = gl_ListFieldText.Item(iRLoop).FieldValue
+                    conn.ActiveCell.Offset(0 + iCLoop, 1) = gl_ListFieldText.Item(iRLoop).Text
 
                     iError = 1370
                     conn.ActiveCell.Offset(0 + iCLoop, 1).HorizontalAlignment = Excel.Constants.xlLeft
@@ -669,7 +669,7 @@ Module mod_DALSATRO_create1_1_FirstSheet
     ''' °C" with two spaces. The controller value is always written with the unit.
     ''' </summary>
     Public Sub sub_surveydataTemperature(ByRef ExcelApp As Excel.Application, ByRef ExcelWBk As Excel.Workbook, ByRef ExcelWS As Excel.Worksheet, _
-          ByRef Row, ByRef testtemp, ByRef uniformity, ByRef setpoint, ByRef tempunit)
+          ByRef Row As Object, ByRef testtemp As Object, ByRef uniformity As Object, ByRef setpoint As Object, ByRef tempunit As Object)
 
         Dim conn As Excel.Application = ExcelApp
 
@@ -684,7 +684,7 @@ Module mod_DALSATRO_create1_1_FirstSheet
     ''' offsets 4 and 7.
     ''' </summary>
     Public Sub sub_surveydataFilename(ByRef ExcelApp As Excel.Application, ByRef ExcelWBk As Excel.Workbook, ByRef ExcelWS As Excel.Worksheet, _
-          ByRef Row, ByRef startdate, ByRef enddate, ByRef serial, ByRef dy_sFilename)
+          ByRef Row As Object, ByRef startdate As Object, ByRef enddate As Object, ByRef serial As Object, ByRef dy_sFilename As Object)
         Dim conn As Excel.Application = ExcelApp
         ' The text format is set before writing, so Excel keeps the start and end values as given
         ' instead of converting them to dates.

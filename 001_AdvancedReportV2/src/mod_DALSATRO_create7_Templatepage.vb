@@ -51,7 +51,7 @@ Module mod_DALSATRO_create7_Templatepage
 150:
                 For Each ObjectFieldText In gl_ListFieldText
 160:
-                    Call fkt_excelinsertAdvanced_DALSATRO(ExcelApp, ExcelWBk, ExcelWS, "textfield" & ObjectFieldText.FieldNo.ToString, ObjectFieldText.sFieldText)
+                    Call fkt_excelinsertAdvanced_DALSATRO(ExcelApp, ExcelWBk, ExcelWS, "textfield" & ObjectFieldText.FieldNo.ToString, ObjectFieldText.Text)
 170:
                 Next
 180:
@@ -59,7 +59,7 @@ Module mod_DALSATRO_create7_Templatepage
 190:
                 For Each ObjectCommentText In gl_ListCommentText
 200:
-                    Call fkt_excelinsertAdvanced_DALSATRO(ExcelApp, ExcelWBk, ExcelWS, "comment" & ObjectCommentText.No.ToString, ObjectCommentText.sComment)
+                    Call fkt_excelinsertAdvanced_DALSATRO(ExcelApp, ExcelWBk, ExcelWS, "comment" & ObjectCommentText.No.ToString, ObjectCommentText.Text)
 210:
                 Next
                 'application data

@@ -33,7 +33,7 @@ Module mod_DALSATRO_globalvariable
     Public Structure FieldText
         Public FieldNo As Integer
         Public FieldLabel As String
-        Public FieldValue As String
+        Public Text As String
         Public FooterVisible As Boolean
         Public SheetVisible As Boolean
     End Structure
@@ -41,7 +41,7 @@ Module mod_DALSATRO_globalvariable
     Public Structure CommentText ' Comment.ini
         Public No As Integer
         Public CommentLable As String
-        Public CommentValue As String
+        Public Text As String
     End Structure
     Public gl_ListCommentText As New List(Of CommentText)
     Public Structure CorretionData
@@ -331,6 +331,18 @@ Module mod_DALSATRO_globalvariable
     Public dy_ListAllChannelIn As List(Of String) = New List(Of String)   '= #DEFINE Debug_show_dy_ListAllChannelIn  >> "True"    List all channel in
     '-------------------------------------------------------------------------------------------
 
+    ''' <summary>
+    ''' The recorder family of the data file added last, by its extension (frm_mdic_tusmain's
+    ''' AddFileToListbox); the result overview tells DXAdv (1) apart from the others.
+    ''' </summary>
+    Public Enum eu_RecorderType
+        DX
+        DXAdv
+        DXPro
+        MX
+        CX
+        GX
+    End Enum
     Public gl_iRecorderType As Integer = -1
 
     Public gl_ListCC1Data As New List(Of yadvdata.cls_ListCC1Data)

@@ -13,4 +13,15 @@ Module mod_colors
         Return Color.FromArgb(255, rndColor.Next(256), rndColor.Next(256), rndColor.Next(256)).ToArgb
     End Function
 
+    ''' <summary>
+    ''' Splits an OLE colour (ColorTranslator.ToOle, given as text: red in the low byte, then green,
+    ''' then blue) into its red, green and blue parts, e.g. for RGB() of a chart line.
+    ''' </summary>
+    Public Sub ColorToRGB(ByVal sOleColor As String, ByRef Red As Short, ByRef Green As Short, ByRef Blue As Short)
+        Dim iOle As Integer = CInt(sOleColor)
+        Red = CShort(iOle And &HFF)
+        Green = CShort((iOle >> 8) And &HFF)
+        Blue = CShort((iOle >> 16) And &HFF)
+    End Sub
+
 End Module

@@ -289,6 +289,8 @@ Public Class Names
             list.Add(_book.App.NewName(_book, definedName, Nothing))
         Next
         For Each sheet As ExcelWorksheet In _book.Package.Workbook.Worksheets
+            ' A chart sheet holds no names (EPPlus refuses to be asked).
+            If TypeOf sheet Is ExcelChartsheet Then Continue For
             For Each definedName As ExcelNamedRange In sheet.Names
                 list.Add(_book.App.NewName(_book, definedName, sheet))
             Next
