@@ -7,7 +7,8 @@ Imports OfficeOpenXml
 ''' the furnace templates, the report settings, the correction-factor tables and the demo limits.
 ''' The modal windows that the program opens (file dialogs, name prompts, questions) are answered by a
 ''' timer on the test's thread, as a user would answer them; the program's error dialogs stay closed
-''' as for its service start (AppStatus.StartFromService). Each test restores the INI files it changes.
+''' as for its service start (AppStatus.StartFromService). Each test restores the INI files it changes,
+''' the program's error log and Mono's file-dialog memory.
 ''' </summary>
 Public Class DalsatroTests
     Implements IDisposable
@@ -16,6 +17,10 @@ Public Class DalsatroTests
     Private ReadOnly dicBackup As New Dictionary(Of String, String)
     Private ReadOnly sLog As String
     Private ReadOnly lLogLength As Long = -1
+    ' Mono's file dialog keeps its last folder (in memory and in these files) and its files.
+    Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
+    Private Shared ReadOnly tDialogConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+    Private ReadOnly oLastFolder As Object = tDialogConfig.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
     ''' <summary>Made on the test's own thread, whose message loop runs its timer.</summary>
     Private oAnswersMade As ModalAnswers
 
@@ -31,12 +36,17 @@ Public Class DalsatroTests
             dicBackup(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
             If sName <> "AdvancedReportV2.ini" Then File.Delete(sFile)
         Next
+        Dim sHome As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        For Each sFile As String In {Path.Combine(sHome, ".mono", "mwf_config"), Path.Combine(sHome, ".recently-used")}
+            dicDialogFiles(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
+        Next
         CheckIniNames(sAppData)
     End Sub
 
     ''' <summary>
-    ''' The DALSATRO files lie beside the program INI. (Read in a method of its own: the DALSATRO
-    ''' module takes its paths from the start's globals when it is first used.)
+    ''' The DALSATRO files lie beside the program INI. (Read in a method of its own: Mono sets the
+    ''' DALSATRO module up, from the start's globals, as soon as a method that uses it is compiled,
+    ''' and the constructor sets those globals first.)
     ''' </summary>
     Private Shared Sub CheckIniNames(ByVal sAppData As String)
         Assert.Equal(Path.Combine(sAppData, "AdvancedReportV2_DALSATRO.ini"), Path.GetFullPath(gl_sIniFileDALSATRO.Replace("\", "/")))
@@ -108,13 +118,19 @@ Public Class DalsatroTests
         End Using
     End Function
 
-    ''' <summary>The wizard, on its first step, as the main window's DALSATRO button shows it.</summary>
+    ''' <summary>The wizard on its first step, opened by the main window's DALSATRO button.</summary>
     Private Shared Function ShowWizard() As frm_mdic_tusmain
-        Dim frm As New frm_mdic_tusmain
-        frm.Show()
+        Dim frmMain As New frm_mdi_main
+        frmMain.Show()
+        frmMain.tsb_tusreport.PerformClick()
         Application.DoEvents()
-        Return frm
+        Return frmMain.MdiChildren.OfType(Of frm_mdic_tusmain).Single
     End Function
+
+    ''' <summary>Closes the main window with the wizard in it.</summary>
+    Private Shared Sub CloseWizard(ByVal frm As frm_mdic_tusmain)
+        frm.MdiParent.Dispose()
+    End Sub
 
 #End Region
 
@@ -133,8 +149,9 @@ Public Class DalsatroTests
                  "[Settings]", "mtxt_fieldtext1=Furnace", "mcbx_infotextFooterVisible1=1", "SaveAsFileName=$O")
         WriteIni(gl_sIniFileDALSATROCorrectionFactor, "[Projects]", "TCSet=1", "[TCSet]", "serialnocount=2", "serialno0=TC-A", "serialnoValue_1_0=0.5",
                  "serialno1=TC-B", "serialnoValue_1_1=-0.3")
-        ' The group finder's file dialog lists the files of the conversion project's pattern first;
-        ' Mono's dialog does not come back from an empty pattern.
+        ' The group finder's file dialog lists the files of the last conversion project's pattern
+        ' first; an earlier test may have left it empty, and Mono's dialog does not come back from
+        ' an empty pattern.
         gl_sFormatfile = "*.cds"
         Dim frm As frm_mdic_tusmain = ShowWizard()
         Try
@@ -171,7 +188,7 @@ Public Class DalsatroTests
             frm.cmd_next.PerformClick()
             oAnswers.AssertAllUsed()
         Finally
-            frm.Dispose()
+            CloseWizard(frm)
         End Try
 
         Using pkg As New ExcelPackage(New FileInfo(sReport))
@@ -238,7 +255,7 @@ Public Class DalsatroTests
             Assert.Equal("245", frm.txt_controllersetpoint1.Text)
             Assert.Equal(sTemplate, frm.txt_template.Text)
         Finally
-            frm.Dispose()
+            CloseWizard(frm)
         End Try
 
         ' Deleting asks first.
@@ -297,7 +314,7 @@ Public Class DalsatroTests
             frm.fkt_ReadReportSettings()
             Assert.Equal(System.Drawing.Color.Green.ToArgb, gl_iColorMin)
         Finally
-            frm.Dispose()
+            CloseWizard(frm)
         End Try
     End Sub
 
@@ -330,7 +347,7 @@ Public Class DalsatroTests
             frm.tsb_correctionfactor.PerformClick()
             oAnswers.AssertAllUsed()
         Finally
-            frm.Dispose()
+            CloseWizard(frm)
         End Try
         Dim sHeader As String = String.Join(sSep, {"Serial No"}.Concat(Enumerable.Range(1, 12).Select(Function(i) i.ToString)))
         Assert.Equal({sHeader, String.Join(sSep, {"TC-9", "0.7"}.Concat(Enumerable.Repeat("0", 11)))}, File.ReadAllLines(sExport))
@@ -362,7 +379,7 @@ Public Class DalsatroTests
             frm.sub_createfooter()
             Assert.Equal("DEMO VERSION! Oven 3", gl_sFooter)
         Finally
-            frm.Dispose()
+            CloseWizard(frm)
         End Try
         ' A second furnace template or correction table is not started: no name is asked for.
         Dim frmFurnace As New frm_furnace
@@ -387,9 +404,15 @@ Public Class DalsatroTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         oAnswersMade?.Dispose()
-        For Each kv In dicBackup
+        For Each kv In dicBackup.Concat(dicDialogFiles)
             If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
         Next
+        ' A last folder that is gone by now is not given back: it would stop the next dialog.
+        If oLastFolder Is Nothing OrElse Not Directory.Exists(CStr(oLastFolder)) Then
+            tDialogConfig.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+        Else
+            tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", oLastFolder})
+        End If
         If lLogLength < 0 Then
             File.Delete(sLog)
         ElseIf File.Exists(sLog) Then
@@ -434,7 +457,7 @@ Public Class DalsatroTests
         ''' first, as a user would browse there.
         ''' </summary>
         Public Sub FileDialog(ByVal sFile As String)
-            GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig").GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", Path.GetDirectoryName(sFile)})
+            tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", Path.GetDirectoryName(sFile)})
             Add(Function(f) f.GetType.Name = "DialogForm",
                 Sub(f)
                     AllControls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
