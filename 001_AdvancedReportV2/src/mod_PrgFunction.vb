@@ -55,17 +55,17 @@ Module mod_PrgFunction
 110:
 				sArray(i) = sArray(i).Replace("$B", ti_B)
 120:
-				sArray(i) = sArray(i).Replace("$C", ti_C)
-130:
 				sArray(i) = sArray(i).Replace("$C1", ti_C1)
-140:
+130:
 				sArray(i) = sArray(i).Replace("$C2", ti_C2)
-150:
+140:
 				sArray(i) = sArray(i).Replace("$C3", ti_C3)
+150:
+				sArray(i) = sArray(i).Replace("$C", ti_C)
 
 160:
-				' Longer names must be replaced before their prefixes ($LLLL before $LLL, $YYYY
-				' before $YY, $SS before $S, $36 down to $1). Otherwise "$LLLL" would be consumed
+				' Longer names must be replaced before their prefixes ($C1 before $C, $LLLL before
+				' $LLL, $YYYY before $YY, $SS before $S, $36 down to $1). Otherwise "$LLLL" would be consumed
 				' by "$L" and "$12" by "$1".
 				sArray(i) = sArray(i).Replace("$LLLL", ti_LLLL)
 170:
