@@ -1261,4 +1261,403 @@ Module mod_PrintModule
         GFX.TranslateTransform(X, Y, MatrixOrder.Append)
     End Sub
 #End Region
+
+#Region "PrintPage: draws the queued commands"
+    ''' <summary>
+    ''' The transform that follows each command's own rotation: the page's (with any rotate-page
+    ''' command) and, while a drop shadow is drawn, the shadow's offset before it.
+    ''' </summary>
+    Private m_mAfter As Matrix
+    ''' <summary>
+    ''' True while a command's drop shadow is drawn: every colour is then gray.
+    ''' </summary>
+    Private m_bShadow As Boolean
+    Private Const SHADOWOFFSET As Single = 4
+
+    ''' <summary>
+    ''' Draws the rows of PrintScript, from the row after the last new-page command drawn, up to the
+    ''' next new-page command (command 5), which asks for another page, or to PScriptLines. CTR2
+    ''' keeps the next row to draw and DDD the number of the page drawn; both start again once the
+    ''' last page is done. Units are those of the page, 1/100 inch (850 x 1100 for a letter page).
+    ''' </summary>
+    Private Sub PieceOfPaper_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PieceOfPaper.PrintPage
+        Dim GFX As Graphics = e.Graphics
+        Dim mPage As Matrix = GFX.Transform
+        Dim iRow As Integer
+        Dim iShadowField As Integer
+        If CTR2 < 1 Then
+            CTR2 = 1
+            DDD = 0
+        End If
+        DDD = DDD + 1
+        e.HasMorePages = False
+        Try
+            Do While CTR2 <= PScriptLines
+                iRow = CTR2
+                CTR2 = CTR2 + 1
+                Select Case xF(iRow, 0)
+                    Case "5" 'new page
+                        e.HasMorePages = True
+                        Exit Do
+                    Case "12" 'rotate the rest of the page
+                        GFX.ResetTransform()
+                        PivotPoint(GFX, xN(iRow, 1), xN(iRow, 2), xN(iRow, 3))
+                        GFX.MultiplyTransform(mPage, MatrixOrder.Append)
+                        mPage = GFX.Transform
+                        Continue Do
+                    Case "1", "2", "7", "8", "15"
+                        iShadowField = 9
+                    Case "11", "16"
+                        iShadowField = 8
+                    Case "9", "10", "13", "14"
+                        iShadowField = 10
+                    Case Else
+                        iShadowField = 0
+                End Select
+                If iShadowField > 0 AndAlso xB(iRow, iShadowField) Then
+                    m_mAfter = New Matrix
+                    m_mAfter.Translate(SHADOWOFFSET, SHADOWOFFSET)
+                    m_mAfter.Multiply(mPage, MatrixOrder.Append)
+                    m_bShadow = True
+                    xDrawCommand(GFX, iRow, e)
+                End If
+                m_mAfter = mPage
+                m_bShadow = False
+                xDrawCommand(GFX, iRow, e)
+            Loop
+        Finally
+            m_bShadow = False
+            GFX.Transform = mPage
+            If Not e.HasMorePages Then CTR2 = 0
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Draws one command row; its fields are those that the xPrint... routine of the command
+    ''' writes.
+    ''' </summary>
+    Private Sub xDrawCommand(ByVal GFX As Graphics, ByVal iRow As Integer, ByVal e As PrintPageEventArgs)
+        Dim x, y, w, h As Single
+        Select Case xF(iRow, 0)
+            Case "1" 'text
+                x = xN(iRow, 2) : y = xN(iRow, 3)
+                xPlace(GFX, x, y, xN(iRow, 8))
+                Using fnt As Font = xFont(iRow, 5, 6, 4)
+                    GFX.DrawString(xF(iRow, 1), fnt, xBrush(xI(iRow, 7)), x, y)
+                End Using
+
+            Case "15" 'text in a box, justified 1 top left ... 9 bottom right
+                x = xN(iRow, 2) : y = xN(iRow, 3) : w = xN(iRow, 10) : h = xN(iRow, 11)
+                xPlace(GFX, x, y, xN(iRow, 8))
+                Dim iJust As Integer = Math.Min(Math.Max(xI(iRow, 12), 1), 9) - 1
+                Using fnt As Font = xFont(iRow, 5, 6, 4), sf As New StringFormat
+                    sf.Alignment = CType(iJust Mod 3, StringAlignment)
+                    sf.LineAlignment = CType(iJust \ 3, StringAlignment)
+                    GFX.DrawString(xF(iRow, 1), fnt, xBrush(xI(iRow, 7)), New RectangleF(x, y, w, h), sf)
+                End Using
+                If xB(iRow, 13) Then
+                    Using pn As Pen = xPen(xI(iRow, 14), xI(iRow, 15), MyLineStyles.Solid)
+                        GFX.DrawRectangle(pn, x, y, w, h)
+                    End Using
+                End If
+
+            Case "2" 'line, with small boxes at its ends
+                xPlace(GFX, 0, 0, 0)
+                Dim iWidth As Integer = xI(iRow, 5)
+                Using pn As Pen = xPen(xI(iRow, 7), iWidth, CType(xI(iRow, 8), MyLineStyles))
+                    GFX.DrawLine(pn, xN(iRow, 1), xN(iRow, 2), xN(iRow, 3), xN(iRow, 4))
+                    If xB(iRow, 6) Then
+                        Dim fBox As Single = 4 + 2 * iWidth
+                        pn.DashStyle = DashStyle.Solid
+                        GFX.DrawRectangle(pn, xN(iRow, 1) - fBox / 2, xN(iRow, 2) - fBox / 2, fBox, fBox)
+                        GFX.DrawRectangle(pn, xN(iRow, 3) - fBox / 2, xN(iRow, 4) - fBox / 2, fBox, fBox)
+                    End If
+                End Using
+
+            Case "3" 'image of a file, or of a picture box or image list of an open form
+                x = xN(iRow, 1) : y = xN(iRow, 2) : w = xN(iRow, 3) : h = xN(iRow, 4)
+                Dim img As Image = xImage(xF(iRow, 5), xF(iRow, 7), xF(iRow, 8))
+                If img IsNot Nothing Then
+                    xPlace(GFX, x + w / 2, y + h / 2, xN(iRow, 6))
+                    GFX.DrawImage(img, x, y, w, h)
+                End If
+
+            Case "4" 'page number, at the top (0) or bottom (1), with the word "Page" (1)
+                Dim sNumber As String = DDD.ToString
+                If xI(iRow, 2) = 1 Then sNumber = Translate("page", "Page") & " " & sNumber
+                xPlace(GFX, 0, 0, 0)
+                Using fnt As New Font(xFontName(xF(iRow, 5)), Math.Max(xN(iRow, 6), 1)), sf As New StringFormat
+                    sf.Alignment = StringAlignment.Center
+                    y = If(xI(iRow, 1) = 1, e.PageBounds.Height - 50 - fnt.GetHeight(GFX), 30)
+                    GFX.DrawString(sNumber, fnt, xBrush(MyColors.Black), e.PageBounds.Width / 2.0F, y, sf)
+                End Using
+
+            Case "6" 'barcode 39: narrow element 1, wide 3, a narrow gap between characters
+                x = xN(iRow, 2) : y = xN(iRow, 3) : h = xN(iRow, 4)
+                xPlace(GFX, x, y, xN(iRow, 5))
+                For Each c As Char In "*" & xF(iRow, 1).ToUpper.Replace("*", "") & "*"
+                    Dim iChar As Integer = CODE39CHARS.IndexOf(c)
+                    If iChar < 0 Then Continue For
+                    For iBar As Integer = 0 To 8
+                        w = If(CODE39(iChar * 9 + iBar) = "1"c, 3, 1)
+                        If iBar Mod 2 = 0 Then GFX.FillRectangle(xBrush(MyColors.Black), x, y, w, h)
+                        x = x + w
+                    Next
+                    x = x + 1
+                Next
+
+            Case "17" 'barcode 128, code set B, with its check symbol; the scale is the module width
+                x = xN(iRow, 2) : y = xN(iRow, 3) : h = xN(iRow, 4)
+                Dim fModule As Single = Math.Max(xN(iRow, 6), 1)
+                xPlace(GFX, x, y, xN(iRow, 5))
+                Dim aSymbols As String() = CODE128.Split(" "c)
+                Dim lstCode As New List(Of Integer) From {104}
+                For Each c As Char In xF(iRow, 1)
+                    If AscW(c) >= 32 AndAlso AscW(c) <= 127 Then lstCode.Add(AscW(c) - 32)
+                Next
+                Dim iCheck As Integer = 104
+                For i As Integer = 1 To lstCode.Count - 1
+                    iCheck = iCheck + i * lstCode(i)
+                Next
+                lstCode.Add(iCheck Mod 103)
+                lstCode.Add(106)
+                For Each iCode As Integer In lstCode
+                    For iBar As Integer = 0 To aSymbols(iCode).Length - 1
+                        w = fModule * CInt(aSymbols(iCode).Substring(iBar, 1))
+                        If iBar Mod 2 = 0 Then GFX.FillRectangle(xBrush(MyColors.Black), x, y, w, h)
+                        x = x + w
+                    Next
+                Next
+
+            Case "7" 'arrow: tip, width, length, style, angle (0 = pointing up)
+                x = xN(iRow, 1) : y = xN(iRow, 2) : w = xN(iRow, 3) : h = xN(iRow, 4)
+                Dim fHead As Single = Math.Min(w, h)
+                Dim eStyle As MyArrowStyles = CType(xI(iRow, 5), MyArrowStyles)
+                xPlace(GFX, x, y, xN(iRow, 6))
+                Dim aPoints As PointF()
+                Select Case eStyle
+                    Case MyArrowStyles.BasicPointer, MyArrowStyles.BoxedTip
+                        aPoints = {New PointF(x, y), New PointF(x + w / 2, y + fHead), New PointF(x - w / 2, y + fHead)}
+                    Case MyArrowStyles.FilledWideHouse
+                        aPoints = {New PointF(x, y), New PointF(x + w / 2, y + fHead), New PointF(x + w / 2, y + h), New PointF(x - w / 2, y + h), New PointF(x - w / 2, y + fHead)}
+                    Case MyArrowStyles.FilledHalfTop
+                        aPoints = {New PointF(x, y), New PointF(x, y + h), New PointF(x - w / 4, y + h), New PointF(x - w / 4, y + fHead), New PointF(x - w / 2, y + fHead)}
+                    Case MyArrowStyles.FilledHalfBottom
+                        aPoints = {New PointF(x, y), New PointF(x + w / 2, y + fHead), New PointF(x + w / 4, y + fHead), New PointF(x + w / 4, y + h), New PointF(x, y + h)}
+                    Case Else 'FilledNarrowHouse
+                        aPoints = {New PointF(x, y), New PointF(x + w / 2, y + fHead), New PointF(x + w / 4, y + fHead), New PointF(x + w / 4, y + h),
+                                   New PointF(x - w / 4, y + h), New PointF(x - w / 4, y + fHead), New PointF(x - w / 2, y + fHead)}
+                End Select
+                Using pn As Pen = xPen(xI(iRow, 7), 2, MyLineStyles.Solid)
+                    If eStyle = MyArrowStyles.BasicPointer Then
+                        GFX.DrawLines(pn, {aPoints(1), aPoints(0), aPoints(2)})
+                        GFX.DrawLine(pn, x, y, x, y + h)
+                    Else
+                        If eStyle = MyArrowStyles.BoxedTip Then GFX.DrawLine(pn, x, y + fHead, x, y + h)
+                        GFX.FillPolygon(xBrush(xI(iRow, 8)), aPoints)
+                        GFX.DrawPolygon(pn, aPoints)
+                    End If
+                End Using
+
+            Case "8" 'check mark standing on its bottom point
+                x = xN(iRow, 1) : y = xN(iRow, 2) : h = xN(iRow, 3)
+                xPlace(GFX, x, y, xN(iRow, 8))
+                Dim fThick As Single = h * 0.15F
+                Dim ptShort As New PointF(x - 0.35F * h, y - 0.45F * h)
+                Dim ptLong As New PointF(x + 0.55F * h, y - h)
+                Dim ptInner As New PointF(x, y - 1.4F * fThick)
+                Using pn As Pen = xPen(xI(iRow, 5), xI(iRow, 7), MyLineStyles.Solid)
+                    Select Case CType(xI(iRow, 4), MyCheckMarkStyles)
+                        Case MyCheckMarkStyles.BasicLine
+                            GFX.DrawLines(pn, {ptShort, New PointF(x, y), ptLong})
+                        Case MyCheckMarkStyles.BasicFilled
+                            Dim aPoints As PointF() = {ptShort, New PointF(x, y), ptLong, New PointF(ptLong.X - fThick, ptLong.Y), ptInner, New PointF(ptShort.X + fThick, ptShort.Y)}
+                            GFX.FillPolygon(xBrush(xI(iRow, 6)), aPoints)
+                            GFX.DrawPolygon(pn, aPoints)
+                        Case Else 'FilledPointedEnds
+                            Dim aPoints As PointF() = {ptShort, New PointF(x, y), ptLong, ptInner}
+                            GFX.FillPolygon(xBrush(xI(iRow, 6)), aPoints)
+                            GFX.DrawPolygon(pn, aPoints)
+                    End Select
+                End Using
+
+            Case "9" 'chart grid: background, evenly spaced horizontal lines, border
+                x = xN(iRow, 1) : y = xN(iRow, 2) : w = xN(iRow, 3) : h = xN(iRow, 4)
+                xPlace(GFX, x + w / 2, y + h / 2, xN(iRow, 9))
+                GFX.FillRectangle(xBrush(xI(iRow, 8)), x, y, w, h)
+                Dim iLines As Integer = Math.Max(xI(iRow, 5), 0)
+                Using pnLine As Pen = xPen(xI(iRow, 7), 1, MyLineStyles.Solid), pnBorder As Pen = xPen(xI(iRow, 6), 1, MyLineStyles.Solid)
+                    For i As Integer = 1 To iLines
+                        GFX.DrawLine(pnLine, x, y + i * h / (iLines + 1), x + w, y + i * h / (iLines + 1))
+                    Next
+                    GFX.DrawRectangle(pnBorder, x, y, w, h)
+                End Using
+
+            Case "10" 'rectangle
+                x = xN(iRow, 1) : y = xN(iRow, 2) : w = xN(iRow, 3) : h = xN(iRow, 4)
+                xPlace(GFX, x + w / 2, y + h / 2, xN(iRow, 9))
+                If xB(iRow, 7) Then GFX.FillRectangle(xBrush(xI(iRow, 8)), x, y, w, h)
+                If xI(iRow, 5) > 0 Then
+                    Using pn As Pen = xPen(xI(iRow, 6), xI(iRow, 5), MyLineStyles.Solid)
+                        GFX.DrawRectangle(pn, x, y, w, h)
+                    End Using
+                End If
+
+            Case "11" 'circle round its centre
+                w = xN(iRow, 3)
+                x = xN(iRow, 1) - w / 2 : y = xN(iRow, 2) - w / 2
+                xPlace(GFX, 0, 0, 0)
+                If xB(iRow, 6) Then GFX.FillEllipse(xBrush(xI(iRow, 7)), x, y, w, w)
+                If xI(iRow, 4) > 0 Then
+                    Using pn As Pen = xPen(xI(iRow, 5), xI(iRow, 4), MyLineStyles.Solid)
+                        GFX.DrawEllipse(pn, x, y, w, w)
+                    End Using
+                End If
+
+            Case "13" 'regular polygon round its centre, first corner at the top
+                x = xN(iRow, 1) : y = xN(iRow, 2) : w = xN(iRow, 3)
+                Dim iSides As Integer = xI(iRow, 4)
+                If iSides < 3 Then Exit Select
+                xPlace(GFX, x, y, xN(iRow, 9))
+                Dim aPoints(iSides - 1) As PointF
+                For i As Integer = 0 To iSides - 1
+                    Dim dAngle As Double = (i * 360.0 / iSides - 90) * Math.PI / 180
+                    aPoints(i) = New PointF(CSng(x + w / 2 * Math.Cos(dAngle)), CSng(y + w / 2 * Math.Sin(dAngle)))
+                Next
+                If xB(iRow, 8) Then GFX.FillPolygon(xBrush(xI(iRow, 7)), aPoints)
+                If xI(iRow, 5) > 0 Then
+                    Using pn As Pen = xPen(xI(iRow, 6), xI(iRow, 5), MyLineStyles.Solid)
+                        GFX.DrawPolygon(pn, aPoints)
+                    End Using
+                End If
+
+            Case "14" 'line chart of the comma-separated values, scaled to the box
+                x = xN(iRow, 1) : y = xN(iRow, 2) : w = xN(iRow, 3) : h = xN(iRow, 4)
+                Dim aValues As Double() = xF(iRow, 9).Split(","c).Where(Function(s) s.Trim.Length > 0).Select(Function(s) Val(s)).ToArray
+                If aValues.Length = 0 Then Exit Select
+                xPlace(GFX, x + w / 2, y + h / 2, xN(iRow, 8))
+                Dim dMin As Double = aValues.Min
+                Dim dRange As Double = aValues.Max - dMin
+                Dim aPoints(aValues.Length - 1) As PointF
+                For i As Integer = 0 To aValues.Length - 1
+                    aPoints(i) = New PointF(CSng(x + If(aValues.Length = 1, w / 2, i * w / (aValues.Length - 1))),
+                                            CSng(y + h - If(dRange = 0, h / 2, (aValues(i) - dMin) / dRange * h)))
+                Next
+                Using pn As Pen = xPen(xI(iRow, 6), xI(iRow, 5), MyLineStyles.Solid)
+                    If aPoints.Length > 1 Then GFX.DrawLines(pn, aPoints)
+                    If xB(iRow, 7) Then
+                        For Each pt As PointF In aPoints
+                            GFX.FillRectangle(xBrush(xI(iRow, 6)), pt.X - 3, pt.Y - 3, 6, 6)
+                        Next
+                    End If
+                End Using
+
+            Case "16" 'poly shape: the shape string holds x,y pairs ("x1,y1;x2,y2;..." or "x1,y1,x2,y2,...")
+                Dim aNumbers As String() = xF(iRow, 1).Split(New Char() {","c, ";"c, " "c}, StringSplitOptions.RemoveEmptyEntries)
+                If aNumbers.Length < 4 Then Exit Select
+                Dim aPoints(aNumbers.Length \ 2 - 1) As PointF
+                For i As Integer = 0 To aPoints.Length - 1
+                    aPoints(i) = New PointF(CSng(Val(aNumbers(2 * i))), CSng(Val(aNumbers(2 * i + 1))))
+                Next
+                x = (aPoints.Min(Function(pt) pt.X) + aPoints.Max(Function(pt) pt.X)) / 2
+                y = (aPoints.Min(Function(pt) pt.Y) + aPoints.Max(Function(pt) pt.Y)) / 2
+                xPlace(GFX, x, y, xN(iRow, 6))
+                If xB(iRow, 4) Then GFX.FillPolygon(xBrush(xI(iRow, 5)), aPoints)
+                Using pn As Pen = xPen(xI(iRow, 3), xI(iRow, 2), CType(xI(iRow, 7), MyLineStyles))
+                    GFX.DrawPolygon(pn, aPoints)
+                End Using
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Code 39: its characters, and for each nine elements (bar, space, bar, ...; 1 = wide).
+    ''' </summary>
+    Private Const CODE39CHARS As String = "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ-. *$/+%"
+    Private Const CODE39 As String = "000110100100100001001100001101100000000110001100110000001110000000100101100100100001100100" &
+        "100001001001001001101001000000011001100011000001011000000001101100001100001001100000011100" &
+        "100000011001000011101000010000010011100010010001010010000000111100000110001000110000010110" &
+        "110000001011000001111000000010010001110010000011010000010000101110000100011000100010010100" &
+        "010101000010100010010001010000101010"
+    ''' <summary>
+    ''' Code 128: the element widths (bar, space, ...) of the symbols 0 to 106 (104 start B, 106 stop).
+    ''' </summary>
+    Private Const CODE128 As String = "212222 222122 222221 121223 121322 131222 122213 122312 132212 221213 221312 231212 112232 122132 122231 113222 " &
+        "123122 123221 223211 221132 221231 213212 223112 312131 311222 321122 321221 312212 322112 322211 212123 212321 232121 111323 131123 " &
+        "131321 112313 132113 132311 211313 231113 231311 112133 112331 132131 113123 113321 133121 313121 211331 231131 213113 213311 213131 " &
+        "311123 311321 331121 312113 312311 332111 314111 221411 431111 111224 111422 121124 121421 141122 141221 112214 112412 122114 122411 " &
+        "142112 142211 241211 221114 413111 241112 134111 111242 121142 121241 114212 124112 124211 411212 421112 421211 212141 214121 412121 " &
+        "111143 111341 131141 114113 114311 411113 411311 113141 114131 311141 411131 211412 211214 211232 2331112"
+
+    ''' <summary>
+    ''' Turns what is drawn next by the angle round (X, Y), then applies m_mAfter.
+    ''' </summary>
+    Private Sub xPlace(ByVal GFX As Graphics, ByVal X As Single, ByVal Y As Single, ByVal fAngle As Single)
+        GFX.ResetTransform()
+        If fAngle <> 0 Then PivotPoint(GFX, X, Y, fAngle)
+        GFX.MultiplyTransform(m_mAfter, MatrixOrder.Append)
+    End Sub
+
+    ''' <summary>
+    ''' A field of a row as text; a field that its command does not write reads as "".
+    ''' </summary>
+    Private Function xF(ByVal iRow As Integer, ByVal iField As Integer) As String
+        Return If(PrintScript(iField, iRow), "")
+    End Function
+
+    ''' <summary>
+    ''' A number field, written with the current culture as the xPrint... routines write it.
+    ''' </summary>
+    Private Function xN(ByVal iRow As Integer, ByVal iField As Integer) As Single
+        Dim s As String = xF(iRow, iField).Trim
+        If s.Length = 0 Then Return 0
+        Return CSng(s)
+    End Function
+
+    Private Function xI(ByVal iRow As Integer, ByVal iField As Integer) As Integer
+        Return CInt(xN(iRow, iField))
+    End Function
+
+    Private Function xB(ByVal iRow As Integer, ByVal iField As Integer) As Boolean
+        Return String.Equals(xF(iRow, iField), "True", StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    Private Function xBrush(ByVal iColor As Integer) As Brush
+        If m_bShadow Then Return Brushes.Gray
+        Return MyBrush(iColor)
+    End Function
+
+    Private Function xPen(ByVal iColor As Integer, ByVal iWidth As Integer, ByVal eStyle As MyLineStyles) As Pen
+        If m_bShadow Then iColor = MyColors.Gray
+        Return SetupThePen(iColor, iWidth, eStyle)
+    End Function
+
+    Private Function xFontName(ByVal sFontName As String) As String
+        If sFontName.Trim.Length = 0 Then Return "Tahoma"
+        Return sFontName
+    End Function
+
+    ''' <summary>
+    ''' The font of a row's name, size (points) and MyFontStyles fields.
+    ''' </summary>
+    Private Function xFont(ByVal iRow As Integer, ByVal iNameField As Integer, ByVal iSizeField As Integer, ByVal iStyleField As Integer) As Font
+        Return New Font(xFontName(xF(iRow, iNameField)), Math.Max(xN(iRow, iSizeField), 1), CType(xI(iRow, iStyleField), FontStyle))
+    End Function
+
+    ''' <summary>
+    ''' The image that an image command names: the file sContainer, or the image of the picture box
+    ''' sContainer, or the image sKey of the image list sContainer, of the open form sFormName.
+    ''' </summary>
+    Private Function xImage(ByVal sContainer As String, ByVal sKey As String, ByVal sFormName As String) As Image
+        If sContainer.Length > 0 AndAlso IO.File.Exists(sContainer) Then Return Image.FromFile(sContainer)
+        Dim frm As Form = Application.OpenForms(sFormName)
+        If frm Is Nothing Then Return Nothing
+        Dim aControls As Control() = frm.Controls.Find(sContainer, True)
+        If aControls.Length > 0 AndAlso TypeOf aControls(0) Is PictureBox Then Return CType(aControls(0), PictureBox).Image
+        Dim pi As Reflection.PropertyInfo = frm.GetType.GetProperty(sContainer, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
+        If pi Is Nothing OrElse Not TypeOf pi.GetValue(frm, Nothing) Is ImageList Then Return Nothing
+        Dim il As ImageList = CType(pi.GetValue(frm, Nothing), ImageList)
+        If il.Images.ContainsKey(sKey) Then Return il.Images(sKey)
+        Return Nothing
+    End Function
+#End Region
 End Module
