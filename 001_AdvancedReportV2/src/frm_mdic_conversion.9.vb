@@ -497,5 +497,25 @@ Partial Public Class frm_mdic_conversion
 
     End Sub
 
+    ''' <summary>
+    ''' The setting boxes that do nothing else on a change only mark the settings changed.
+    ''' </summary>
+    Private Sub cbx_settings_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbx_ProjectActive.CheckedChanged, cbx_alarm.CheckedChanged, cbx_audittrail.CheckedChanged, cbx_controlPV.CheckedChanged, cbx_controlevents.CheckedChanged, cbx_events.CheckedChanged, cbx_mesurementdata.CheckedChanged, cbx_signature.CheckedChanged, cbx_ScaleInfoInclusive.CheckedChanged, cbx_delreportfile.CheckedChanged, cbx_EachGroupAFile.CheckedChanged, txt_ScanOnlyLastXHour.ValueChanged, txt_targetnameAlEv.TextChanged
+
+        gl_bSettingsChange = True
+
+    End Sub
+
+    ''' <summary>
+    ''' Ticks every 1000 ms and enables undo once the settings have changed; saving or reading a
+    ''' project disables it again.
+    ''' </summary>
+    Private Sub tm_change_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tm_change.Tick
+
+        If gl_bSettingsChange Then
+            tsb_undo.Enabled = True
+        End If
+
+    End Sub
 
 End Class
