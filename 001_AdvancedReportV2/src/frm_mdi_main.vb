@@ -21,9 +21,9 @@ Public Class frm_mdi_main
         lbl_DEMO.Visible = AppStatus.bDemoVersion
         tsb_debugmenu.Visible = AppStatus.Debug
         ' These buttons join their forms when those forms are in the build:
-        ' tsb_conversion -> frm_mdic_conversion, tsb_tusreport -> frm_mdic_tusmain.
+        ' tsb_tusreport -> frm_mdic_tusmain.
         ' tsb_events has no form that fits it. Until then they stay disabled.
-        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_events, tsb_tusreport}
+        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_events, tsb_tusreport}
             tsb.Enabled = False
         Next
         TranslateForm(Me)
@@ -42,8 +42,10 @@ Public Class frm_mdi_main
         Next
         Dim frmChild As New T
         frmChild.MdiParent = Me
-        frmChild.WindowState = FormWindowState.Maximized
+        ' Maximized only once shown: a child maximized before it is shown is activated before its
+        ' Load under Mono, and its Activated handler then finds the form not yet loaded.
         frmChild.Show()
+        frmChild.WindowState = FormWindowState.Maximized
     End Sub
 
     Private Sub tsb_main_Click(sender As Object, e As EventArgs) Handles tsb_main.Click
@@ -52,6 +54,10 @@ Public Class frm_mdi_main
 
     Private Sub tsb_scan_Click(sender As Object, e As EventArgs) Handles tsb_scan.Click
         ShowChild(Of frm_mdic_scan)()
+    End Sub
+
+    Private Sub tsb_conversion_Click(sender As Object, e As EventArgs) Handles tsb_conversion.Click
+        ShowChild(Of frm_mdic_conversion)()
     End Sub
 
     Private Sub tsb_prg_settings1_Click(sender As Object, e As EventArgs) Handles tsb_prg_settings1.Click
