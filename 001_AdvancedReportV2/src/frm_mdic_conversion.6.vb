@@ -139,7 +139,7 @@ Partial Public Class frm_mdic_conversion
             If dlgNewProject.ShowDialog = Windows.Forms.DialogResult.OK Then
 140:            dlgNewProject.Dispose()
 150:            sProject = dlgNewProject.txt_projectname.Text
-160:            trv_projects.Nodes.Add(sProject, sProject, 1)
+160:            trv_projects.Nodes.Add(New cls_ListTreeNode(sProject, sProject, 1))
 170:            trv_projects.Refresh()
 180:            cbx_ProjectActive.Checked = True
 190:            lbl_projectcounter.Text = "Total:" & trv_projects.Nodes.Count.ToString
@@ -256,6 +256,8 @@ Partial Public Class frm_mdic_conversion
                 For i As Integer = 0 To trv_projects.Nodes.Count - 1
 120:
                     If trv_projects.Nodes(i).Text = sProject Then
+                        ' Found, whether or not it is then deleted.
+                        bnotfound = False
 130:
                         ' Removal order: the trusted location for txt_targetpath, the tree node,
                         ' the project's own ini section, then its key in the Projects section.
@@ -267,7 +269,7 @@ Partial Public Class frm_mdic_conversion
 160:                        clsFU.INIDeleteKey(dy_sIniFile, "Projects", sProject)
 
                             lbl_projectcounter.Text = "Total:" & trv_projects.Nodes.Count.ToString
-170:                        bnotfound = False
+170:
 180:
                             ' The loop bound was fixed when the loop started, so leaving right
                             ' after RemoveAt keeps i from running past the shortened collection.
