@@ -20,10 +20,8 @@ Public Class frm_mdi_main
         pic_lock.Visible = AppStatus.PasswordLocked
         lbl_DEMO.Visible = AppStatus.bDemoVersion
         tsb_debugmenu.Visible = AppStatus.Debug
-        ' These buttons join their forms when those forms are in the build:
-        ' tsb_conversion -> frm_mdic_conversion.
-        ' tsb_scan_auto has no form that fits it. Until then they stay disabled.
-        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_conversion, tsb_scan_auto}
+        ' tsb_scan_auto has no form that fits it; it stays disabled.
+        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_scan_auto}
             tsb.Enabled = False
         Next
         TranslateForm(Me)
@@ -58,6 +56,10 @@ Public Class frm_mdi_main
 
     Private Sub tsb_tusreport_Click(sender As Object, e As EventArgs) Handles tsb_tusreport.Click
         ShowChild(Of frm_mdic_tusmain)()
+    End Sub
+
+    Private Sub tsb_conversion_Click(sender As Object, e As EventArgs) Handles tsb_conversion.Click
+        ShowChild(Of frm_mdic_conversion)()
     End Sub
 
     Private Sub tsb_prg_settings1_Click(sender As Object, e As EventArgs) Handles tsb_prg_settings1.Click
