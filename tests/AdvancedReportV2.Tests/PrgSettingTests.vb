@@ -1,3 +1,4 @@
+Imports System.Drawing.Printing
 Imports System.Reflection
 Imports AdvancedReportV2
 
@@ -302,6 +303,60 @@ Public Class PrgSettingTests
         Assert.Equal(sOld, File.ReadAllText(sIni & ".old"))
         Assert.True(File.Exists(sDalsatro))
     End Sub
+
+    <Fact>
+    Public Sub PrintAndPrintPreviewHandTheSettingsPageToThePrintModule()
+        Assert.True(New ClsServiceCheck(".").InstallService(sService, sService))
+        gl_sServiceName = sService
+        Dim frm As frm_mdic_prgsetting = OpenSettings()
+        Assert.True(WaitFor(Function() frm.lbl_StatusService.Text = "stopped"))
+        Dim sLine As String = frm.lbl_StatusServiceLabel.Text & ": " & frm.lbl_StatusService.Text
+        Dim onPrintPage As MethodInfo = GetType(PrintDocument).GetMethod("OnPrintPage", BindingFlags.Instance Or BindingFlags.NonPublic)
+        For Each tsb As ToolStripButton In {frm.tsb_print, frm.tsb_printpreview}
+            ' Mono without a printer can't print or draw the preview and says so; the timer closes
+            ' its notice and the dialog, and the document's page is drawn here instead.
+            Dim iTicks As Integer = 0
+            Dim tm As New Timer With {.Interval = 200}
+            AddHandler tm.Tick, Sub()
+                                    iTicks += 1
+                                    Dim dlg As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                    If dlg IsNot Nothing AndAlso (IsMessageBox(dlg) OrElse iTicks > 5) Then dlg.Close()
+                                End Sub
+            tm.Start()
+            Dim oBefore As PrintDocument = mod_PrintModule.PieceOfPaper
+            Try
+                tsb.PerformClick()
+            Finally
+                tm.Dispose()
+            End Try
+            Assert.NotSame(oBefore, mod_PrintModule.PieceOfPaper)
+            Dim iRow As Integer = Enumerable.Range(1, PScriptLines).First(Function(r) PrintScript(1, r) = sLine)
+            Dim iTop As Integer = CInt(PrintScript(3, iRow))
+            ' A letter page at 100 dots per inch: one dot is one unit of the printout.
+            Using bmp As New Bitmap(850, 1100)
+                bmp.SetResolution(100, 100)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    Dim e As New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing)
+                    onPrintPage.Invoke(mod_PrintModule.PieceOfPaper, {e})
+                    Assert.False(e.HasMorePages)
+                End Using
+                ' The service status is drawn where it is queued, and nothing below the last line.
+                Assert.True(DarkPixels(bmp, New Rectangle(100, iTop, 300, 18)) > 50, tsb.Text)
+                Assert.Equal(0, DarkPixels(bmp, New Rectangle(0, iTop + 40, 850, 300)))
+            End Using
+        Next
+    End Sub
+
+    Private Shared Function DarkPixels(ByVal bmp As Bitmap, ByVal rect As Rectangle) As Integer
+        Dim iCount As Integer = 0
+        For x As Integer = rect.Left To rect.Right - 1
+            For y As Integer = rect.Top To rect.Bottom - 1
+                If bmp.GetPixel(x, y).GetBrightness < 0.5 Then iCount += 1
+            Next
+        Next
+        Return iCount
+    End Function
 
     <Fact>
     Public Sub EventsButtonShowsTheLinesOfTheStatusFile()
