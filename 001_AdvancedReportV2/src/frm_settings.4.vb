@@ -323,6 +323,8 @@ Partial Public Class frm_settings
         ' opens until it is saved.
         For itmp = 0 To 47
             Me.dy_cmb_channelcolor(itmp).SelectColorRGB(CInt(clsFU.INIRead(gl_sIniFileDALSATRO, "settings", "colorline" & itmp.ToString, CStr(RandomRGBColor()))))
+            ' Joined once its stored colour is shown, so that only the user's choice marks a change.
+            AddHandler CType(Me.dy_cmb_channelcolor(itmp), ComboBoxColors).SelectedIndexChanged, AddressOf dy_cmb_color_SelectedIndexChanged
         Next itmp
         fMsg.Close()
     End Sub

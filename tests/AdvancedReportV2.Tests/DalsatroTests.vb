@@ -306,7 +306,11 @@ Public Class DalsatroTests
             oAnswers.AssertAllUsed()
             Assert.Equal("K", frmSettings.txt_TempUnit.Text)
             Assert.Equal("K", ReadIni(gl_sIniFileDALSATRO, "settings", "tempunit"))
+            ' A channel colour the user picks is a change: closing asks whether to save it.
+            DirectCast(frmSettings.pancolor.Controls("cmb_channelcolor0"), ComboBoxColors).SelectColorRGB(System.Drawing.Color.Olive.ToArgb)
+            oAnswers.MessageBox("No")
             frmSettings.Close()
+            oAnswers.AssertAllUsed()
             ' The wizard takes the texts, unit and colours into the report.
             frm.fkt_loadSettings()
             Assert.Equal("K", gl_sTempUnit)
