@@ -178,7 +178,6 @@ Public Class Application
 End Class
 
 Public Class Workbooks
-    Implements IEnumerable
 
     Private ReadOnly _app As Application
     Private ReadOnly _books As New List(Of Workbook)
@@ -207,12 +206,6 @@ Public Class Workbooks
         _app.ActiveBook = book
         Return book
     End Function
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return _books.Count
-        End Get
-    End Property
 
     ''' <summary>A workbook by its position (from 1) or its file name.</summary>
     Default Public ReadOnly Property Item(Index As Object) As Workbook
@@ -247,10 +240,6 @@ Public Class Workbooks
         Dim package As New ExcelPackage()
         Workbook.Load(package, Filename)
         Return Adopt(package, Filename)
-    End Function
-
-    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return ToList().GetEnumerator()
     End Function
 
 End Class

@@ -298,11 +298,6 @@ Public Class Names
         Return list
     End Function
 
-    Public ReadOnly Property Count As Integer
-        Get
-            Return Members().Count
-        End Get
-    End Property
 
     ''' <summary>A name by its position (from 1) or its text.</summary>
     Default Public ReadOnly Property Item(Index As Object) As Name
@@ -361,20 +356,14 @@ Public Class Name
     End Property
 
     ''' <summary>"=Sheet1!$B$2"; a name of a formula or constant gives "=" and the name (EPPlus does not show its formula).</summary>
-    Public ReadOnly Property RefersTo As String
+    Public ReadOnly Property Value As String
         Get
             If _defined.Worksheet Is Nothing Then Return "=" & _defined.Address
             Return "=" & RefersToRange.Reference(False)
         End Get
     End Property
 
-    Public ReadOnly Property Value As String
-        Get
-            Return RefersTo
-        End Get
-    End Property
-
-    ''' <summary>"=Sheet1!R2C2"; a name of a formula or constant as RefersTo.</summary>
+    ''' <summary>"=Sheet1!R2C2"; a name of a formula or constant as Value.</summary>
     Public ReadOnly Property RefersToR1C1 As String
         Get
             If _defined.Worksheet Is Nothing Then Return "=" & _defined.Address

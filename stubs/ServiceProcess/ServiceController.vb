@@ -17,7 +17,6 @@ Namespace System.ServiceProcess
     End Enum
 
     Public Class ServiceController
-        Implements IDisposable
 
         Private ReadOnly sName As String
         Private ReadOnly sMachine As String
@@ -44,24 +43,12 @@ Namespace System.ServiceProcess
             Return Load().Select(Function(e) New ServiceController(e.Name, machineName)).ToArray
         End Function
 
-        Public ReadOnly Property MachineName As String
-            Get
-                Return sMachine
-            End Get
-        End Property
-
         ''' <summary>
         ''' The name as the table spells it; throws for a service that is not installed.
         ''' </summary>
         Public ReadOnly Property ServiceName As String
             Get
                 Return Entry().Name
-            End Get
-        End Property
-
-        Public ReadOnly Property DisplayName As String
-            Get
-                Return Entry().DisplayName
             End Get
         End Property
 
@@ -112,12 +99,6 @@ Namespace System.ServiceProcess
 
         Public Sub [Continue]()
             Change("continue", {ServiceControllerStatus.Paused}, ServiceControllerStatus.Running)
-        End Sub
-
-        Public Sub Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

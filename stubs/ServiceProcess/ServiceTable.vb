@@ -124,10 +124,16 @@ Namespace Win32
 
         Public Function DeleteService(ByVal hSvc As Integer) As Boolean
             Dim sName As String = Nothing
-            If Not oHandles.TryGetValue(hSvc, sName) OrElse sName Is Nothing Then Return Fail(ERROR_INVALID_HANDLE) <> 0
+            If Not oHandles.TryGetValue(hSvc, sName) OrElse sName Is Nothing Then
+                Fail(ERROR_INVALID_HANDLE)
+                Return False
+            End If
             Dim list As List(Of ServiceEntry) = Load()
             Dim e As ServiceEntry = Find(list, sName)
-            If e Is Nothing Then Return Fail(ERROR_SERVICE_MARKED_FOR_DELETE) <> 0
+            If e Is Nothing Then
+                Fail(ERROR_SERVICE_MARKED_FOR_DELETE)
+                Return False
+            End If
             list.Remove(e)
             Save(list)
             Return True

@@ -70,7 +70,7 @@ Public Module Kernel32
                     End If
                 End If
             End If
-        Catch ex As IOException
+        Catch ex As Exception When TypeOf ex Is IOException Or TypeOf ex Is UnauthorizedAccessException
         End Try
         If sValue.Length > nSize - 1 Then sValue = sValue.Substring(0, Math.Max(nSize - 1, 0))
         lpReturnedString = sValue & vbNullChar

@@ -108,9 +108,9 @@ Friend NotInheritable Class RecorderFile
     End Function
 
     Private Shared Function IsNumber(ByVal sText As String, ByVal sKind As String) As Boolean
-        Dim i As Long, d As Double
+        Dim i As Integer, d As Double
         If sText.Length = 0 Then Return True
-        If sKind = "i" Then Return Long.TryParse(sText, NumberStyles.Integer, Inv, i)
+        If sKind = "i" Then Return Integer.TryParse(sText, NumberStyles.Integer, Inv, i)
         Return Double.TryParse(sText, NumberStyles.Float, Inv, d)
     End Function
 
@@ -169,8 +169,8 @@ Friend NotInheritable Class RecorderFile
                     row(columns(c)) = cell
                 Next
                 Dim rows As List(Of Dictionary(Of String, String)) = Tables(section)
-                ' A table with a number column numbers its rows 1, 2, ... where the cell is empty.
-                If ColumnKind(section, "No") IsNot Nothing AndAlso CellText(row, "No").Length = 0 Then row("No") = (rows.Count + 1).ToString(Inv)
+                ' A table with a number column (but [Channels], whose No is needed) numbers its rows 1, 2, ... where the cell is empty.
+                If ColumnKind(section, "No") IsNot Nothing AndAlso Not section.Equals("Channels", StringComparison.OrdinalIgnoreCase) AndAlso CellText(row, "No").Length = 0 Then row("No") = (rows.Count + 1).ToString(Inv)
                 rows.Add(row)
             End If
         Next
