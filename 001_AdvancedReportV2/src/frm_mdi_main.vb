@@ -21,9 +21,7 @@ Public Class frm_mdi_main
         lbl_DEMO.Visible = AppStatus.bDemoVersion
         tsb_debugmenu.Visible = AppStatus.Debug
         ' tsb_scan_auto has no form that fits it; it stays disabled.
-        For Each tsb As ToolStripItem In New ToolStripItem() {tsb_scan_auto}
-            tsb.Enabled = False
-        Next
+        tsb_scan_auto.Enabled = False
         TranslateForm(Me)
         ShowChild(Of frm_mdic_main)()
     End Sub
@@ -70,7 +68,8 @@ Public Class frm_mdi_main
     ''' The events of the service, as it writes them to gl_sFileStatus.
     ''' </summary>
     Private Sub tsb_events_Click(sender As Object, e As EventArgs) Handles tsb_events.Click
-        frm_status.Show(Me)
+        ' Show with an owner refuses a form that is already shown.
+        If Not frm_status.Visible Then frm_status.Show(Me)
         frm_status.Activate()
     End Sub
 

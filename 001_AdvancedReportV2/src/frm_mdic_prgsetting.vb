@@ -55,7 +55,6 @@ Public Class frm_mdic_prgsetting
         sLog.Append(sStatus.ToString).AppendLine()
 
 30:
-        Dim sUser As String = ""
 
         Dim sService As String
 
