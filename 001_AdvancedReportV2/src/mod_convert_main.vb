@@ -189,7 +189,7 @@ Module mod_convert_main
 20:     sbfktErrormessage.Append("AdvancedReportV2.mod_convert_main.fkt_convertmainWorkFunction").AppendLine()
 
 30:     Try
-40:         Dim sTargetpath As String = ""
+40:
 50:         Dim sBinpath As String = ""
 60:         Dim sTargetFile As String = ""
 70:         Dim sTargetnameonly As String = ""
@@ -207,7 +207,7 @@ Module mod_convert_main
 
 180:        If gl_iBinfilemodus = 1 Then
 
-190:            sBinfilenameonly = clsFU.GetFileNameOnly(sFile, True)
+190:
 
 200:            If Not clsFU.FileExists(gl_sSourcefiledb) Then
 210:                clsFU.FileAppend(gl_sSourcefiledb, gl_sProjectName)
@@ -761,7 +761,7 @@ Module mod_convert_main
 
 3170:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
-3180:                       Using fsAlEv As New System.IO.FileStream(gl_sExcelsourcefileAlEv, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
+3180:                       Using fsAlEv As New System.IO.FileStream(If(gl_sExcelsourcefileAlEv = "", gl_sExcelsourcefile, gl_sExcelsourcefileAlEv), System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
 3190:                           Using objPackageAlEv As New OfficeOpenXml.ExcelPackage(fsAlEv)
 3200:                               Dim objWorkbookAlEv As OfficeOpenXml.ExcelWorkbook = objPackageAlEv.Workbook
 3210:                               Dim objSheetAlEv As OfficeOpenXml.ExcelWorksheet = objWorkbookAlEv.Worksheets(1)
@@ -937,8 +937,8 @@ Module mod_convert_main
 
 4130:                   If gl_bExcelsourcefileAlEvSeparate And (gl_bInsertEvents Or gl_bInsertAlarm) Then
 
-                            ' Formats 1 and 2 copy gl_sExcelsourcefile for the alarm/event
-                            ' workbook. Here it is created from its own template,
+                            ' Format 1 copies gl_sExcelsourcefile for the alarm/event workbook and
+                            ' format 2 reads gl_sExcelsourcefileAlEv. Here it is created from its own template,
                             ' gl_sExcelsourcefileAlEv, and filled in the same Excel instance as
                             ' the main report.
                             Dim sTargetname_org As String
@@ -950,7 +950,7 @@ Module mod_convert_main
 
 4180:                       sTargetname_org = clsFU.CleanFilename(sTargetname_org, "", False, False)
 
-                            ' beside the report, where the converters below open it (sTargetpath stays "")
+                            ' beside the report, where the converters below open it
 4190:                       fkt_CreateExcelFileFromTemplate(objExcel, objWorkbook, objSheet, gl_sExcelsourcefileAlEv, sTargetFile & sTargetname_org & gl_sFileExtStr)  'copy template
 
 4200:                       Select Case (UCase(gl_sSourceFileExt))

@@ -821,6 +821,7 @@ Module mod_convertexceltemplateCX
     ExcelWBk = ExcelApp.Workbooks.Open(sTargetFile & gl_sFileExtStr)
     ExcelWS = ExcelWBk.Worksheets(1)
     dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
+    fkt_ExcelFindAllCellName(ExcelApp, ExcelWBk, ExcelWS)
 
 
     ' Insert in filename

@@ -783,6 +783,7 @@ Module mod_convertexceltemplateDX
         'Select a worksheet
 190:    ExcelWS = ExcelWBk.Worksheets(1)
 200:    dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
+210:    Call fkt_ExcelFindAllCellName(ExcelApp, ExcelWBk, ExcelWS)
 
 220:    Call fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "filename", clsFU.GetFileNameOnly(sSourceFile, True), Nothing)
 230:    Call fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "userdef1", gl_sUserdef1)

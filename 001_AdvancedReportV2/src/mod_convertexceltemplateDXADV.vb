@@ -560,6 +560,7 @@ LDY_M_XLSFILE_END:
 180:        ExcelWBk = ExcelApp.Workbooks.Open(sTargetFile & gl_sFileExtStr)
 190:        ExcelWS = ExcelWBk.Worksheets(1)
 200:        dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
+210:        fkt_ExcelFindAllCellName(ExcelApp, ExcelWBk, ExcelWS)
 
 220:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "filename", clsFU.GetFileNameOnly(sSourceFile))
 230:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "userdef1", gl_sUserdef1)

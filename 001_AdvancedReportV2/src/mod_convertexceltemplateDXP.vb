@@ -1064,7 +1064,7 @@ Module mod_convertexceltemplateDXP
             dy_errorstrfkt = dy_strfkt & " - " & "Datei öffnen abgeschlossen/Starte Konvertierung..."
 
 170:
-
+            Call fkt_ExcelFindAllCellName(ExcelApp, ExcelWBk, ExcelWS)
 180:
 
 

@@ -664,7 +664,7 @@ Partial Module mod_convertexceltemplateDXP_EPP
                         End If
 1950:
                         ' The comparison is case-insensitive and ignores surrounding spaces. The
-                        ' valuet series goes to the max cell only for display files; for other
+                        ' ValueMax series goes to the max cell only for display files; for other
                         ' file types no max cell is written.
                         If UCase(Trim(sFileType)) = "DISPLAY FILE" Then
 1960:

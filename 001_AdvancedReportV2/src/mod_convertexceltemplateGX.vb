@@ -495,9 +495,7 @@ L999:
     ''' opens sTargetFile &amp; gl_sFileExtStr in ExcelApp. It returns 0, 1 after a CRC abort, or 1 after an exception.
     ''' </summary>
     Public Function fkt_GXconvertXLSTPLALML(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, ByRef ExcelWS As Microsoft.Office.Interop.Excel.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
-        Dim i As Integer
         Dim dStartTime As Date
-        Dim lstChannelInfo As New List(Of cls_ListChannelInfo)
 
         Dim sbEventLog As New StringBuilder
         sbEventLog.Append("mod_convertexceltemplateGX.fkt_GXconvertXLSTPLALML").AppendLine()
@@ -517,6 +515,7 @@ L999:
 100:        ExcelWS = ExcelWBk.Worksheets(1)
 
 110:        dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
+115:        fkt_ExcelFindAllCellName(ExcelApp, ExcelWBk, ExcelWS)
 
 120:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "filename", clsFU.GetFileNameOnly(sSourceFile, True), Nothing)
 130:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "userdef1", gl_sUserdef1, Nothing)
@@ -538,14 +537,6 @@ L999:
 230:            dy_errorstrfkt = dy_strfkt & " - CRC Error: Check file"
 240:            dy_iReturnValue = 1
 250:        Else
-                ' Only the channel numbers are collected, for fkt_GXconvertXLSALML.
-260:            ReDim dy_ArrayChNo(lMathChannelCount + lMeasChannelCount + lExtChannelCount + 1)
-270:            dy_ArrayChNo(0) = "Channel No"
-280:            lstChannelInfo = yAdvData.cGXGetChDataInfoEx(lHandle, sSourceFile)
-290:            For i = 1 To lMathChannelCount + lMeasChannelCount + lExtChannelCount
-300:                dy_ArrayChNo(i) = lstChannelInfo(i - 1).iChannelNo.ToString("##0")
-310:            Next i
-
 320:            fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "recordertype", sDeviceType, Nothing)
 330:            fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "serialno", sSerialNo, Nothing)
 340:            If lCRCStatus > 0 Then sFileMessage = sFileMessage & " <File damaged [CRC Error]>"
@@ -569,7 +560,7 @@ L999:
 520:            fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "alarmcount", lAlarmNum, Nothing)
 
                 ' The list writer checks the alarm and event options itself and writes
-                ' "eventcount".
+                ' "eventcount"; it reads no channel numbers, so dy_ArrayChNo goes unfilled.
 530:            fkt_GXconvertXLSALML(ExcelApp, ExcelWBk, ExcelWS, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
 540:        End If
 

@@ -240,8 +240,7 @@ Module mod_convertexceltemplateGX_EPP
 
     ''' <summary>
     ''' Writes the file header placeholders that the GX file has (no control channels, control or
-    ''' PV events). Each placeholder is written once: a second write would find the comment of its
-    ''' cell already removed.
+    ''' PV events). Each placeholder is written once.
     ''' </summary>
     Private Sub sub_InsertFileInfo(ByRef ExcelAppEPP As OfficeOpenXml.ExcelPackage, ByRef ExcelWBk As OfficeOpenXml.ExcelWorkbook, ByRef ExcelWS As OfficeOpenXml.ExcelWorksheet)
         Call fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "recordertype", sDeviceType)
@@ -423,7 +422,7 @@ Module mod_convertexceltemplateGX_EPP
                     Next
                 End If
 
-2330:           If gl_bInsertEvents Or gl_bInsertAlarm Or gl_bInsertAudittrail Or gl_bInsertSignature Then
+2330:           If gl_bInsertEvents Or gl_bInsertAlarm Then
                     'Bis<alarmdata row>
 2340:               Call fkt_GXconvertXLSALML_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, lHandle, sSourceFile, lAlarmNum, lEventNum)
                 End If
@@ -464,8 +463,6 @@ Module mod_convertexceltemplateGX_EPP
 90:         bSetObject = True
 100:        ExcelWS = ExcelWBk.Worksheets(1)
 110:        dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
-            ' The placeholders of this workbook, which is opened apart from the main one.
-120:        Call fkt_ExcelFindAllCellName_EPP(ExcelAppEPP, ExcelWBk, ExcelWS)
 130:        Call fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "filename", clsFU.GetFileNameOnly(sSourceFile, True))
 140:        Call fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "userdef1", gl_sUserdef1)
 150:        Call fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "userdef2", gl_sUserdef2)
@@ -580,7 +577,6 @@ Module mod_convertexceltemplateGX_EPP
 800:        If gl_bInsertAudittrail Then
 810:            dy_errorstrfkt = dy_strfkt & " - Daten werden jetzt convertiert...(Audit Trail)"
 820:            Dim listLogInfo As List(Of yadvdata.cls_ListLog) = yAdvData.cGXGetLogInfoEx(lHandle, sSourceFile, AppStatus.bDemoVersion)
-830:            Call fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "operatinglogcount", listLogInfo.Count)
 840:            If listLogInfo.Count > 0 Then
 850:                fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "opelogno", (From itm In listLogInfo Select itm.LogNo).ToArray)
 860:                fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "opelognoserial", (From itm In listLogInfo Select itm.logSerial).ToArray)
@@ -592,6 +588,7 @@ Module mod_convertexceltemplateGX_EPP
 920:                fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "opeinputtype", (From itm In listLogInfo Select itm.sLogFactor).ToArray)
 930:                fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "opestring", (From itm In listLogInfo Select itm.sLogStr).ToArray)
 940:                fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "opestringsub", (From itm In listLogInfo Select itm.sLogStrSub).ToArray)
+950:                fkt_excelInsertArrayAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "opedatano", (From itm In listLogInfo Select itm.LogNo).ToArray)
                 End If
             End If
 

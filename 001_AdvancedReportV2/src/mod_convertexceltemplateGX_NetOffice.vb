@@ -493,9 +493,7 @@ L999:
     ''' uses ExcelWBkNO as passed. It returns 0, 1 after a CRC abort, or 1 after an exception.
     ''' </summary>
     Public Function fkt_GXconvertXLSTPLALML_NetOffice(ByRef ExcelAppNO As NetOffice.ExcelApi.Application, ByRef ExcelWBkNO As NetOffice.ExcelApi.Workbook, ByRef ExcelWSNO As NetOffice.ExcelApi.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
-        Dim i As Integer
         Dim dStartTime As Date
-        Dim lstChannelInfo As New List(Of cls_ListChannelInfo)
 
         Dim sbEventLog As New StringBuilder
         sbEventLog.Append("mod_convertexceltemplateGX_NetOffice.fkt_GXconvertXLSTPLALML_NetOffice").AppendLine()
@@ -535,14 +533,6 @@ L999:
 230:            dy_errorstrfkt = dy_strfkt & " - CRC Error: Check file"
 240:            dy_iReturnValue = 1
 250:        Else
-                ' Only the channel numbers are collected, for fkt_GXconvertXLSALML_NetOffice.
-260:            ReDim dy_ArrayChNo(lMathChannelCount + lMeasChannelCount + lExtChannelCount + 1)
-270:            dy_ArrayChNo(0) = "Channel No"
-280:            lstChannelInfo = yAdvData.cGXGetChDataInfoEx(lHandle, sSourceFile)
-290:            For i = 1 To lMathChannelCount + lMeasChannelCount + lExtChannelCount
-300:                dy_ArrayChNo(i) = lstChannelInfo(i - 1).iChannelNo.ToString("##0")
-310:            Next i
-
 320:            fkt_excelInsertAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "recordertype", sDeviceType, Nothing)
 330:            fkt_excelInsertAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "serialno", sSerialNo, Nothing)
 340:            If lCRCStatus > 0 Then sFileMessage = sFileMessage & " <File damaged [CRC Error]>"
@@ -566,7 +556,7 @@ L999:
 520:            fkt_excelInsertAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "alarmcount", lAlarmNum, Nothing)
 
                 ' The list writer checks the alarm and event options itself and writes
-                ' "eventcount".
+                ' "eventcount"; it reads no channel numbers, so dy_ArrayChNo goes unfilled.
 530:            fkt_GXconvertXLSALML_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
 540:        End If
 

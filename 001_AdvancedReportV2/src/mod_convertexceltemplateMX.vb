@@ -706,6 +706,7 @@ Module mod_convertexceltemplateMX
 190:    ExcelWS = ExcelWBk.Worksheets(1)
 
 200:    dy_errorstrfkt = dy_strfkt & " - Datei öffnen abgeschlossen/Starte Konvertierung..."
+210:    fkt_ExcelFindAllCellName(ExcelApp, ExcelWBk, ExcelWS)
 
         'add variables into account table
 

@@ -72,14 +72,14 @@ Public Class ExcelReportTests
     ''' <summary>
     ''' A template: the header values at the top of sheet "Report", the alarm and event table beside
     ''' them (from row iAlarmRow), the channel names in row 7 and the measured values from row 8; a
-    ''' second sheet "Notes".
+    ''' second sheet "Notes". The file name goes to sFilenameCell.
     ''' </summary>
-    Private Function WriteTemplate(ByVal sName As String, Optional ByVal iAlarmRow As Integer = 1) As String
+    Private Function WriteTemplate(ByVal sName As String, Optional ByVal iAlarmRow As Integer = 1, Optional ByVal sFilenameCell As String = "B1") As String
         Dim sFile As String = Path.Combine(sDir, sName)
         Using pck As New ExcelPackage()
             Dim ws As ExcelWorksheet = pck.Workbook.Worksheets.Add("Report")
             pck.Workbook.Worksheets.Add("Notes").Cells("A1").Value = "notes"
-            For Each kv In {"filename=B1", "serialno=B2", "recordertype=B3", "starttime=B4", "alchannelno=E" & iAlarmRow, "altype=F" & iAlarmRow, "evmessage=G" & iAlarmRow,
+            For Each kv In {"filename=" & sFilenameCell, "serialno=B2", "recordertype=B3", "starttime=B4", "alchannelno=E" & iAlarmRow, "altype=F" & iAlarmRow, "evmessage=G" & iAlarmRow,
                             "ch1name=C7", "ch2name=D7", "measdate=A8", "meastime=B8", "ch1data=C8", "ch2data=D8"}
                 Dim sPart() As String = kv.Split("="c)
                 pck.Workbook.Names.Add("adv1" & sPart(0), ws.Cells(sPart(1)))
@@ -153,15 +153,17 @@ Public Class ExcelReportTests
     <InlineData(3)>
     Public Sub TheAlarmsAndEventsGetTheirOwnWorkbookBesideTheReport(ByVal iTargetformat As Integer)
         Dim sTemplate As String = WriteTemplate("template.xlsx")
+        ' Format 3 makes the workbook from its own template, whose names point elsewhere; format 1 copies the report's.
+        Dim bOwn As Boolean = iTargetformat = 3
         Dim sSeparator As String = Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator
         gl_sListSeparator = sSeparator ' as the program starts
-        WriteProject(iTargetformat, sTemplate, "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & sTemplate, "targetnameAlEv=_AL_ML")
+        WriteProject(iTargetformat, sTemplate, "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & If(bOwn, WriteTemplate("alev.xlsx", 3, "A2"), sTemplate), "targetnameAlEv=_AL_ML")
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("sep.dae")))
         AssertNoErrorLogged()
         AssertReport(Path.Combine(sOut, "sep.xlsx"), "sep.dae")
         Using pck As New ExcelPackage(New FileInfo(Path.Combine(sOut, "sep_AL_ML.xlsx")))
             Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
-            Assert.Equal({"sep.dae", "2", "High limit", "Door open"}, {"B1", "E1", "F1", "G1"}.Select(Function(a) Convert.ToString(ws.Cells(a).Value)))
+            Assert.Equal({"sep.dae", "2", "High limit", "Door open"}, If(bOwn, {"A2", "E3", "F3", "G3"}, {"B1", "E1", "F1", "G1"}).Select(Function(a) Convert.ToString(ws.Cells(a).Value)))
             ' It holds no measured values.
             Assert.Null(ws.Cells("C10").Value)
         End Using
