@@ -70,7 +70,6 @@ Module mod_convert_CX
     Private sAlarmAckDate As String
     Private sAlarmAckTime As String
     Private sAlarmAckUserFlag As String
-    Private lAlarmAckUserFlag As Integer
     Private lBatchFlag As Integer
     Private sBatchApplication As String
     Private sBatchSupervisor As String
@@ -601,7 +600,7 @@ Module mod_convert_CX
                     fkt_convertsetvalue(dy_format, dy_col + 11, dy_row + dy_userdefrow + dy_lineno, sAlarmAckDate, False)
                     fkt_convertsetvalue(dy_format, dy_col + 12, dy_row + dy_userdefrow + dy_lineno, sAlarmAckTime, False)
                     fkt_convertsetvalue(dy_format, dy_col + 13, dy_row + dy_userdefrow + dy_lineno, sAlarmAckAction, False)
-                    fkt_convertsetvalue(dy_format, dy_col + 14, dy_row + dy_userdefrow + dy_lineno, lAlarmAckUserFlag, True)
+                    fkt_convertsetvalue(dy_format, dy_col + 14, dy_row + dy_userdefrow + dy_lineno, sAlarmAckUserFlag, True)
                 Next i
                 ' An empty row separates the table from the next section. The same pattern closes
                 ' the message, control and PV tables.

@@ -486,9 +486,9 @@ Module mod_convert_main
 1590:                               dy_sErrorMessage = "Print out to Printer 1: " & gl_sPrinter1
 1600:                               clsLog.Eventlog("Info" & vbNewLine & dy_sErrorMessage, cls_Nlog.EventFunction.Events1Middle, EventLogEntryType.Information, False)
 
-1610:                               iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter1, sTargetFile & gl_sFileExtStr)
+1610:                               iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter1, sTargetFileExt)
 1620:                               If iReturn <> 0 Then
-1630:                                   sbfktErrormessage.Append(Translate("printfile", "") & sTargetFile & gl_sFileExtStr & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
+1630:                                   sbfktErrormessage.Append(Translate("printfile", "") & sTargetFileExt & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
 1640:                                   clsLog.Eventlog(sbfktErrormessage, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 1650:                               End If
 
@@ -501,9 +501,9 @@ Module mod_convert_main
 1690:                               dy_sErrorMessage = "Print out to Printer 2: " & gl_sPrinter2
 1700:                               clsLog.Eventlog("Info" & vbNewLine & dy_sErrorMessage, cls_Nlog.EventFunction.Events1Middle, EventLogEntryType.Information, False)
 
-1710:                               iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter2, sTargetFile & gl_sFileExtStr)
+1710:                               iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter2, sTargetFileExt)
 1720:                               If iReturn <> 0 Then
-1730:                                   sbfktErrormessage.Append(Translate("printfile", "") & sTargetFile & gl_sFileExtStr & " [" & gl_sPrinter2 & "] ends with error code " & iReturn.ToString).AppendLine()
+1730:                                   sbfktErrormessage.Append(Translate("printfile", "") & sTargetFileExt & " [" & gl_sPrinter2 & "] ends with error code " & iReturn.ToString).AppendLine()
 1740:                                   clsLog.Eventlog(sbfktErrormessage, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 1750:                               End If
 
@@ -608,7 +608,7 @@ Module mod_convert_main
 2240:                                   dy_sErrorMessage = "Excel Macro will be start: AdvancedReport"
 2250:                                   clsLog.Eventlog("Info" & vbNewLine & dy_sErrorMessage, cls_Nlog.EventFunction.Events1Middle, EventLogEntryType.Information, False)
 
-2260:                                   iReturn = fkt_RunMacro_NetOffice(objExcel, objBook, objSheet, sTargetFile & gl_sFileExtStr)
+2260:                                   iReturn = fkt_RunMacro_NetOffice(objExcel, objBook, objSheet, sFileAlarmsFull)
 
 2270:                                   If iReturn <> 0 Then
 2280:                                       sbfktErrormessage.Append("Excel Macro will be stopped with error code " & iReturn.ToString).AppendLine()
@@ -635,9 +635,9 @@ Module mod_convert_main
 2440:                                   dy_sErrorMessage = "Print out to Printer 1: " & gl_sPrinter1
 2450:                                   clsLog.Eventlog("Info" & vbNewLine & dy_sErrorMessage, cls_Nlog.EventFunction.Events1Middle, EventLogEntryType.Information, False)
 
-2460:                                   iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter1, sTargetFile & gl_sFileExtStr)
+2460:                                   iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter1, sFileAlarmsFull)
 2470:                                   If iReturn <> 0 Then
-2480:                                       sbfktErrormessage.Append(Translate("printfile", "") & sTargetFile & gl_sFileExtStr & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
+2480:                                       sbfktErrormessage.Append(Translate("printfile", "") & sFileAlarmsFull & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
 2490:                                       clsLog.Eventlog(sbfktErrormessage, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 2500:                                   End If
 
@@ -650,9 +650,9 @@ Module mod_convert_main
 2540:                                   dy_sErrorMessage = "Print out to Printer 2: " & gl_sPrinter2
 2550:                                   clsLog.Eventlog("Info" & vbNewLine & dy_sErrorMessage, cls_Nlog.EventFunction.Events1Middle, EventLogEntryType.Information, False)
 
-2560:                                   iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter2, sTargetFile & gl_sFileExtStr)
+2560:                                   iReturn = fkt_printout_NetOffice(objExcel, objBook, objSheet, gl_sPrinter2, sFileAlarmsFull)
 2570:                                   If iReturn <> 0 Then
-2580:                                       sbfktErrormessage.Append(Translate("printfile", "") & sTargetFile & gl_sFileExtStr & " [" & gl_sPrinter2 & "] ends with error code " & iReturn.ToString).AppendLine()
+2580:                                       sbfktErrormessage.Append(Translate("printfile", "") & sFileAlarmsFull & " [" & gl_sPrinter2 & "] ends with error code " & iReturn.ToString).AppendLine()
 2590:                                       clsLog.Eventlog(sbfktErrormessage, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 2600:                                   End If
 

@@ -75,7 +75,7 @@ Public Class ConversionTests
                                              "[Channels]", "No;Name;Tag;Unit;DecPoint;Min;Max", "1;TC1;Left;degC;1;0;1200", "2;TC2;Right;degC;1;0;1200",
                                              "[Groups]", "Name;Channels", "Furnace;1,2",
                                              "[Data]", "Date;Time;Msec;1;2", String.Join(vbLf, sRows),
-                                             "[Alarms]", "Channel;Level;Type;TypeShort;StartNo;StartDate;StartTime", "1;1;High limit;H;2;2024/03/01;10:00:01",
+                                             "[Alarms]", "Channel;Level;Type;TypeShort;StartNo;StartDate;StartTime;AckUserFlag", "1;1;High limit;H;2;2024/03/01;10:00:01;1",
                                              "[Events]", "ScanNo;Date;Time;Message;User", "3;2024/03/01;10:00:02;Door open;ann") & vbLf)
         Return sFile
     End Function
@@ -139,6 +139,8 @@ Public Class ConversionTests
         Assert.Equal(0, fkt_convertmain(sFile))
         AssertReport(sName)
         Assert.True(File.Exists(Path.Combine(sDone, sName)))
+        ' CX reports the alarm's acknowledgement user flag in its last column.
+        If sName = "cx.cds" Then Assert.Contains(File.ReadAllLines(Path.Combine(sOut, "cx.csv")), Function(l) l.Contains(gl_sListSeparator & "High limit" & gl_sListSeparator) AndAlso l.EndsWith(gl_sListSeparator & "1"))
     End Sub
 
     <Fact>
@@ -153,6 +155,10 @@ Public Class ConversionTests
     <Fact>
     Public Sub CommandLineWithOnlyTheSourceUsesTheFirstProject()
         WriteRecorderFile("bare.gds")
+        ' A second project after it, with another target folder.
+        Dim sIniText As String = File.ReadAllText(sIni)
+        File.WriteAllText(sIni, sIniText.Replace("[" & sProject & "]", sProject & "b=1" & vbCrLf & "[" & sProject & "]") & "[" & sProject & "b]" & vbCrLf &
+                          sIniText.Substring(sIniText.IndexOf("ProjectActive")).Replace(sOut, Path.Combine(sDir, "other")))
         RunProgram("""/SOURCE:" & Path.Combine(sIn, "bare.gds") & """")
         AssertReport("bare.gds")
     End Sub

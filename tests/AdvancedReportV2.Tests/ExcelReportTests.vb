@@ -206,7 +206,8 @@ Public Class ExcelReportTests
             sTrustedMade = sTrustedMade.Substring(0, sTrustedMade.LastIndexOf("\"c))
         End While
         If Registry.CurrentUser.OpenSubKey(sTrusted) Is Nothing Then Registry.CurrentUser.CreateSubKey(sTrusted).Close() Else sTrustedMade = sTrusted & "\Location" & Registry.CurrentUser.OpenSubKey(sTrusted).SubKeyCount
-        WriteProject(iTargetformat, WriteTemplate("template.xlsm"), "runexcelMacro=1", "protectsheets=1")
+        ' The alarms and events go to a workbook of their own, which the macro reaches as well.
+        WriteProject(iTargetformat, WriteTemplate("template.xlsm"), "runexcelMacro=1", "protectsheets=1", "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & Path.Combine(sDir, "template.xlsm"))
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("opt.cds")))
         AssertNoErrorLogged()
         Dim sReport As String = Path.Combine(sOut, "opt.xlsm")
@@ -232,9 +233,16 @@ Public Class ExcelReportTests
         Assert.False(File.Exists(Path.Combine(sOut, "pdf.xlsx")))
         Assert.True(File.Exists(Path.Combine(sDone, "pdf.cds")))
         ' The PDF export is asked for the pages named: one that the report lacks fails it with its own code.
-        WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Summary")
+        ' Both printers export the report and the alarm/event workbook, each under its own name.
+        WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Summary",
+                     "enableprinter2=1", "printer2=EXCEL-PDF-FILE 2", "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & Path.Combine(sDir, "template.xlsx"), "targetnameAlEv=_AL_ML")
         Assert.Equal(10, fkt_convertmain(WriteRecorderFile("nopage.cds")))
-        Assert.Contains("SaveWorksheetAsPDF", LogAdded())
+        Dim sLogged As String = LogAdded()
+        For Each sName As String In {"nopage.xlsx", "nopage_AL_ML.xlsx"}
+            Assert.Equal(2, Text.RegularExpressions.Regex.Matches(sLogged, "SaveWorksheetAsPDF.*\r?\nsPathAndFilename.*" & Text.RegularExpressions.Regex.Escape(sName) & "\r?\n").Count)
+            Assert.Contains(sName & " [EXCEL-PDF-FILE]", sLogged)
+            Assert.Contains(sName & " [EXCEL-PDF-FILE 2]", sLogged)
+        Next
     End Sub
 
     <Theory>
