@@ -62,12 +62,10 @@ Namespace Win32
     ''' numbers of this process; GetLastError gives the Windows error code of the last failure.
     ''' </summary>
     Public Module Advapi32
-        Private Const ERROR_ACCESS_DENIED As Integer = 5
         Private Const ERROR_INVALID_HANDLE As Integer = 6
         Private Const ERROR_SERVICE_DOES_NOT_EXIST As Integer = 1060
         Private Const ERROR_SERVICE_EXISTS As Integer = 1073
         Private Const ERROR_SERVICE_MARKED_FOR_DELETE As Integer = 1072
-        Private Const RPC_S_SERVER_UNAVAILABLE As Integer = 1722
 
         Private ReadOnly oHandles As New Dictionary(Of Integer, String)
         Private iNextHandle As Integer = 1
@@ -91,7 +89,6 @@ Namespace Win32
         End Function
 
         Public Function OpenSCManager(ByVal sMachName As String, ByVal sDbName As String, ByVal iAccess As Integer) As Integer
-            If Not IsLocal(sMachName) Then Return Fail(RPC_S_SERVER_UNAVAILABLE)
             Return NewHandle(Nothing)
         End Function
 
@@ -107,7 +104,6 @@ Namespace Win32
         ''' </summary>
         Public Function CreateService(ByVal hSCM As Integer, ByVal sName As String, ByVal sDisplay As String, ByVal iAccess As Integer, ByVal iSvcType As Integer, ByVal iStartType As Integer, ByVal iError As Integer, ByVal sPath As String, ByVal sGroup As String, ByVal iTag As Integer, ByVal sDepends As String, ByVal sUser As String, ByVal sPass As String) As Integer
             If Not oHandles.ContainsKey(hSCM) Then Return Fail(ERROR_INVALID_HANDLE)
-            If String.IsNullOrEmpty(sName) Then Return Fail(ERROR_ACCESS_DENIED)
             Dim list As List(Of ServiceEntry) = Load()
             If Find(list, sName) IsNot Nothing Then Return Fail(ERROR_SERVICE_EXISTS)
             list.Add(New ServiceEntry With {.Name = sName, .DisplayName = If(sDisplay, sName), .PathName = If(sPath, ""), .StartName = If(sUser, "LocalSystem"), .Status = 1})

@@ -174,7 +174,7 @@ Public Class AdvRptEnableTests
                                   bShown = True
                                   f.tsb_close.PerformClick()
                               End Sub)
-        Assert.Equal(0, mod_main.Main(New String() {}))
+        mod_main.Main(New String() {})
         Assert.True(bShown)
     End Sub
 

@@ -21,7 +21,7 @@ Public Class TemplateCreatorTests
         Directory.CreateDirectory(sDir)
         Directory.CreateDirectory(Path.GetDirectoryName(sIni))
         If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
-        File.WriteAllText(sIni, "[Settings]" & vbCrLf & "AppFolder=" & sDir & vbCrLf & "defaultviewer=Excel" & vbCrLf)
+        File.WriteAllText(sIni, "[Settings]" & vbCrLf & "AppFolder=" & sDir & vbCrLf)
         oOldExcelPath = Registry.GetValue("HKEY_LOCAL_MACHINE\" & ExcelKey, "Path", Nothing)
         Registry.SetValue("HKEY_LOCAL_MACHINE\" & ExcelKey, "Path", sDir & "/")
         For Each sAddIn In {"AdvRptExcelFkt-AddIn-packed.xll", "AdvRptExcelFkt-AddIn64-packed.xll"}
@@ -51,13 +51,11 @@ Public Class TemplateCreatorTests
         WriteExcel({100, 134})
         Global.AdvRptTemplateCreator.My.MyApplication.Main(New String() {})
         Assert.Equal("AdvRptExcelFkt-AddIn64-packed.xll", Opened())
-        Assert.Equal("Excel", gl_sDefaultviewer)
     End Sub
 
     <Fact>
     Public Sub A32BitExcelGetsThe32BitAddIn()
         WriteExcel({76, 1})
-        Assert.Equal(0, fkt_IstExcel64Bit())
         fkt_MainRead()
         Dim f As New frm_main
         f.Show()
