@@ -160,8 +160,8 @@ Public Class frm_channelselection
             For Each lvItems As ListViewItem In .Items
                 If lvItems.Checked Then
                     ' Commas become "|" so each group's channels use the separator
-                    ' fkt_includefunction splits on. Texts of checked groups are joined with
-                    ' nothing in between.
+                    ' fkt_includefunction splits on; the checked groups are joined with "|" too.
+                    If sChannel.Length > 0 Then sChannel &= "|"
                     sChannel &= lvItems.SubItems(2).Text.Replace(",", "|")
                 End If
             Next

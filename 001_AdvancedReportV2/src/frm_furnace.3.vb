@@ -370,7 +370,7 @@ Partial Public Class frm_furnace
     ''' Only ever enables undo, never disables it. Undo stays enabled until a save or a read clears
     ''' it.
     ''' </summary>
-    Private Sub tm_change_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tm_change_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tm_change.Tick
         If dy_bFurnacerSettingsChange = True Then
             Me.tsb_undo.Enabled = True
         End If
@@ -391,7 +391,7 @@ Partial Public Class frm_furnace
     ''' </summary>
     Private Sub cmb_measurementcount_ValueChanged(sender As Object, e As EventArgs) Handles cmb_measurementcount.ValueChanged
         Try
-            dy_settingschanged = True
+            dy_bFurnacerSettingsChange = True
             Dim intI As Integer
             For intI = 1 To mtxt_temp.Length - 1
                 mcbx_recoverytest(intI).Enabled = False
@@ -412,7 +412,7 @@ Partial Public Class frm_furnace
     End Sub
 
     Private Sub mtxt_fieldtext_TextChanged(sender As Object, e As EventArgs)
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     ''' <summary>
@@ -440,39 +440,39 @@ Partial Public Class frm_furnace
     End Sub
 
     Private Sub mtxt_temp_TextChanged(sender As Object, e As EventArgs)
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     Private Sub mtxt_uniformity_TextChanged(sender As Object, e As EventArgs)
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     Private Sub mtxt_controllersetpoint_TextChanged(sender As Object, e As EventArgs)
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     Private Sub mcbx_recoverytest_CheckedChanged(sender As Object, e As EventArgs)
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     Private Sub txt_template_TextChanged(sender As Object, e As EventArgs) Handles txt_template.TextChanged
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
         clsFU.FileExistsMessage(sender, True)
     End Sub
 
     Private Sub cmb_stabilityperiod_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_stabilityperiod.SelectedIndexChanged
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
         ' The combo items must be whole numbers in Int16 range. Setting the value raises
         ' txt_stabilityperiod.ValueChanged when the value differs.
         Me.txt_stabilityperiod.Value = Convert.ToInt16(Me.cmb_stabilityperiod.Text)
     End Sub
 
     Private Sub txt_stabilityperiod_ValueChanged(sender As Object, e As EventArgs) Handles txt_stabilityperiod.ValueChanged
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     Private Sub cmb_dataperiod_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_dataperiod.SelectedIndexChanged
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
     End Sub
 
     Private Sub cmd_searchtemplate_Click(sender As Object, e As EventArgs) Handles cmd_searchtemplate.Click
@@ -506,7 +506,7 @@ Partial Public Class frm_furnace
     End Sub
 
     Private Sub txt_configfile_TextChanged(sender As Object, e As EventArgs) Handles txt_configfile.TextChanged
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
         clsFU.FileExistsMessage(sender, True)
     End Sub
 

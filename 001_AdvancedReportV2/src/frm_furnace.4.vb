@@ -193,7 +193,9 @@ Partial Public Class frm_furnace
 
             If itmChannelInfo.Checked = True Then
                 ' Reads the third column of each checked row, the one filled from arrChannelColor,
-                ' and turns its commas into "|" to match the channel-list separator.
+                ' and turns its commas into "|" to match the channel-list separator; the checked
+                ' groups are joined with "|" too.
+                If sChannelName.Length > 0 Then sChannelName &= "|"
                 sChannelName &= itmChannelInfo.SubItems(2).Text.Replace(",", "|")
             End If
 
@@ -343,9 +345,7 @@ Partial Public Class frm_furnace
     End Function
 
     Private Sub txt_defaultdir_TextChanged(sender As Object, e As EventArgs) Handles txt_defaultdir.TextChanged
-        ' This sets dy_settingschanged, not the furnace flag dy_bFurnacerSettingsChange used by
-        ' the channel fields.
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
 
         ' The box itself is passed, so the same check serves both the source and the target
         ' folder.
@@ -362,7 +362,7 @@ Partial Public Class frm_furnace
     End Sub
 
     Private Sub txt_defaulttargetdir_TextChanged(sender As Object, e As EventArgs) Handles txt_defaulttargetdir.TextChanged
-        dy_settingschanged = True
+        dy_bFurnacerSettingsChange = True
 
         clsFU.FolderExistsMessage(sender)
     End Sub

@@ -6,6 +6,7 @@ Partial Class frm_furnace
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frm_furnace))
         Me.ToolStrip3 = New System.Windows.Forms.ToolStrip()
         Me.txt_projectname = New System.Windows.Forms.ToolStripTextBox()
@@ -149,6 +150,7 @@ Partial Class frm_furnace
         Me.Label1 = New System.Windows.Forms.Label()
         Me.cmd_lng = New System.Windows.Forms.Button()
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
+        Me.tm_change = New System.Windows.Forms.Timer(Me.components)
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider()
         Me.SplitContainer2 = New System.Windows.Forms.SplitContainer()
         Me.PictureBox2 = New System.Windows.Forms.PictureBox()
@@ -1609,6 +1611,11 @@ Partial Class frm_furnace
         Me.cmd_lng.Text = "set to lng file"
         Me.cmd_lng.UseVisualStyleBackColor = True
         Me.cmd_lng.Visible = False
+        '
+        'tm_change
+        '
+        Me.tm_change.Enabled = True
+        Me.tm_change.Interval = 1000
         '
         'SplitContainer2
         '

@@ -12,7 +12,6 @@ Partial Public Class frm_furnace
 	Private dy_bPrinterOrientationLand As Boolean = True
 	Private dy_sElementArr As New List(Of String)
 	Private dy_sProjectName As String = ""
-	Dim dy_settingschanged As Boolean = False
 
 	' The form's control arrays (index = the number in the control's name, 0 unused) and the group
 	' name of the data file chosen in the group finder.

@@ -222,7 +222,7 @@ Partial Public Class frm_mdic_tusmain
 420:
          Next i
 430:     gl_sTempUnit = clsFU.INIRead(gl_sIniFileDALSATRO, "Settings", "tempunit", "°C")
-440:     Dim sStabilisation As String = clsFU.INIRead(gl_sIniFileDALSATRO, gl_sIniFileDALSATRO, "stabilisation", "0.2")
+440:     Dim sStabilisation As String = clsFU.INIRead(gl_sIniFileDALSATRO, "Settings", "stabilisation", "0.2")
 450:     sStabilisation = clsConvertDALSATRO.ReplaceDec(sStabilisation, gl_sSeparatorDec)
 460:     gl_dStabilisationTolerance = sStabilisation
 470:     Return True

@@ -52,7 +52,7 @@ Partial Public Class frm_mdic_tusmain
 190:
             Next
 
-200:        Dim sTolerance As String = clsFU.INIRead(gl_sIniFileDALSATRO, gl_sIniFileDALSATRO, "stabilisation", "0.2")
+200:        Dim sTolerance As String = clsFU.INIRead(gl_sIniFileDALSATRO, "settings", "stabilisation", "0.2")
 210:        sTolerance = sTolerance.Replace(".", gl_sSeparatorDec)
 220:        sTolerance = sTolerance.Replace(",", gl_sSeparatorDec)
 230:        gl_dStabilisationTolerance = Convert.ToDouble(sTolerance)

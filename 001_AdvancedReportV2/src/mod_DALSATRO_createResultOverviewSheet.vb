@@ -650,13 +650,15 @@ Module mod_DALSATRO_createResultOverviewSheet
                 ' range at its first sample.
                 dy_ListMeasurementValueChannelTemp = dy_ListMeasurementValueChannel.Find(Function(y) y.ValueMin >= dalsatroResults.TestTemperaturMin)
                 lErrLine = 621
-                ' Set from each channel's second sample before the comparison below. The
-                ' comparison replaces them only for a channel whose in-range time is earlier than
-                ' the earliest seen so far. Index 1 needs at least two samples per channel; fewer
-                ' throws and ends in the catch block.
-                dalsatroResults.sFirstInRangeDate = dy_ListMeasurementValueChannel(1).sDate
-                lErrLine = 622
-                dalsatroResults.sFirstInRangeTime = dy_ListMeasurementValueChannel(1).sTimeEasy
+                ' Set from this channel's second sample only until a channel is found in range (what
+                ' they keep when no channel reaches the band); the comparison below then keeps the
+                ' earliest in-range sample of all channels. Index 1 needs at least two samples per
+                ' channel; fewer throws and ends in the catch block.
+                If dalsatroResults.lFirstInRangeTimeInSec = 99999999999999999 Then
+                    dalsatroResults.sFirstInRangeDate = dy_ListMeasurementValueChannel(1).sDate
+                    lErrLine = 622
+                    dalsatroResults.sFirstInRangeTime = dy_ListMeasurementValueChannel(1).sTimeEasy
+                End If
 
                 lErrLine = 630
                 If IsNothing(dy_ListMeasurementValueChannelTemp) Then
@@ -1274,18 +1276,20 @@ Module mod_DALSATRO_createResultOverviewSheet
             ' Kann zB. NICHT bestehen, wenn erster Wert in dem dy_dalsatroResults.lStabilisationPointTimeInSec bereichn nicht mehr stimmt
             dy_ListMeasurementValueChannelTemp = cls_data.ErsterWertAusserhalbBereichAbZeitpunktInSec(ListMeasurementValueTestTempOut, dalsatroResults.lStabilisationPointTimeInSec, dalsatroResults.TestTemperaturMin, dalsatroResults.TestTemperaturMax)
 
-            ' If the search returns Nothing, this throws. The catch block still stores dalsatroResults
-            ' with the fields filled so far.
-            lErrLine = 2600
-            dalsatroResults.iFirstOutRangeChannel = dy_ListMeasurementValueChannelTemp.Channel
-            lErrLine = 2610
-            dalsatroResults.sFirstOutRangeChannelName = dy_ListMeasurementValueChannelTemp.Channel
-            lErrLine = 2620
-            dalsatroResults.sFirstOutRangeDate = dy_ListMeasurementValueChannelTemp.sDate
-            lErrLine = 2630
-            dalsatroResults.sFirstOutRangeTime = dy_ListMeasurementValueChannelTemp.sTimeEasy
-            lErrLine = 2640
-            dalsatroResults.lFirstOutRangeTimeInSec = dy_ListMeasurementValueChannelTemp.lTimeInSec
+            ' Nothing when no sample leaves the band (the survey passes): the first-out-of-range
+            ' fields then stay empty.
+            If Not IsNothing(dy_ListMeasurementValueChannelTemp) Then
+                lErrLine = 2600
+                dalsatroResults.iFirstOutRangeChannel = dy_ListMeasurementValueChannelTemp.Channel
+                lErrLine = 2610
+                dalsatroResults.sFirstOutRangeChannelName = dy_ListMeasurementValueChannelTemp.Channel
+                lErrLine = 2620
+                dalsatroResults.sFirstOutRangeDate = dy_ListMeasurementValueChannelTemp.sDate
+                lErrLine = 2630
+                dalsatroResults.sFirstOutRangeTime = dy_ListMeasurementValueChannelTemp.sTimeEasy
+                lErrLine = 2640
+                dalsatroResults.lFirstOutRangeTimeInSec = dy_ListMeasurementValueChannelTemp.lTimeInSec
+            End If
 
 
             lErrLine = 2650

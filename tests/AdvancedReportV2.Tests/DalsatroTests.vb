@@ -83,11 +83,10 @@ Public Class DalsatroTests
 
     ''' <summary>
     ''' The reading of a channel in a row (minute): up 10 °C a minute, steady at 100 °C with a small
-    ''' swing from the ninth minute, cooling down again in the last three.
+    ''' swing from the ninth minute to the end (no sample leaves the band: the survey passes).
     ''' </summary>
     Private Shared Function Value(ByVal iRow As Integer, ByVal iChannel As Integer) As Double
         If iRow < 8 Then Return 20 + iRow * 10 + iChannel
-        If iRow >= 57 Then Return 90 - iRow + iChannel
         Return 99.95 + 0.05 * ((iRow + iChannel) Mod 3)
     End Function
 
@@ -159,18 +158,23 @@ Public Class DalsatroTests
             frm.cmb_projects.SelectedIndex = frm.cmb_projects.Items.IndexOf("Oven3")
             Assert.Equal(sTemplate, frm.txt_template.Text)
             frm.cmd_next.PerformClick()
-            ' Step 1: the recorder file, the channels of the group "Load" (1 and 2, not 3), the
-            ' stabilisation point set by hand.
+            ' Step 1: the recorder file, the channels of the group "Load" (1 and 2, not 3; both
+            ' groups ticked give all three), the stabilisation point set by hand.
             oAnswers.FileDialog(sData)
             frm.cmd_datafiles.PerformClick()
             Assert.Equal("S5TDALS01", frm.lst_datafiles.Items(0).SubItems(2).Text)
+            Dim sBothGroups As String = Nothing
             oAnswers.Add(Of frm_channelselection)(Sub(dlg)
                                                      oAnswers.FileDialog(sData)
                                                      dlg.cmd_findgroup.PerformClick()
                                                      dlg.lst_groups.Items(0).Checked = True
+                                                     dlg.lst_groups.Items(1).Checked = True
+                                                     sBothGroups = dlg.txt_GroupChannel.Text
+                                                     dlg.lst_groups.Items(1).Checked = False
                                                      dlg.OK_Button.PerformClick()
                                                  End Sub)
             frm.cmd_channelselection.PerformClick()
+            Assert.Equal("1|2|3|", sBothGroups)
             Assert.Equal("1|2|", frm.txt_GroupChannel.Text)
             frm.cbx_manualtimeset.Checked = True
             frm.cmd_next.PerformClick()
@@ -204,8 +208,10 @@ Public Class DalsatroTests
             Assert.Equal("TC-A", sheets("TEST_DATA2").Cells("B9").Value)
             Assert.Equal(0.5, CDbl(sheets("TEST_DATA2").Cells("E9").Value))
             Assert.Equal("100.5", sheets("CORRECTIONFACTOR").Cells("C10").Value)
-            ' The overview: the maximum of channel 1 and the stabilisation point set by hand.
+            ' The overview: the maximum of channel 1, the first sample in the band (of all
+            ' channels) and the stabilisation point set by hand.
             Assert.Equal(100.05, CDbl(sheets("Overview").Cells("C8").Value), 6)
+            Assert.Equal("2024/03/01 10:08:00 [1]", sheets("Overview").Cells("B13").Value)
             Assert.Equal("2024/03/01 10:20:00", sheets("Overview").Cells("B15").Value)
             ' The data sheet: the readings of channels 1 and 2, corrected by the table.
             Dim data As ExcelWorksheet = sheets("100_DATA")
@@ -227,6 +233,7 @@ Public Class DalsatroTests
     <Fact>
     Public Sub FurnaceTemplatesAreCreatedSavedAndDeletedAndTheWizardOffersThem()
         Dim sTemplate As String = WriteTemplate()
+        Dim bUndo As Boolean
         Dim frm As frm_mdic_tusmain = ShowWizard()
         Try
             ' The wizard's button opens the furnace templates; a new one is named and filled in.
@@ -241,11 +248,18 @@ Public Class DalsatroTests
                                             dlg.txt_uniformity1.Text = "10"
                                             dlg.txt_controllersetpoint1.Text = "245"
                                             dlg.txt_template.Text = sTemplate
+                                            ' An edit enables undo ("Reload") within a tick of its timer.
+                                            Dim dtEnd As Date = Date.Now.AddSeconds(5)
+                                            While Not dlg.tsb_undo.Enabled AndAlso Date.Now < dtEnd
+                                                Application.DoEvents()
+                                            End While
+                                            bUndo = dlg.tsb_undo.Enabled
                                             dlg.tsb_save.PerformClick()
                                             dlg.tsb_close.PerformClick()
                                         End Sub)
             frm.tsb_furnacertemplates.PerformClick()
             oAnswers.AssertAllUsed()
+            Assert.True(bUndo)
             Assert.NotEqual("", ReadIni(gl_sIniFileDALSATRO, "Projects", "Oven7"))
             Assert.Equal("250", ReadIni(gl_sIniFileDALSATRO, "Oven7", "mtxt_temp1"))
             ' The wizard lists it and takes its values.
@@ -279,6 +293,9 @@ Public Class DalsatroTests
     <Fact>
     Public Sub ReportSettingsAreSavedExportedAndImportedAndTheWizardReadsThem()
         Dim sExport As String = Path.Combine(sDir, "exported_DALSATRO.ini")
+        ' The language file the build puts beside the program (the runner's shadow copy of the
+        ' program, where it would be looked for, holds the assemblies only).
+        gl_sLanguageFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "english.lng")
         Dim frm As frm_mdic_tusmain = ShowWizard()
         Try
             frm.tsb_settings.PerformClick()
@@ -288,9 +305,13 @@ Public Class DalsatroTests
             While frmSettings.pancolor.Controls.Count < 48 AndAlso Date.Now < dtEnd
                 Application.DoEvents()
             End While
+            ' Each node of the tree opens its own page, by the page titles of english.lng.
+            frmSettings.trv_projects.SelectedNode = frmSettings.trv_projects.Nodes(4)
+            Assert.Same(frmSettings.tab_5, frmSettings.tab_settings.SelectedTab)
             frmSettings.panel_infos.Controls("txt_fieldtext1").Text = "Customer"
             frmSettings.cmd_colormin.SelectColorRGB(System.Drawing.Color.Green.ToArgb)
             frmSettings.txt_TempUnit.Text = "°F"
+            frmSettings.txt_stabilisation.Text = "0.5"
             frmSettings.tsb_save.PerformClick()
             Assert.Equal("Customer", ReadIni(gl_sIniFileDALSATRO, "settings", "mtxt_fieldtext1"))
             Assert.Equal(System.Drawing.Color.Green.ToArgb.ToString, ReadIni(gl_sIniFileDALSATRO, "settings", "colormin"))
@@ -311,12 +332,14 @@ Public Class DalsatroTests
             oAnswers.MessageBox("No")
             frmSettings.Close()
             oAnswers.AssertAllUsed()
-            ' The wizard takes the texts, unit and colours into the report.
+            ' The wizard takes the texts, unit, stabilisation tolerance and colours into the report.
             frm.fkt_loadSettings()
             Assert.Equal("K", gl_sTempUnit)
+            Assert.Equal(0.5, gl_dStabilisationTolerance)
             Assert.Equal("Site (01)", frm.panel_infos.Controls("lbl_fieldlabel1").Text)
             frm.fkt_ReadReportSettings()
             Assert.Equal(System.Drawing.Color.Green.ToArgb, gl_iColorMin)
+            Assert.Equal(0.5, gl_dStabilisationTolerance)
         Finally
             CloseWizard(frm)
         End Try
