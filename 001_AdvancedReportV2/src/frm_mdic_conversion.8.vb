@@ -187,7 +187,7 @@ Partial Public Class frm_mdic_conversion
             AddLine(tab_5.Text, 60, MyFontStyles.Bold)
             AddLine(lbl_Interval.Text & ": " & cmb_interval.Text, 100, MyFontStyles.Normal)
             AddLine(lbl_weekday.Text & ": " & cmb_weekday.Text, 100, MyFontStyles.Normal)
-            AddLine(lbl_hour.Text & ": " & txt_hour.Value.ToString & "  " & lbl_minute.Text & ": " & txt_minute.Value.ToString, 100, MyFontStyles.Normal)
+            AddLine(lbl_hour.Text & ": " & txt_hour.Text & "  " & lbl_minute.Text & ": " & txt_minute.Text, 100, MyFontStyles.Normal)
 150:
         Catch ex As System.Exception
 160:

@@ -340,14 +340,19 @@ Public Class ConversionEditorTests
     <Fact>
     Public Sub PrintPreviewShowsTheSettingsOfTheProject()
         WriteIni()
+        clsFU.INIWrite(sIni, "P9A", "minute", "40")
+        clsFU.INIWrite(sIni, "P9B", "minute", "45")
         OpenEditor()
+        ' P9B, shown after P9A, prints its own timer as saved.
+        frm.trv_projects.SelectedNode = frm.trv_projects.Nodes(1)
         ' Mono without a printer can't draw the preview itself and says so; that notice and the
         ' preview window are closed, and the document's pages are drawn here instead.
         lstAllowed.Add("No printers are installed.")
         Answer(Function(f) TypeOf f Is PrintPreviewDialog AndAlso Not Application.OpenForms.Cast(Of Form).Any(AddressOf IsMessageBox), Sub(f) f.Close())
         frm.tsb_printpreview.PerformClick()
 
-        Dim sLine As String = frm.lbl_sourcepath.Text & ": " & Path.Combine(sDir, "inA")
+        Assert.Contains(frm.lbl_hour.Text & ": 8  " & frm.lbl_minute.Text & ": 45", Enumerable.Range(1, PScriptLines).Select(Function(r) PrintScript(1, r)))
+        Dim sLine As String = frm.lbl_sourcepath.Text & ": " & Path.Combine(sDir, "inB")
         Dim iRow As Integer = Enumerable.Range(1, PScriptLines).First(Function(r) PrintScript(1, r) = sLine)
         Dim iTop As Integer = CInt(PrintScript(3, iRow))
         Dim lstPages As New List(Of Bitmap)
