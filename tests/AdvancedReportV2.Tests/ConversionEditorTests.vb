@@ -16,11 +16,8 @@ Public Class ConversionEditorTests
     Private ReadOnly sAppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AdvancedReportV2")
     Private ReadOnly sIni As String = Path.Combine(sAppData, "AdvancedReportV2.ini")
     Private ReadOnly sCrc As String = Path.Combine(sAppData, "AdvancedReportV2.crc")
-    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "adv001conv_" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly sIniBackup As String
-    Private ReadOnly sCrcBackup As String
-    Private ReadOnly lLogLength As Long = -1
+    Private ReadOnly oFiles As New ProgramFiles(sIni, sCrc)
     Private ReadOnly lstAnswers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private tmAnswers As Timer
     Private ReadOnly lstAllowed As New List(Of String)
@@ -30,10 +27,6 @@ Public Class ConversionEditorTests
 
     Public Sub New()
         Directory.CreateDirectory(sDir)
-        Directory.CreateDirectory(sAppData)
-        If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
-        If File.Exists(sCrc) Then sCrcBackup = File.ReadAllText(sCrc)
-        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
         File.Delete(sCrc)
         AppStatus.StartFromService = True
     End Sub
@@ -426,16 +419,7 @@ Public Class ConversionEditorTests
         If tmAnswers IsNot Nothing Then tmAnswers.Dispose()
         If frmMain IsNot Nothing Then frmMain.Dispose()
         AppStatus.bLicenceOneProject = False
-        If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
-        If sCrcBackup Is Nothing Then File.Delete(sCrc) Else File.WriteAllText(sCrc, sCrcBackup)
-        ' The program's error log loses what the test added.
-        If lLogLength < 0 Then
-            File.Delete(sLog)
-        ElseIf File.Exists(sLog) Then
-            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-                fs.SetLength(lLogLength)
-            End Using
-        End If
+        oFiles.Dispose()
         Directory.Delete(sDir, True)
         Assert.Empty(lstUnexpected)
     End Sub

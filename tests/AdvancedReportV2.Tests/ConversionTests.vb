@@ -17,29 +17,24 @@ Public Class ConversionTests
     Private ReadOnly sAppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AdvancedReportV2")
     Private ReadOnly sIni As String = Path.Combine(sAppData, "AdvancedReportV2.ini")
     Private ReadOnly sErrorDb As String = Path.Combine(sAppData, "ErrorFileDB.db")
-    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
     Friend ReadOnly sProject As String = "cnv001_" & Guid.NewGuid.ToString("N").Substring(0, 8)
     Friend ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "cnv001_" & Guid.NewGuid.ToString("N"))
     Friend ReadOnly sIn As String = Path.Combine(sDir, "in")
     Friend ReadOnly sOut As String = Path.Combine(sDir, "out")
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
-    Private ReadOnly sIniBackup, sErrorDbBackup As String
+    Private ReadOnly oFiles As New ProgramFiles(sIni, sErrorDb)
     ' Mono's file dialog keeps its last folder (in memory and in these files) and its files; a
     ' last folder that is gone makes the next dialog stop on a message.
     Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
     Private Shared ReadOnly tDialogConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
     Private ReadOnly oLastFolder As Object = tDialogConfig.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
-    Private ReadOnly lLogLength As Long = -1
     Private oProgram As Process
 
     Public Sub New()
         For Each sFolder As String In {sIn, sOut, sDone, sAppData}
             Directory.CreateDirectory(sFolder)
         Next
-        If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
-        If File.Exists(sErrorDb) Then sErrorDbBackup = File.ReadAllText(sErrorDb)
-        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
         Dim sHome As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
         For Each sFile As String In {Path.Combine(sHome, ".mono", "mwf_config"), Path.Combine(sHome, ".recently-used")}
             dicDialogFiles(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
@@ -118,14 +113,6 @@ Public Class ConversionTests
         Return False
     End Function
 
-    Private Function LogAdded() As String
-        If Not File.Exists(sLog) Then Return ""
-        Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), sr As New StreamReader(fs)
-            fs.Seek(Math.Max(lLogLength, 0), SeekOrigin.Begin)
-            Return sr.ReadToEnd
-        End Using
-    End Function
-
     <Theory>
     <InlineData("dx.dev")>
     <InlineData("dxadv.dae")>
@@ -179,7 +166,7 @@ Public Class ConversionTests
     Public Sub AProjectThatDoesNotExistIsReportedAndTheFileKept()
         Dim sFile As String = WriteRecorderFile("noproject.cds")
         RunProgram("/PROJECT:" & sProject & "x ""/SOURCE:" & sFile & """")
-        Dim sLogAdded As String = LogAdded()
+        Dim sLogAdded As String = oFiles.LogAdded()
         Assert.Contains("Reportproject not exist!", sLogAdded)
         Assert.Contains(sProject & "x", sLogAdded)
         Assert.True(File.Exists(sFile))
@@ -293,8 +280,7 @@ Public Class ConversionTests
             oProgram.WaitForExit()
             oProgram.Dispose()
         End If
-        If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
-        If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
+        oFiles.Dispose()
         File.Delete(Path.Combine(sAppData, sProject & "_Sourcefile.db"))
         If oLastFolder Is Nothing Then
             tDialogConfig.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
@@ -304,13 +290,6 @@ Public Class ConversionTests
         For Each kv In dicDialogFiles
             If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
         Next
-        If lLogLength < 0 Then
-            File.Delete(sLog)
-        ElseIf File.Exists(sLog) Then
-            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-                fs.SetLength(lLogLength)
-            End Using
-        End If
         Directory.Delete(sDir, True)
     End Sub
 End Class

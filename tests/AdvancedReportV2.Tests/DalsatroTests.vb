@@ -14,9 +14,7 @@ Public Class DalsatroTests
     Implements IDisposable
 
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "dals_" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly dicBackup As New Dictionary(Of String, String)
-    Private ReadOnly sLog As String
-    Private ReadOnly lLogLength As Long = -1
+    Private ReadOnly oFiles As ProgramFiles
     ' Mono's file dialog keeps its last folder (in memory and in these files) and its files.
     Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
     Private Shared ReadOnly tDialogConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
@@ -28,13 +26,11 @@ Public Class DalsatroTests
         Directory.CreateDirectory(sDir)
         AppStatus.StartFromService = True
         fkt_MainRead()
-        Dim sAppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AdvancedReportV2")
-        sLog = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
-        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
-        For Each sName As String In {"AdvancedReportV2.ini", "AdvancedReportV2_DALSATRO.ini", "Correctionfactor.ini", "lastsettings.ini", "tmpsettings.ini"}
-            Dim sFile As String = Path.Combine(sAppData, sName)
-            dicBackup(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
-            If sName <> "AdvancedReportV2.ini" Then File.Delete(sFile)
+        Dim sAppData As String = ProgramFiles.sAppData
+        Dim sNames() As String = {"AdvancedReportV2.ini", "AdvancedReportV2_DALSATRO.ini", "Correctionfactor.ini", "lastsettings.ini", "tmpsettings.ini"}
+        oFiles = New ProgramFiles(sNames.Select(Function(s) Path.Combine(sAppData, s)).ToArray)
+        For Each sName As String In sNames.Skip(1)
+            File.Delete(Path.Combine(sAppData, sName))
         Next
         Dim sHome As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
         For Each sFile As String In {Path.Combine(sHome, ".mono", "mwf_config"), Path.Combine(sHome, ".recently-used")}
@@ -106,15 +102,6 @@ Public Class DalsatroTests
 
     Private Shared Function ReadIni(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String) As String
         Return clsFU.INIRead(sFile, sSection, sKey, "")
-    End Function
-
-    ''' <summary>What the program wrote to its error log during the test.</summary>
-    Private Function LogAdded() As String
-        If Not File.Exists(sLog) Then Return ""
-        Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), sr As New StreamReader(fs)
-            fs.Seek(Math.Max(lLogLength, 0), SeekOrigin.Begin)
-            Return sr.ReadToEnd
-        End Using
     End Function
 
     ''' <summary>The wizard on its first step, opened by the main window's DALSATRO button.</summary>
@@ -226,7 +213,7 @@ Public Class DalsatroTests
             Assert.Equal(eWorkSheetHidden.Hidden, sheets("100").Hidden)
         End Using
         ' The PDF export reached Excel without an error.
-        Assert.DoesNotContain("fkt_SaveWorksheetAsPDF_DALSATRO", LogAdded())
+        Assert.DoesNotContain("fkt_SaveWorksheetAsPDF_DALSATRO", oFiles.LogAdded())
         Assert.Equal(sReport, ReadIni(gl_sPathAllUserApplication & "lastsettings.ini", "lastsettings", "SavedReport"))
     End Sub
 
@@ -431,7 +418,7 @@ Public Class DalsatroTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         oAnswersMade?.Dispose()
-        For Each kv In dicBackup.Concat(dicDialogFiles)
+        For Each kv In dicDialogFiles
             If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
         Next
         ' A last folder that is gone by now is not given back: it would stop the next dialog.
@@ -440,13 +427,7 @@ Public Class DalsatroTests
         Else
             tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", oLastFolder})
         End If
-        If lLogLength < 0 Then
-            File.Delete(sLog)
-        ElseIf File.Exists(sLog) Then
-            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-                fs.SetLength(lLogLength)
-            End Using
-        End If
+        oFiles.Dispose()
         AppStatus.StartFromService = False
         Directory.Delete(sDir, True)
     End Sub

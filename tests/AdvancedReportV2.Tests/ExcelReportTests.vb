@@ -17,14 +17,12 @@ Public Class ExcelReportTests
     Private ReadOnly sAppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AdvancedReportV2")
     Private ReadOnly sIni As String = Path.Combine(sAppData, "AdvancedReportV2.ini")
     Private ReadOnly sErrorDb As String = Path.Combine(sAppData, "ErrorFileDB.db")
-    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
     Private ReadOnly sProject As String = "xl001_" & Guid.NewGuid.ToString("N").Substring(0, 8)
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "xl001_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly sIn As String = Path.Combine(sDir, "in")
     Private ReadOnly sOut As String = Path.Combine(sDir, "out")
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
-    Private ReadOnly sIniBackup, sErrorDbBackup As String
-    Private ReadOnly lLogLength As Long = -1
+    Private ReadOnly oFiles As New ProgramFiles(sIni, sErrorDb)
     ' Where an Office of this user keeps Excel's trusted locations, and the first key that the test or the program made there.
     Private Const sTrusted As String = "Software\Microsoft\Office\16.0\Excel\Security\Trusted Locations"
     Private sTrustedMade As String
@@ -33,9 +31,6 @@ Public Class ExcelReportTests
         For Each sFolder As String In {sIn, sOut, sDone, sAppData}
             Directory.CreateDirectory(sFolder)
         Next
-        If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
-        If File.Exists(sErrorDb) Then sErrorDbBackup = File.ReadAllText(sErrorDb)
-        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
         AppStatus.StartFromService = True
         fkt_MainRead()
     End Sub
@@ -114,17 +109,9 @@ Public Class ExcelReportTests
     End Sub
 
     Private Sub AssertNoErrorLogged()
-        Dim sLogAdded As String = LogAdded()
+        Dim sLogAdded As String = oFiles.LogAdded()
         Assert.True(sLogAdded = "", sLogAdded)
     End Sub
-
-    Private Function LogAdded() As String
-        If Not File.Exists(sLog) Then Return ""
-        Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), sr As New StreamReader(fs)
-            fs.Seek(Math.Max(lLogLength, 0), SeekOrigin.Begin)
-            Return sr.ReadToEnd
-        End Using
-    End Function
 
     <Theory>
     <InlineData(1, "dx.dev")>
@@ -237,7 +224,7 @@ Public Class ExcelReportTests
         WriteProject(iTargetformat, WriteTemplate("template.xlsx"), "enableprinter1=1", "printer1=EXCEL-PDF-FILE", "printpage=Summary",
                      "enableprinter2=1", "printer2=EXCEL-PDF-FILE 2", "ExcelsourcefileAlEvSeparate=1", "excelsourcefileAlEv=" & Path.Combine(sDir, "template.xlsx"), "targetnameAlEv=_AL_ML")
         Assert.Equal(10, fkt_convertmain(WriteRecorderFile("nopage.cds")))
-        Dim sLogged As String = LogAdded()
+        Dim sLogged As String = oFiles.LogAdded()
         For Each sName As String In {"nopage.xlsx", "nopage_AL_ML.xlsx"}
             Assert.Equal(2, Text.RegularExpressions.Regex.Matches(sLogged, "SaveWorksheetAsPDF.*\r?\nsPathAndFilename.*" & Text.RegularExpressions.Regex.Escape(sName) & "\r?\n").Count)
             Assert.Contains(sName & " [EXCEL-PDF-FILE]", sLogged)
@@ -261,15 +248,7 @@ Public Class ExcelReportTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If sTrustedMade IsNot Nothing Then Registry.CurrentUser.DeleteSubKeyTree(sTrustedMade, False)
-        If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
-        If sErrorDbBackup Is Nothing Then File.Delete(sErrorDb) Else File.WriteAllText(sErrorDb, sErrorDbBackup)
-        If lLogLength < 0 Then
-            File.Delete(sLog)
-        ElseIf File.Exists(sLog) Then
-            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-                fs.SetLength(lLogLength)
-            End Using
-        End If
+        oFiles.Dispose()
         Directory.Delete(sDir, True)
     End Sub
 End Class

@@ -17,9 +17,9 @@ Public Class PrgSettingTests
     Private ReadOnly sCrc As String = Path.Combine(sAppData, "AdvancedReportV2.crc")
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "prg001_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly sService As String = "prg001svc_" & Guid.NewGuid.ToString("N")
-    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
-    Private ReadOnly lLogLength As Long = -1
-    Private ReadOnly dicFiles As New Dictionary(Of String, String)
+    ' Mono's file dialog lists the files it gave in the home folder's .recently-used.
+    Private ReadOnly oFiles As New ProgramFiles(sIni, sCrc, sIni & ".old", Path.Combine(sAppData, "Status.ini"), Path.Combine(sAppData, "AdvancedReportV2_DALSATRO.ini"),
+                                                Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used"))
     Private ReadOnly dicFolders As New Dictionary(Of String, Boolean)
     Private ReadOnly sServiceName As String = gl_sServiceName
     Private ReadOnly sLanguageFile As String
@@ -27,12 +27,6 @@ Public Class PrgSettingTests
 
     Public Sub New()
         Directory.CreateDirectory(sDir)
-        Directory.CreateDirectory(sAppData)
-        ' Mono's file dialog lists the files it gave in the home folder's .recently-used.
-        For Each sFile As String In {sIni, sCrc, sIni & ".old", Path.Combine(sAppData, "Status.ini"), Path.Combine(sAppData, "AdvancedReportV2_DALSATRO.ini"),
-                                     Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used")}
-            dicFiles(sFile) = If(File.Exists(sFile), File.ReadAllText(sFile), Nothing)
-        Next
         ' The folders that the form's check and its button create, from the top down.
         Dim sWin As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows).Replace("\", "/")
         For Each sSys As String In {"/System32", "/SysWOW64"}
@@ -42,7 +36,6 @@ Public Class PrgSettingTests
                 dicFolders(sPath) = Directory.Exists(sPath)
             Next
         Next
-        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
         File.Delete(sCrc)
         File.WriteAllText(sIni, "[Settings]" & vbCrLf & "ErrorCountMAXService=20" & vbCrLf)
         AppStatus.StartFromService = True
@@ -383,9 +376,7 @@ Public Class PrgSettingTests
         AppStatus.PasswordLocked = False
         AppStatus.ExitVerboten = False
         gl_sPassword = ""
-        For Each kv In dicFiles
-            If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
-        Next
+        oFiles.Dispose()
         For Each kv In dicFolders.Reverse
             If kv.Value Then
                 Directory.CreateDirectory(kv.Key)
@@ -395,13 +386,6 @@ Public Class PrgSettingTests
                 File.Delete(kv.Key)
             End If
         Next
-        If lLogLength < 0 Then
-            File.Delete(sLog)
-        ElseIf File.Exists(sLog) Then
-            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-                fs.SetLength(lLogLength)
-            End Using
-        End If
         Directory.Delete(sDir, True)
     End Sub
 End Class

@@ -18,18 +18,11 @@ Public Class StartTests
     Private ReadOnly sCrc As String = Path.Combine(sAppData, "AdvancedReportV2.crc")
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "adv001_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
-    Private ReadOnly sIniBackup As String
-    Private ReadOnly sCrcBackup As String
-    Private ReadOnly sLog As String = Path.Combine(sAppData, "err_" & Date.Now.ToString("yyyyMMdd") & ".txt")
-    Private ReadOnly lLogLength As Long = -1
+    Private ReadOnly oFiles As New ProgramFiles(sIni, sCrc)
     Private oProgram As Process
 
     Public Sub New()
         Directory.CreateDirectory(sDir)
-        Directory.CreateDirectory(sAppData)
-        If File.Exists(sIni) Then sIniBackup = File.ReadAllText(sIni)
-        If File.Exists(sCrc) Then sCrcBackup = File.ReadAllText(sCrc)
-        If File.Exists(sLog) Then lLogLength = New FileInfo(sLog).Length
         File.Delete(sCrc)
         AppStatus.StartFromService = True
     End Sub
@@ -89,15 +82,10 @@ Public Class StartTests
 
     <Fact>
     Public Sub HelpShowsTheUsageAndLogsItOnce()
-        Dim lStart As Long = Math.Max(lLogLength, 0)
         Dim sAdded As String = ""
         StartProgram("/HELP")
         Assert.True(WaitFor(Function()
-                                If Not File.Exists(sLog) Then Return False
-                                Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), sr As New StreamReader(fs)
-                                    fs.Seek(lStart, SeekOrigin.Begin)
-                                    sAdded = sr.ReadToEnd
-                                End Using
+                                sAdded = oFiles.LogAdded()
                                 Return sAdded.Contains("<Filename>                 (")
                             End Function))
         ' The usage waits in its message box.
@@ -211,16 +199,7 @@ Public Class StartTests
             oProgram.WaitForExit()
             oProgram.Dispose()
         End If
-        If sIniBackup Is Nothing Then File.Delete(sIni) Else File.WriteAllText(sIni, sIniBackup)
-        If sCrcBackup Is Nothing Then File.Delete(sCrc) Else File.WriteAllText(sCrc, sCrcBackup)
-        ' The program's error log loses what the test runs added.
-        If lLogLength < 0 Then
-            File.Delete(sLog)
-        ElseIf File.Exists(sLog) Then
-            Using fs As New FileStream(sLog, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
-                fs.SetLength(lLogLength)
-            End Using
-        End If
+        oFiles.Dispose()
         Directory.Delete(sDir, True)
     End Sub
 End Class
