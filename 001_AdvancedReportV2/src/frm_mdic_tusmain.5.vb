@@ -143,7 +143,7 @@ Partial Public Class frm_mdic_tusmain
 560:        cmb_correctionfactor.Items.Clear()
 570:        cmb_correctionfactor.Items.Add(Translate("lastdata", ""))
 580:        Dim lstProjectname As New List(Of String)
-600:        lstProjectname = clsFU.INIReadAllSection(gl_sIniFileDALSATROCorrectionFactor, "Projects")
+600:        If clsFU.FileExists(gl_sIniFileDALSATROCorrectionFactor) Then lstProjectname = clsFU.INIReadAllSection(gl_sIniFileDALSATROCorrectionFactor, "Projects")
 
 610:        Dim tempstring() As String
             ' Each project entry is cut at the first € and only the text before it is listed.

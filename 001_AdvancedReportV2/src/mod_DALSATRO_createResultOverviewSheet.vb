@@ -1531,8 +1531,10 @@ Module mod_DALSATRO_createResultOverviewSheet
                     .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 6, 1 + dy_iTestTemperatur * 3).Value = dalsatroResults.sFirstOutRangeDate & " " & dalsatroResults.sFirstOutRangeTime
 
                     lErrLine = 3310
-                    ' Time from the stabilisation point to the first sample that left the band.
-                    .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 7, 1 + dy_iTestTemperatur * 3).Value = clsConvertDALSATRO.DateDiffEx(CDate(dalsatroResults.sStabilisationPointDate & " " & dalsatroResults.sStabilisationPointTime), CDate(dalsatroResults.sFirstOutRangeDate & " " & dalsatroResults.sFirstOutRangeTime))
+                    ' Time from the stabilisation point to the first sample that left the band, when one did.
+                    If dalsatroResults.sFirstOutRangeDate <> "" Then
+                        .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 7, 1 + dy_iTestTemperatur * 3).Value = clsConvertDALSATRO.DateDiffEx(CDate(dalsatroResults.sStabilisationPointDate & " " & dalsatroResults.sStabilisationPointTime), CDate(dalsatroResults.sFirstOutRangeDate & " " & dalsatroResults.sFirstOutRangeTime))
+                    End If
 
                     lErrLine = 3320
                 End If

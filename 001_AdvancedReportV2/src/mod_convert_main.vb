@@ -515,7 +515,7 @@ Module mod_convert_main
 1790:                           objExcel.Dispose()
 
 1800:                           If iReturn <> 0 Then
-1810:                               sbfktErrormessage.Append(Translate("printfile", "") & sTargetFile & gl_sFileExtStr & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
+1810:                               sbfktErrormessage.Append(Translate("printfile", "") & sTargetFileExt & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
 1820:                               clsLog.Eventlog(sbfktErrormessage, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 1830:                           End If
 
@@ -664,7 +664,7 @@ Module mod_convert_main
 2640:                               objExcel.Dispose()
 
 2650:                               If iReturn <> 0 Then
-2660:                                   sbfktErrormessage.Append(Translate("printfile", "") & sTargetFile & gl_sFileExtStr & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
+2660:                                   sbfktErrormessage.Append(Translate("printfile", "") & sFileAlarmsFull & " [" & gl_sPrinter1 & "] ends with error code " & iReturn.ToString).AppendLine()
 2670:                                   clsLog.Eventlog(sbfktErrormessage, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 2680:                               End If
 

@@ -127,14 +127,11 @@ Public Class DalsatroTests
         Dim sCC1 As String = Path.Combine(sDir, "furnace1.pdl")
         File.WriteAllLines(sCC1, {"EH1,SET,1,1005,1000", "EH2,SET,1,996,1000"})
         Dim sReport As String = Path.Combine(sDir, "survey.xlsx")
-        ' A furnace template (as frm_furnace writes it) and a correction-factor table (as
-        ' frm_calibrationfactor writes it).
+        ' A furnace template (as frm_furnace writes it), with the report settings' Advanced View on.
         WriteIni(gl_sIniFileDALSATRO, "[Projects]", "Oven3=1", "[Oven3]", "measurementcount=1", "mtxt_temp1=100", "mtxt_uniformity1=5",
                  "mtxt_controllersetpoint1=100", "mcbx_recoverytest1=0", "template=" & sTemplate, "configfile=" & sCC1, "defaultdir=" & sDir,
                  "defaulttargetdir=" & sDir, "stabilityperiod=30", "dataperiod=30", "correcteddata=1", "mtxt_fieldtext1=Oven 3", "mcbx_infotextVisible1=1",
-                 "[Settings]", "mtxt_fieldtext1=Furnace", "mcbx_infotextFooterVisible1=1", "SaveAsFileName=$O")
-        WriteIni(gl_sIniFileDALSATROCorrectionFactor, "[Projects]", "TCSet=1", "[TCSet]", "serialnocount=2", "serialno0=TC-A", "serialnoValue_1_0=0.5",
-                 "serialno1=TC-B", "serialnoValue_1_1=-0.3")
+                 "[Settings]", "mtxt_fieldtext1=Furnace", "mcbx_infotextFooterVisible1=1", "SaveAsFileName=$O", "AdvancedView=1")
         ' The group finder's file dialog lists the files of the last conversion project's pattern
         ' first; an earlier test may have left it empty, and Mono's dialog does not come back from
         ' an empty pattern.
@@ -165,8 +162,14 @@ Public Class DalsatroTests
             Assert.Equal("1|2|", frm.txt_GroupChannel.Text)
             frm.cbx_manualtimeset.Checked = True
             frm.cmd_next.PerformClick()
-            ' Step 2: the correction factors of the table TCSet, one serial number a channel.
+            ' Step 2 before any correction table exists: one row a channel all the same.
             Assert.Equal(2, frm.tab_menu.SelectedIndex)
+            Assert.Equal("TC2", frm.panmain.Controls("lbl_tcserialno1")?.Text)
+            ' A correction-factor table (as frm_calibrationfactor writes it); the step's button
+            ' lists it. Its factors, one serial number a channel, correct the report.
+            WriteIni(gl_sIniFileDALSATROCorrectionFactor, "[Projects]", "TCSet=1", "[TCSet]", "serialnocount=2", "serialno0=TC-A", "serialnoValue_1_0=0.5",
+                     "serialno1=TC-B", "serialnoValue_1_1=-0.3")
+            frm.tsp_cmd_2.PerformClick()
             frm.cmb_correctionfactor.SelectedIndex = frm.cmb_correctionfactor.Items.IndexOf("TCSet")
             frm.cmd_next.PerformClick()
             ' Step 3: the report, saved where the save dialog says; the stabilisation point of the
@@ -212,8 +215,10 @@ Public Class DalsatroTests
             Assert.IsType(Of ExcelChartsheet)(sheets("OVERVIEW_GRAPH"))
             Assert.Equal(eWorkSheetHidden.Hidden, sheets("100").Hidden)
         End Using
-        ' The PDF export reached Excel without an error.
+        ' The PDF export reached Excel without an error, and the passing survey's Advanced View
+        ' has no time to the first sample out of the band.
         Assert.DoesNotContain("fkt_SaveWorksheetAsPDF_DALSATRO", oFiles.LogAdded())
+        Assert.DoesNotContain("fkt_CheckResultData", oFiles.LogAdded())
         Assert.Equal(sReport, ReadIni(gl_sPathAllUserApplication & "lastsettings.ini", "lastsettings", "SavedReport"))
     End Sub
 
