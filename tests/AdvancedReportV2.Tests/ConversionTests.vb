@@ -24,11 +24,9 @@ Public Class ConversionTests
     Private ReadOnly sDone As String = Path.Combine(sDir, "done")
     Private ReadOnly sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AdvancedReportV2.exe")
     Private ReadOnly oFiles As New ProgramFiles(sIni, sErrorDb)
-    ' Mono's file dialog keeps its last folder (in memory and in these files) and its files; a
-    ' last folder that is gone makes the next dialog stop on a message.
+    ' Mono's file dialog keeps its last folder and the files it gave in these files.
     Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
-    Private Shared ReadOnly tDialogConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
-    Private ReadOnly oLastFolder As Object = tDialogConfig.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+    Private ReadOnly oDialogFolder As New DialogFolder(sIn)
     Private oProgram As Process
 
     Public Sub New()
@@ -282,11 +280,7 @@ Public Class ConversionTests
         End If
         oFiles.Dispose()
         File.Delete(Path.Combine(sAppData, sProject & "_Sourcefile.db"))
-        If oLastFolder Is Nothing Then
-            tDialogConfig.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
-        Else
-            tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", oLastFolder})
-        End If
+        oDialogFolder.Dispose()
         For Each kv In dicDialogFiles
             If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
         Next

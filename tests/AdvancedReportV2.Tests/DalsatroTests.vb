@@ -15,10 +15,9 @@ Public Class DalsatroTests
 
     Private ReadOnly sDir As String = Path.Combine(Path.GetTempPath(), "dals_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly oFiles As ProgramFiles
-    ' Mono's file dialog keeps its last folder (in memory and in these files) and its files.
+    ' Mono's file dialog keeps its last folder and the files it gave in these files.
     Private ReadOnly dicDialogFiles As New Dictionary(Of String, String)
-    Private Shared ReadOnly tDialogConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
-    Private ReadOnly oLastFolder As Object = tDialogConfig.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+    Private ReadOnly oDialogFolder As New DialogFolder(sDir)
     ''' <summary>Made on the test's own thread, whose message loop runs its timer.</summary>
     Private oAnswersMade As ModalAnswers
 
@@ -426,12 +425,7 @@ Public Class DalsatroTests
         For Each kv In dicDialogFiles
             If kv.Value Is Nothing Then File.Delete(kv.Key) Else File.WriteAllText(kv.Key, kv.Value)
         Next
-        ' A last folder that is gone by now is not given back: it would stop the next dialog.
-        If oLastFolder Is Nothing OrElse Not Directory.Exists(CStr(oLastFolder)) Then
-            tDialogConfig.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
-        Else
-            tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", oLastFolder})
-        End If
+        oDialogFolder.Dispose()
         oFiles.Dispose()
         AppStatus.StartFromService = False
         Directory.Delete(sDir, True)
@@ -470,7 +464,7 @@ Public Class DalsatroTests
         ''' first, as a user would browse there.
         ''' </summary>
         Public Sub FileDialog(ByVal sFile As String)
-            tDialogConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", Path.GetDirectoryName(sFile)})
+            DialogFolder.Open(Path.GetDirectoryName(sFile))
             Add(Function(f) f.GetType.Name = "DialogForm",
                 Sub(f)
                     AllControls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile

@@ -20,6 +20,7 @@ Public Class PrgSettingTests
     ' Mono's file dialog lists the files it gave in the home folder's .recently-used.
     Private ReadOnly oFiles As New ProgramFiles(sIni, sCrc, sIni & ".old", Path.Combine(sAppData, "Status.ini"), Path.Combine(sAppData, "AdvancedReportV2_DALSATRO.ini"),
                                                 Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used"))
+    Private ReadOnly oDialogFolder As New DialogFolder(sDir)
     Private ReadOnly dicFolders As New Dictionary(Of String, Boolean)
     Private ReadOnly sServiceName As String = gl_sServiceName
     Private ReadOnly sLanguageFile As String
@@ -386,6 +387,7 @@ Public Class PrgSettingTests
                 File.Delete(kv.Key)
             End If
         Next
+        oDialogFolder.Dispose()
         Directory.Delete(sDir, True)
     End Sub
 End Class

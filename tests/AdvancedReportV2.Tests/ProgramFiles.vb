@@ -40,3 +40,32 @@ Friend Class ProgramFiles
         End If
     End Sub
 End Class
+
+''' <summary>
+''' Mono's file dialog opens in the folder it used last (kept in memory, and written to
+''' ~/.mono/mwf_config when the program ends) and stops on a message when that folder is gone, as
+''' an earlier run's is. A test's dialogs open in the folder given here (or to Open, as a user
+''' browses there); Dispose gives the old folder back while it still exists.
+''' </summary>
+Friend Class DialogFolder
+    Implements IDisposable
+
+    Private Shared ReadOnly tConfig As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+    Private ReadOnly oLastFolder As Object = tConfig.GetMethod("GetValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+
+    Friend Sub New(ByVal sFolder As String)
+        Open(sFolder)
+    End Sub
+
+    Friend Shared Sub Open(ByVal sFolder As String)
+        tConfig.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", sFolder})
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If oLastFolder Is Nothing OrElse Not Directory.Exists(CStr(oLastFolder)) Then
+            tConfig.GetMethod("RemoveClassValue").Invoke(Nothing, {"FileDialog", "LastFolder"})
+        Else
+            Open(CStr(oLastFolder))
+        End If
+    End Sub
+End Class
