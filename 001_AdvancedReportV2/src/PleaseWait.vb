@@ -8,6 +8,7 @@ Public Class PleaseWait
 
     Private waitSplash As Form
     Private waitLocation As Point
+    Private handleReady As New ManualResetEvent(False)
 
     ''' <summary>
     ''' Pops up a "Please Wait" message with the specified location.
@@ -35,8 +36,10 @@ Public Class PleaseWait
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         ' Close must run on the thread that owns the window, so it is marshalled there. Invoke
-        ' needs the form's handle to exist, so Dispose must come after the splash is shown.
+        ' needs the form's handle to exist, so Dispose waits until the splash thread has created it.
+        Me.handleReady.WaitOne()
         Me.waitSplash.Invoke(New MethodInvoker(AddressOf Me.stopThread))
+        Me.handleReady.Close()
     End Sub
 
     Private Sub stopThread()
@@ -57,7 +60,10 @@ Public Class PleaseWait
             End If
             ' Keeps the splash above the caller's window while that window is busy.
             .TopMost = True
+            ' Create the window handle on this thread so Dispose can marshal to it.
+            Dim createdHandle As IntPtr = .Handle
         End With
+        Me.handleReady.Set()
         'Once this method is setup, simply run the form
         Application.Run(Me.waitSplash)
     End Sub
