@@ -16,7 +16,7 @@ Public Class cls_DALSATRO_ControlArrayUtils
         Dim tempIndex As Short
         Dim ctlArr As New ArrayList
         Dim allControls As ArrayList
-        Dim controlType As Type
+        Dim controlType As Type = GetType(Control)
 
         allControls = GatherAllControls(frm)
 
