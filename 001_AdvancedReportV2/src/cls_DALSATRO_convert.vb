@@ -197,7 +197,7 @@ Public Class cls_DALSATRO_convert
 			'get first part of split array and fill with leading zeros
 			Dim sVorKommaZahlen As String = String.Format("{0:D" & iVorkommazahlen.ToString & "}", Convert.ToInt32(sSplit(0)))
 			'Get the original string together with leading zero in vorkommazahlen
-			sValue = sVorKommaZahlen & "," & sSplit(1)
+			sValue = sVorKommaZahlen & If(sSplit.Length > 1, sCommaSeparator & sSplit(1), "")
 
 		End If
 		Return sValue
