@@ -55,8 +55,8 @@ Public Class cls_FileUtilities
     Private Declare Function PlaySound Lib "winmm.dll" _
            Alias "PlaySound" _
            (ByVal pszSound() As Byte, _
-             ByVal hMod As Short, _
-             ByVal fdwSound As Long) _
+             ByVal hMod As IntPtr, _
+             ByVal fdwSound As Integer) _
              As Boolean
 
     ' Virtual-Key Codes  
@@ -128,7 +128,7 @@ Public Class cls_FileUtilities
 
     Public Function ReadLine(ByVal mfile As String, ByVal line As Integer) As String
         Try
-            Dim contents As String() = My.Computer.FileSystem.ReadAllText(mfile, System.Text.Encoding.Default).Split(vbNewLine)
+            Dim contents As String() = My.Computer.FileSystem.ReadAllText(mfile, System.Text.Encoding.Default).Split(New String() {vbNewLine}, StringSplitOptions.None)
             If line > 0 Then 'read from beginning
                 ReadLine = contents(line - 1)
             ElseIf line < 0 Then     'read from end
@@ -239,11 +239,12 @@ Public Class cls_FileUtilities
                 ObjSender.backcolor = Color.LightCoral
             End If
         End If
+        Return System.IO.File.Exists(ObjSender.text)
     End Function
 
     Public Function GetFileExtension(ByVal mPath As String) As String
         Dim m_file As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(mPath)
-        Dim m_ext As String = m_file.Extension.Substring(1, m_file.Extension.Length - 1)
+        Dim m_ext As String = m_file.Extension.TrimStart("."c)
         Return m_ext
     End Function
 
@@ -435,7 +436,7 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function FolderNameOnly(ByVal mPath As String) As String
-        Return GetPathOnly(System.IO.Path.GetDirectoryName(mPath))
+        Return GetPathOnly(RemoveBackSlash(mPath))
     End Function
 
     Public Function AddBackSlash(ByVal mPath As String) As String
@@ -784,8 +785,9 @@ Public Class cls_FileUtilities
                                                 .Select(Function(file) file.FullName).ToArray
 
             For Each sfile As String In files
+                Dim dLastWrite As Date = File.GetLastWriteTime(sfile)
 140:            bDelete = DeleteFile(sfile, True)
-150:            dy_ListDeletedFiles.Add(sfile & vbTab & File.GetLastWriteTime(sfile) & vbTab & "Delete:" & bDelete.ToString)
+150:            dy_ListDeletedFiles.Add(sfile & vbTab & dLastWrite & vbTab & "Delete:" & bDelete.ToString)
 160:
             Next
 170:
@@ -833,6 +835,9 @@ Public Class cls_FileUtilities
         Dim bm2 As New Bitmap(bmData.Width, bmData.Height, bmData.Stride, Imaging.PixelFormat.Format32bppArgb, bmData.Scan0)
 
         g.DrawImage(bm2, New Rectangle(0, 0, bm.Width, bm.Height), 0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, ia)
+        bm2.Dispose()
+        bm.UnlockBits(bmData)
+        bm.Dispose()
     End Sub
 
     Public Sub FitImageToPicturebox(ByVal mImage As Image, ByVal Pic As PictureBox, ByVal WH As Integer)
@@ -945,7 +950,7 @@ Public Class cls_FileUtilities
         Dim myStream As Stream = myAssembly.GetManifestResourceStream(ResFileName)
         Dim ByteArray(myStream.Length - 1) As Byte
         myStream.Read(ByteArray, 0, myStream.Length)
-        PlaySound(ByteArray, 0, 5 Or 8192 Or 2 Or 16)
+        PlaySound(ByteArray, IntPtr.Zero, 5 Or 8192 Or 2 Or 16)
         myStream.Close()
     End Sub
 
@@ -1009,7 +1014,7 @@ Public Class cls_FileUtilities
 
     Public Function CompareHashes(ByVal mHash1() As Byte, ByVal mHash2() As Byte) As Boolean
         Dim Ascii As Encoding = Encoding.ASCII
-        Return Ascii.GetString(mHash1).Equals(Ascii.GetString(mHash2))
+        Return BitConverter.ToString(mHash1).Equals(BitConverter.ToString(mHash2))
     End Function
 
     Public Function MakeBase64(ByVal Text As String) As String
@@ -1119,12 +1124,16 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function AreStringArraysIdentical(ByVal Array1() As String, ByVal Array2() As String) As Boolean
-        Return Join(Array1) = Join(Array2)
+        If Array1.Length <> Array2.Length Then Return False
+        For i As Integer = 0 To Array1.Length - 1
+            If Array1(i) <> Array2(i) Then Return False
+        Next
+        Return True
     End Function
 
     Public Function VersionString() As String
         Dim VersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly.Location)
-        Return (VersionInfo.FileMajorPart & "." & VersionInfo.FileMinorPart & "." & VersionInfo.FileBuildPart.ToString.Substring(0, 1) & "." & VersionInfo.FilePrivatePart.ToString.Substring(0, 1))
+        Return (VersionInfo.FileMajorPart & "." & VersionInfo.FileMinorPart & "." & VersionInfo.FileBuildPart & "." & VersionInfo.FilePrivatePart)
     End Function
 
     Public Sub INIWrite(ByVal FileName As String, ByVal Section As String, ByVal Key As String, ByVal Text As String)
@@ -1182,8 +1191,8 @@ Public Class cls_FileUtilities
                         If iis.Length > 1 Then
                             isx = (isx & iis(1))
                             Dim i As Integer
-                            For i = 2 To (iis.Length - 2)
-                                isx = (isx & iis(i) & AssignChar)
+                            For i = 2 To (iis.Length - 1)
+                                isx = (isx & AssignChar & iis(i))
                             Next i
                         End If
                         Me.IniData.Add(isx)
@@ -1291,9 +1300,13 @@ Public Class cls_FileUtilities
         Dim li As Integer = -1
         If FindWhat.Length > 0 Then
             Do
-                li = LV.FindString(FindWhat, li)
+                If WholeItemText Then
+                    li = LV.FindStringExact(FindWhat, li)
+                Else
+                    li = LV.FindString(FindWhat, li)
+                End If
                 If li = -1 Then Exit Do
-            Loop Until li = -1
+            Loop Until li <> -1
         End If
         Return li
     End Function
@@ -1363,16 +1376,17 @@ Public Class cls_FileUtilities
     End Function
 
     Public Sub SaveSerializedObject(ByVal mPath As String, ByVal obj As Object)
+        Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Dim buffer As New MemoryStream()
+        formatter.Serialize(buffer, obj)
         If (File.Exists(mPath) = True) Then DeleteFile(mPath)
 
-        Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
         Dim stream As New System.IO.FileStream(mPath, FileMode.Create, FileAccess.ReadWrite)
         Try
-            formatter.Serialize(stream, obj)
-        Catch ex As Exception
-
+            buffer.WriteTo(stream)
+        Finally
+            stream.Close()
         End Try
-        stream.Close()
     End Sub
 
     Public Function StripTerminator(ByVal mString As String) As String
@@ -1386,7 +1400,7 @@ Public Class cls_FileUtilities
 
     Public Function RandomNumber(ByVal [Max] As Double, ByVal min As Double)
         Randomize()
-        Return CInt((([Max] - min) + 1) * Rnd() + min)
+        Return CInt(Int((([Max] - min) + 1) * Rnd() + min))
     End Function
 
     Public Function PlainBoboIt(ByVal ToBobo As String) As String
