@@ -72,7 +72,10 @@ Public Class cls_MessageWindowDialog
             AddHandler _tmrAnimation.Tick, AddressOf OnTimer
         End If
 
-        Return Me.Show(Owner, _vData)
+        Dim _vResult As MessageWindowResult = Me.Show(Owner, _vData)
+        _tmrAnimation.Enabled = False
+        RemoveHandler _tmrAnimation.Tick, AddressOf OnTimer
+        Return _vResult
 
     End Function
 
@@ -80,7 +83,7 @@ Public Class cls_MessageWindowDialog
         ' Starts at 0, so if TaskDialog never sets it, GetResult returns None.
         Dim Result As Int32
 
-        TaskDialog(System.IntPtr.Zero, System.IntPtr.Zero, Data.WindowTitle, Data.Instruction, Data.MessageContent, CInt(Data.Buttons), CInt(Data.Icon), Result)
+        TaskDialog(Owner, System.IntPtr.Zero, Data.WindowTitle, Data.Instruction, Data.MessageContent, CInt(Data.Buttons), CInt(Data.Icon), Result)
         Return GetResult(Result)
     End Function
 
