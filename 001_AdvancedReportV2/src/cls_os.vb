@@ -52,7 +52,7 @@ Public Class cls_os
                 Case 5
                     sOS = IIf(vers.Minor = 0, "Win2000", "WinXP")
                 Case 6
-                    sOS = IIf(vers.Minor = 1, "Win7", "WinXP")
+                    sOS = IIf(vers.Minor = 0, "WinVista", IIf(vers.Minor = 1, "Win7", IIf(vers.Minor = 2, "Win8", "Win8.1")))
             End Select
 
         ElseIf (v.Platform = PlatformID.Win32Windows) Then
