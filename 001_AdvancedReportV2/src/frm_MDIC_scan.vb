@@ -15,7 +15,7 @@ Public Class frm_mdic_scan
     Private ttp As New ToolTip
     ''' <summary>
     ''' Shared by the tooltip handlers of both list boxes, and -1 means no item yet. The text is set
-    ''' again only when the hovered index differs from the last one.
+    ''' again only when it differs from the text of the hovered item.
     ''' </summary>
     Private LastIndex As Integer = -1
 
@@ -295,10 +295,11 @@ Public Class frm_mdic_scan
 
         Try
 20:         Dim dy_sKey As String = trv_projects.SelectedNode.Text.Trim
+            Dim bProjectChanged As Boolean = (dy_sKey <> lbl_projectname.Text)
 31:         lbl_projectname.Text = dy_sKey
             ' Changing the project discards files queued for the previous one.
             fkt_ReadConversionElement(dy_sKey)
-            lst_filesin.Items.Clear()
+            If bProjectChanged Then lst_filesin.Items.Clear()
             cmd_fileselect.Enabled = True
 
         Catch ex As Exception
@@ -371,7 +372,7 @@ Public Class frm_mdic_scan
     End Sub
 
     ''' <summary>
-    ''' The tooltip is set only when the hovered item changes, so it is not reset while the mouse
+    ''' The tooltip is set only when its text differs from the hovered item, so it is not reset while the mouse
     ''' moves within one item.
     ''' </summary>
     Private Sub lst_fileinfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lst_fileinfo.MouseMove
@@ -385,7 +386,7 @@ Public Class frm_mdic_scan
         End With
 
         If iIndex <> -1 Then
-            If LastIndex <> iIndex Then
+            If ttp.GetToolTip(lst_fileinfo) <> lst_fileinfo.Items(iIndex).ToString Then
                 Dim st As String = lst_fileinfo.Items(iIndex).ToString
                 ttp.SetToolTip(lst_fileinfo, st)
                 LastIndex = iIndex
@@ -414,7 +415,7 @@ Public Class frm_mdic_scan
         End With
 
         If iIndex <> -1 Then
-            If LastIndex <> iIndex Then
+            If ttp.GetToolTip(lst_status) <> lst_status.Items(iIndex).ToString Then
                 Dim st As String = lst_status.Items(iIndex).ToString
                 ttp.SetToolTip(lst_status, st)
                 LastIndex = iIndex
