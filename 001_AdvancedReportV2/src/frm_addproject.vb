@@ -33,6 +33,9 @@ Public Class frm_addproject
 
     Private Sub txt_projectname_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_projectname.KeyPress
         If e.KeyChar = ChrW(13) Then
+            If fkt_ProjectNameExist(txt_projectname.Text) Then
+                Exit Sub
+            End If
 
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
