@@ -36,7 +36,10 @@ Public Class frm_calibrationfactor
                 Case MsgBoxResult.Yes
                     ' Saves under the project currently shown. No closes without saving.
                     Dim lsProjectname As String = lbl_projectname.Text
-                    fkt_SaveConversionElement(lsProjectname)
+                    If Not fkt_SaveConversionElement(lsProjectname) Then
+                        e.Cancel = True
+                        Exit Sub
+                    End If
                     gl_bSettingsChange = False
                 Case MsgBoxResult.Cancel
                     ' Keeps the form open with the edits still in the grid.
@@ -316,6 +319,7 @@ Public Class frm_calibrationfactor
             Else
                 frm.Dispose()
                 lErl = 250
+                Return False
             End If
 
 
@@ -390,7 +394,7 @@ Public Class frm_calibrationfactor
                         lErl = 50
                         ' lbl_projectname still holds the previous project here, so the edits are
                         ' saved under the project they belong to.
-                        fkt_SaveConversionElement(lbl_projectname.Text)
+                        If Not fkt_SaveConversionElement(lbl_projectname.Text) Then Exit Try
                         lErl = 60
                         dy_bFurnacerSettingsChange = False
                         lErl = 70
@@ -538,9 +542,10 @@ Public Class frm_calibrationfactor
             lsbError.Append("ProjectName:>" & sProjectName & "<").AppendLine()
             lsbError.Append(ex.ToString()).AppendLine()
             clsLog.Eventlog(lsbError, EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Return False
         End Try
         lErl = 200
-        ' Errors are only logged. Callers get True either way.
+        ' Errors are logged and give False. Callers get True only when the save succeeded.
         Return True
     End Function
 
