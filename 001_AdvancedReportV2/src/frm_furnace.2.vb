@@ -202,8 +202,8 @@ Partial Public Class frm_furnace
             iErrLine = 570
 
         Catch ex As Exception
+            sbPara.Append("Error line: " & iErrLine).AppendLine()
             iErrLine = 580
-            sbPara.Append("Error line: " & Err.Erl).AppendLine()
             iErrLine = 590
             sbPara.Append(ex.ToString).AppendLine()
             iErrLine = 600
@@ -260,6 +260,7 @@ Partial Public Class frm_furnace
             iErrLine = 120
             For iCounter = 1 To mcbx_infotextVisible.Length - 1
                 iErrLine = 130
+                RemoveHandler mcbx_infotextVisible(iCounter).CheckedChanged, AddressOf mcbx_infotextVisible1_CheckedChanged
                 AddHandler mcbx_infotextVisible(iCounter).CheckedChanged, AddressOf mcbx_infotextVisible1_CheckedChanged
                 iErrLine = 140
             Next
@@ -267,6 +268,7 @@ Partial Public Class frm_furnace
             iErrLine = 150
             For iCounter = 1 To mtxt_fieldtext.Length - 1
                 iErrLine = 160
+                RemoveHandler mtxt_fieldtext(iCounter).TextChanged, AddressOf mtxt_fieldtext_TextChanged
                 AddHandler mtxt_fieldtext(iCounter).TextChanged, AddressOf mtxt_fieldtext_TextChanged
                 iErrLine = 170
             Next
@@ -398,7 +400,7 @@ Partial Public Class frm_furnace
             dy_bFurnacerSettingsChange = False
 
         Catch ex As Exception
-            sbPara.Append("Error line: " & Err.Erl).AppendLine()
+            sbPara.Append("Error line: " & iErrLine).AppendLine()
             sbPara.Append(ex.ToString).AppendLine()
             clsLog.Eventlog(sbPara, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
         End Try
@@ -428,6 +430,7 @@ Partial Public Class frm_furnace
             iErrLine = 50
             Dim sProjektList As New List(Of String)
             Dim sProjekt As String
+            Dim bResult As Boolean = True
 
             iErrLine = 60
             iErrLine = 70
@@ -443,9 +446,9 @@ Partial Public Class frm_furnace
                 sProjektList = clsFU.INIReadAllSection(gl_sIniFileDALSATRO, "Projects")
                 iErrLine = 130
                 If sProjektList.Count = 0 Then
-                    ' An empty Projects section returns here. This happens before the field
-                    ' options are read and before the change flag is cleared.
-                    Return False
+                    ' An empty Projects section still lets the field options load; the method
+                    ' then returns False.
+                    bResult = False
                 End If
                 iErrLine = 140
                 For Each sProjekt In sProjektList
@@ -491,10 +494,10 @@ Partial Public Class frm_furnace
             'set project to unchanged
             dy_bFurnacerSettingsChange = False
             iErrLine = 320
-            Return True
+            Return bResult
         Catch ex As Exception
+            sbPara.Append("Error line: " & iErrLine).AppendLine()
             iErrLine = 340
-            sbPara.Append("Error line: " & Err.Erl).AppendLine()
             iErrLine = 350
             sbPara.Append(ex.ToString).AppendLine()
             iErrLine = 360
