@@ -58,12 +58,12 @@ Partial Public Class frm_furnace
         Dim sNewProjectname As String = txt_projectname.Text.Trim
         ' The name is passed ByRef, so after OK it holds what the user typed in the dialog.
         If fkt_addProject(sNewProjectname) = True Then
+            tsb_undo.Enabled = True
+            fkt_selectprojekt(sNewProjectname, "*lastdata")
             txt_projectname.Text = sNewProjectname
             ' fkt_save writes under lbl_projectname.Text, so the label must hold the new name
             ' before the save.
             lbl_projectname.Text = sNewProjectname
-            tsb_undo.Enabled = True
-            fkt_selectprojekt(sNewProjectname, "*lastdata")
             ' If lastsettings.ini does not exist, the read returns before changing any field. The
             ' save then stores the form's current values under the new name.
             fkt_save()
@@ -113,6 +113,7 @@ Partial Public Class frm_furnace
 310:            Me.pic_warning5.Visible = True
             Else
                 frm_addprojectDlg.Dispose()
+                Return False
 320:        End If
 330:    Catch ex As Exception
 340:        sb.Append("Error line: " & Err.Erl).AppendLine()
@@ -183,7 +184,9 @@ Partial Public Class frm_furnace
             ' The project is loaded by the node's Name, but the label shows sName. The label is
             ' set after the load because the load also writes to the label.
             fkt_selectprojekt(dg.Name, "")
-            Me.lbl_projectname.Text = dg.sName
+            If Not dy_bFurnacerSettingsChange Then
+                Me.lbl_projectname.Text = dg.sName
+            End If
 
         Catch ex As Exception
             sb.Append("Error line: " & Err.Erl).AppendLine()
@@ -243,16 +246,20 @@ Partial Public Class frm_furnace
     End Sub
     ''' <summary>
     ''' Writes the form under the label's name and reloads the settings. It then reselects the
-    ''' project by searching node Name keys at every tree level. A node whose Name equals the label
-    ''' text must exist. Setting SelectedNode raises AfterSelect when the selection changes, and
+    ''' project by searching node Name keys at every tree level, when a node whose Name equals the
+    ''' label text exists. Setting SelectedNode raises AfterSelect when the selection changes, and
     ''' that reloads the project from the INI. Always returns True.
     ''' </summary>
     Public Function fkt_save() As Boolean
         Dim sProjectname As String = Me.lbl_projectname.Text
         If fkt_SaveConversionElement(sProjectname) Then
             fkt_loadSettings()
-            Dim nodes() As TreeNode = Me.trv_projects.Nodes.Find(sProjectname, True)
-            trv_projects.SelectedNode = nodes(0)
+            If sProjectname.Length > 0 Then
+                Dim nodes() As TreeNode = Me.trv_projects.Nodes.Find(sProjectname, True)
+                If nodes.Length > 0 Then
+                    trv_projects.SelectedNode = nodes(0)
+                End If
+            End If
             gl_bChangeSettingsInForm = True
         End If
         Return True
@@ -303,6 +310,7 @@ Partial Public Class frm_furnace
             sb.Append("ProjectName:>" & sProjectName & "<").AppendLine()
             sb.Append(ex.ToString()).AppendLine()
             clsLog.Eventlog(sb, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Return False
         End Try
 310:    Return True
 
