@@ -112,6 +112,7 @@ Partial Public Class frm_furnace
 
                         ' gl_sFileInfo is read as a two-column table, so Length / 2 is the row
                         ' count: 10 rows × 2 columns = 20 elements, and the loop runs 0 to 9.
+                        dy_sGroups = ""
                         For dy_iErrorLine = 0 To (gl_sFileInfo.Length / 2) - 1
                             ' Only the first row keyed "sGroupName" is used; the loop stops there.
                             If gl_sFileInfo(dy_iErrorLine, 0) = "sGroupName" Then
