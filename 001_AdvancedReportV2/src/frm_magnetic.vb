@@ -77,9 +77,9 @@ Public Class frm_magnetic
         Me.Update()
 
         With CurrentPosition
-            ' e.X and e.Y are relative to the control that got the press.
-            .X = e.X
-            .Y = e.Y
+            ' The offset is taken from the form's corner, whichever control got the press.
+            .X = System.Windows.Forms.Cursor.Position.X - Me.Left
+            .Y = System.Windows.Forms.Cursor.Position.Y - Me.Top
         End With
     End Sub
 
