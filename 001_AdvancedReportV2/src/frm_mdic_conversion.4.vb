@@ -78,8 +78,8 @@ Partial Public Class frm_mdic_conversion
             gl_bSettingsChange = False
             intStepNo = 240
         Catch ex As Exception
+            sb.Append("Error line: " & intStepNo).AppendLine()
             intStepNo = 250
-            sb.Append("Error line: " & Err.Erl).AppendLine()
             intStepNo = 260
             sb.Append(ex.ToString).AppendLine()
             intStepNo = 270
