@@ -523,7 +523,7 @@ Partial Public Class frm_mdic_conversion
 840:
                         cmb_printer2.Items.Add("EXCEL-PDF-FILE")
 850:
-                        cmb_printer1.Text = "EXCEL-PDF-FILE"
+                        cmb_printer2.Text = "EXCEL-PDF-FILE"
 860:
                     End If
 870:
@@ -796,12 +796,12 @@ Partial Public Class frm_mdic_conversion
         ' target C:\Data\Out. InStr compares case-sensitively here, and an empty source counts as
         ' contained because InStr returns 1 for an empty search string. The check runs only after
         ' this dialog, not when the path is typed.
-        If txt_targetpath.Text.Length > 0 And (InStr(txt_targetpath.Text, txt_sourcepath.Text) > 0 Or InStr(txt_sourcepath.Text, txt_targetpath.Text) > 0) Then
+        If txt_targetpath.Text.Length > 0 And (InStr(txt_targetpath.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, txt_sourcepath.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0 Or InStr(txt_sourcepath.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, txt_targetpath.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0) Then
             txt_sourcepath.BackColor = Color.LightCoral
-            txt_targetpathsourcefile.BackColor = Color.LightCoral
+            txt_targetpath.BackColor = Color.LightCoral
         Else
             txt_sourcepath.BackColor = Color.White
-            txt_targetpathsourcefile.BackColor = Color.White
+            txt_targetpath.BackColor = Color.White
         End If
     End Sub
 
