@@ -42,6 +42,7 @@ Partial Public Class frm_mdic_conversion
 
             lngPos = 90
             dlgResult = pprtDlg.ShowDialog
+            pprtDlg.Dispose()
 
             lngPos = 100
             If dlgResult = DialogResult.OK Then
@@ -63,9 +64,9 @@ Partial Public Class frm_mdic_conversion
 
             lngPos = 170
         Catch exc As Exception
-            lngPos = 180
+            strbMsg.Append("Error line: " & lngPos).AppendLine()
 
-            strbMsg.Append("Error line: " & Err.Erl()).AppendLine()
+            lngPos = 180
 
             lngPos = 190
             strbMsg.Append(exc.ToString()).AppendLine()
