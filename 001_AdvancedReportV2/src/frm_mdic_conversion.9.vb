@@ -149,7 +149,7 @@ Partial Public Class frm_mdic_conversion
         sVarName = sVarName.Trim()
         ' The entry is appended, not substituted, so picking several entries builds up the name.
         txt_targetnameAlEv.Text = txt_targetnameAlEv.Text & sVarName
-        cmb_targetnameAlEv.SelectedItem = 0
+        cmb_targetnameAlEv.SelectedIndex = -1
 
         gl_bSettingsChange = True
 
@@ -164,7 +164,7 @@ Partial Public Class frm_mdic_conversion
         ' Appended like the target name, so path parts can be chained.
         txt_targetpath.Text = txt_targetpath.Text & sVarName
 
-        cmb_targetpath.SelectedItem = 0
+        cmb_targetpath.SelectedIndex = -1
 
         gl_bSettingsChange = True
 
@@ -179,7 +179,7 @@ Partial Public Class frm_mdic_conversion
         ' Appended like the target name, so path parts can be chained.
         txt_targetpathsourcefile.Text = txt_targetpathsourcefile.Text & sVarName
 
-        cmb_targetpathsourcefile.SelectedItem = 0
+        cmb_targetpathsourcefile.SelectedIndex = -1
 
         gl_bSettingsChange = True
 
@@ -254,7 +254,7 @@ Partial Public Class frm_mdic_conversion
         txt_targetnamebinfile.Text = txt_targetnamebinfile.Text & sVarName
 
 
-        cmb_targetnamebinfile.SelectedItem = 0
+        cmb_targetnamebinfile.SelectedIndex = -1
 
         gl_bSettingsChange = True
 
