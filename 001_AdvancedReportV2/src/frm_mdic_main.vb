@@ -41,18 +41,20 @@ Public Class frm_mdic_main
     End Sub
 
     Private Sub lbl_whatsnew_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lbl_whatsnew.LinkClicked
-        Dim frm As New frm_info
+        Using frm As New frm_info
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
         Else
 
         End If
+        End Using
     End Sub
 
     Private Sub pic_info_Click(sender As Object, e As EventArgs) Handles pic_info.Click
-        Dim frm As New frm_info
+        Using frm As New frm_info
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
         Else
 
         End If
+        End Using
     End Sub
 End Class
