@@ -421,7 +421,7 @@ Partial Public Class frm_mdic_tusmain
 
 
     Private Sub cmd_channelselection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd_channelselection.Click
-        Dim newform As frm_channelselection = New frm_channelselection
+        Using newform As frm_channelselection = New frm_channelselection
         With newform
             .txt_channelsexclude.Text = Me.txt_channelsexclude.Text
             .txt_GroupChannel.Text = Me.txt_GroupChannel.Text
@@ -431,6 +431,7 @@ Partial Public Class frm_mdic_tusmain
                 Me.txt_GroupChannel.Text = .txt_GroupChannel.Text
             End If
         End With
+        End Using
     End Sub
 
 
