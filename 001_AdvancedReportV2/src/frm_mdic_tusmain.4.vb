@@ -68,9 +68,10 @@ Partial Public Class frm_mdic_tusmain
 200:                        gl_iRecorderType = eu_RecorderType.GX
 210:
 
-                        ' Unknown extensions leave gl_sFileInfo and gl_iRecorderType as they were,
-                        ' and the loop below reads that array.
+                        ' Unknown extensions get an empty gl_sFileInfo and leave gl_iRecorderType as
+                        ' it was, so the loop below reads no rows.
                         Case Else
+                            ReDim gl_sFileInfo(-1, 1)
 220:
 
                     End Select
@@ -141,11 +142,11 @@ Partial Public Class frm_mdic_tusmain
                                 ' long form for HexML								: "0.2s"
                                 ' so store always short form eg "5" internal value
                                 Dim sFilter As String = fkt_StrFilter(gl_sFileInfo(i, 1), "0123456789-+.,", True)
-                                ' Convert.ToDecimal parses with the current culture, so whether
-                                ' "," or "." counts as the decimal separator depends on the
-                                ' machine. A value that does not parse throws; the Catch logs it
+                                ' Convert.ToDecimal parses with the invariant culture, so "."
+                                ' counts as the decimal separator on every machine. A value that
+                                ' does not parse throws; the Catch logs it
                                 ' and the file is not added to the list.
-                                gl_iSampleRate = Convert.ToDecimal(sFilter)
+                                gl_iSampleRate = Convert.ToDecimal(sFilter, System.Globalization.CultureInfo.InvariantCulture)
 
 430:
 
