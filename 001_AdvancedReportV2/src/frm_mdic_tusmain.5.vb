@@ -41,8 +41,8 @@ Partial Public Class frm_mdic_tusmain
         Dim j, objCount01 As Integer
 10:     Dim sBuilder As New StringBuilder
 20:     sBuilder.Append("frm_main.fkt_correctionfactor").AppendLine()
-        ' These hold the counts from before gl_iChannelCount is reset below, and they size the
-        ' dy_txt_Temp grid.
+        ' These hold the counts from before gl_iChannelCount is reset below. intTempCount sets the
+        ' temperature columns of the dy_txt_Temp grid.
         Dim intChannelCount, intTempCount As Integer
 30:     intChannelCount = gl_iChannelCount
 40:     intTempCount = gl_iTempCount
@@ -169,7 +169,7 @@ Partial Public Class frm_mdic_tusmain
             End If '2nd time running
 
 740:        gl_iChannelCount = gl_sArrChannelListTagName.Length
-50:         ReDim dy_txt_Temp(intChannelCount, intTempCount)
+50:         ReDim dy_txt_Temp(gl_iChannelCount, intTempCount)
 750:        With panmain
 760:            .SuspendLayout()
 770:            .Controls.Clear()
@@ -330,6 +330,7 @@ Partial Public Class frm_mdic_tusmain
             fm_add.Dispose()
             strfieldvalue = fm_add.txt_projectname.Text
         Else
+            fm_add.Dispose()
             Exit Sub
         End If
 
