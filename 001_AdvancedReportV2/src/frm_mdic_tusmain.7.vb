@@ -3,8 +3,8 @@ Partial Public Class frm_mdic_tusmain
 
     ''' <summary>
     ''' Runs the whole report: settings, footer, file name, grouping, optional correction, workbook
-    ''' sheets, save and PDF export. It always returns True, and failures are only written to the
-    ''' log. Item(0) of gl_ListRecorderData and of gl_ListTestTemperatur is read, so both need at
+    ''' sheets, save and PDF export. It returns True on success and False after a failure, which is
+    ''' written to the log. Item(0) of gl_ListRecorderData and of gl_ListTestTemperatur is read, so both need at
     ''' least one entry, or the run stops in the Catch.
     ''' </summary>
     Private Function fkt_createReport() As Boolean
@@ -13,6 +13,9 @@ Partial Public Class frm_mdic_tusmain
         ' leaves no entry from here.
         Dim sbuilder As System.Text.StringBuilder
         Dim iIndex As Integer
+        Dim xapp As Microsoft.Office.Interop.Excel.Application
+        Dim xwb As Microsoft.Office.Interop.Excel.Workbook
+        Dim xsheet As Microsoft.Office.Interop.Excel.Worksheet
 
 10:     sbuilder = New System.Text.StringBuilder
 
@@ -97,26 +100,19 @@ Partial Public Class frm_mdic_tusmain
             End If
 
             ' open excel value
-            Dim procExcelA As Integer
-            ' The new instance's ID is taken as the sum of all Excel process IDs after the start
-            ' minus the sum before it. This is exact only when one Excel process appears and none
-            ' ends in between. For example, IDs 1200 and 3400 before and 1200, 3400 and 5120 after
-            ' give 5120.
-            Dim procExcelC As Integer
+            ' The new instance's ID is the Excel process ID found after the start that was not there
+            ' before it, whatever other Excel processes start or end in between. For example, IDs
+            ' 1200 and 3400 before and 3400 and 5120 after give 5120.
+            Dim procExcelIdsBefore As New List(Of Integer)
             Dim procExcelDiff As Integer
 
-490:        procExcelA = 0
-500:        procExcelC = 0
 510:        For Each item As System.Diagnostics.Process In System.Diagnostics.Process.GetProcessesByName("Excel")
-520:            procExcelA = procExcelA + item.Id
+520:            procExcelIdsBefore.Add(item.Id)
 530:
             Next
 
             ' One Excel instance serves every sheet builder below, and the cleanup block after the
-            ' PDF export quits it.
-            Dim xapp As Microsoft.Office.Interop.Excel.Application
-            Dim xwb As Microsoft.Office.Interop.Excel.Workbook
-            Dim xsheet As Microsoft.Office.Interop.Excel.Worksheet
+            ' PDF export, or the Catch after a failure, quits it.
 
 540:        xapp = New Microsoft.Office.Interop.Excel.Application
 550:
@@ -125,11 +121,10 @@ Partial Public Class frm_mdic_tusmain
 570:        gl_sFileExtStr = fkt_GetExcelFileFormat(xapp, xwb, xsheet, gl_sExcelsourcefile, gl_bRunExcelMacro)
 
 580:        For Each item As System.Diagnostics.Process In System.Diagnostics.Process.GetProcessesByName("Excel")
-590:            procExcelC = procExcelC + item.Id
+590:            If Not procExcelIdsBefore.Contains(item.Id) Then procExcelDiff = item.Id
 600:
             Next
 
-610:        procExcelDiff = procExcelC - procExcelA
 620:        gl_iExcelProcID = procExcelDiff
 
 630:        sbuilder.Append("Excel started with ProgID: " & gl_iExcelProcID.ToString).AppendLine()
@@ -323,6 +318,20 @@ Partial Public Class frm_mdic_tusmain
 1850:       sbuilder.Append("Error line: " & Err.Erl).AppendLine()
 1860:       sbuilder.Append(ex.ToString).AppendLine()
 1870:       clsLog.Eventlog(sbuilder, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+            If Not IsNothing(xapp) Then
+                Try
+                    xapp.DisplayAlerts = False
+                    xapp.Quit()
+                Catch
+                End Try
+                Try
+                    If Not IsNothing(xsheet) Then sub_ReleaseExcelObject(xsheet)
+                    If Not IsNothing(xwb) Then sub_ReleaseExcelObject(xwb)
+                    sub_ReleaseExcelObject(xapp)
+                Catch
+                End Try
+            End If
+            Return False
 1880:
         Finally
 1890:

@@ -53,6 +53,7 @@ Public Class Application
     Public Property Visible As Boolean
     Public Property ScreenUpdating As Boolean = True
     Public Property EnableEvents As Boolean = True
+    Public Property DisplayAlerts As Boolean = True
     Public Property CutCopyMode As Object = False
 
     Public ReadOnly Property Version As String

@@ -1,6 +1,6 @@
 ' Stand-in for NetOffice's Excel library (NetOffice.ExcelApi), which is not to be had. Excel is not
 ' on this machine: these classes are the Excel stand-in of stubs/ExcelInterop under NetOffice's
-' names, with the few members that only NetOffice has (Dispose, DisplayAlerts, write password,
+' names, with the few members that only NetOffice has (Dispose, write password,
 ' the sheet's Comments). Workbooks are read and written through EPPlus as there.
 Imports System.Globalization
 Imports OfficeOpenXml
@@ -29,8 +29,6 @@ Namespace NetOffice.ExcelApi
     Public Class Application
         Inherits Microsoft.Office.Interop.Excel.Application
         Implements IDisposable
-
-        Public Property DisplayAlerts As Boolean = True
 
         Public Shadows ReadOnly Property ActiveWorkbook As Workbook
             Get
