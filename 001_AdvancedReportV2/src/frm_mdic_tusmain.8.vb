@@ -98,8 +98,8 @@ Partial Public Class frm_mdic_tusmain
             x = 210
             For i = 0 To gl_iChannelCount - 1
                 x = 220
-                ' The extension picks the reader for the file format. With an unmatched extension
-                ' no reader runs, and iChannelSerialNo keeps its previous value.
+                ' The extension picks the reader for the file format. An unmatched extension
+                ' throws, which is logged and makes the function return False.
                 Select Case UCase(sFilenameExtension)
                     Case "DEV", "DDS"
                         yAdvData.cDXGetChDataInfo(grp_ErrorCode, dy_sFilename, i, iChannelSerialNo, sChannelUnit, sChannelString, sChannelType, iChannelNumbers, iChannelDigits, iOutput, dScale, dOffset, iQuantCounts, iQuantReserve, iStatisticAverage, iStatisticStDev)
@@ -122,6 +122,7 @@ Partial Public Class frm_mdic_tusmain
                         x = 270
                     Case Else
                         x = 280
+                        Throw New Exception("Unsupported data file extension: " & sFilenameExtension)
                 End Select
                 x = 290
                 gl_sArrChannelList(i) = iChannelSerialNo.ToString
@@ -380,10 +381,11 @@ Partial Public Class frm_mdic_tusmain
             errText.Append(" gl_iTempCount/x:>" & gl_iTempCount.ToString & "/" & x1.ToString & "<").AppendLine()
             errText.Append(ex.ToString).AppendLine()
             clsLog.Eventlog(errText, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Return False
         End Try
         x = 500
-        ' True is returned even after the Catch has run, so a failed save shows up only in the
-        ' event log.
+        ' True is returned only when every write succeeded; a failed save returns False and is
+        ' logged.
         Return True
     End Function
 #End Region
