@@ -115,6 +115,9 @@ Partial Public Class frm_mdic_tusmain
 110:        With panel_infos
 120:            .SuspendLayout()
                 'löschen
+                For k As Integer = .Controls.Count - 1 To 0 Step -1
+                    .Controls(k).Dispose()
+                Next k
 130:            .Controls.Clear()
 140:
             End With
