@@ -168,7 +168,7 @@ Partial Public Class frm_settings
         ' Flags both folders when one path contains the other, e.g. "C:\Data" and "C:\Data\Out".
         ' With InStr, an empty source path counts as found, so an empty source with a set target
         ' is flagged too. The check also runs when the dialog was cancelled.
-        If Me.txt_defaulttargetdir.Text.Length > 0 And (InStr(Me.txt_defaulttargetdir.Text, Me.txt_defaultdir.Text) > 0 Or InStr(Me.txt_defaultdir.Text, Me.txt_defaulttargetdir.Text) > 0) Then
+        If Me.txt_defaulttargetdir.Text.Length > 0 And (InStr(Me.txt_defaulttargetdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, Me.txt_defaultdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0 Or InStr(Me.txt_defaultdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, Me.txt_defaulttargetdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0) Then
             Me.txt_defaultdir.BackColor = System.Drawing.Color.LightCoral
             Me.txt_defaulttargetdir.BackColor = System.Drawing.Color.LightCoral
         Else
@@ -184,7 +184,7 @@ Partial Public Class frm_settings
         End If
         ' Same containment check as for the source folder, kept in both handlers so either change
         ' refreshes the colours.
-        If Me.txt_defaulttargetdir.Text.Length > 0 And (InStr(Me.txt_defaulttargetdir.Text, Me.txt_defaultdir.Text) > 0 Or InStr(Me.txt_defaultdir.Text, Me.txt_defaulttargetdir.Text) > 0) Then
+        If Me.txt_defaulttargetdir.Text.Length > 0 And (InStr(Me.txt_defaulttargetdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, Me.txt_defaultdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0 Or InStr(Me.txt_defaultdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, Me.txt_defaulttargetdir.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0) Then
             Me.txt_defaultdir.BackColor = System.Drawing.Color.LightCoral
             Me.txt_defaulttargetdir.BackColor = System.Drawing.Color.LightCoral
         Else
@@ -211,7 +211,7 @@ Partial Public Class frm_settings
         ' This appends and never replaces, so choosing the same entry twice adds it twice.
         Me.txt_SaveAsFileName.Text += sClass
 
-        Me.cmb_SaveAsFileName.SelectedItem = 0
+        Me.cmb_SaveAsFileName.SelectedIndex = -1
 
         gl_bSettingsChange = True
     End Sub
