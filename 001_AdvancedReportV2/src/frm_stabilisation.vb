@@ -120,7 +120,7 @@ Partial Public Class frm_stabilisation
                 Case Else
             End Select
 
-            OpenDocument(gl_sDefaultviewer, sFile)
+            OpenDocument(sFile, FSxml)
 
 
         End If
