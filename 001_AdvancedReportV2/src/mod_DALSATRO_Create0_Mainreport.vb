@@ -250,7 +250,7 @@ Module mod_DALSATRO_Create0_Mainreport
                 MEasurementTimeEndItem = ListMeasurementValueTemp.FindLast(Function(y) y.ValueMin > dblTempMin And y.ValueMin < dblTempMax)
 
 
-                If Not IsNothing(MEasurementTimeEndItem) Or iCountTestTemp = 0 Then
+                If Not IsNothing(MEasurementTimeEndItem) Then
 
                     Select Case iCountTestTemp
 
@@ -408,8 +408,8 @@ Module mod_DALSATRO_Create0_Mainreport
 
 
 390:
-                ' If no end reading is found for an index above 0, its list is neither cleared nor
-                ' refilled and keeps its earlier contents, and nothing is removed, so those
+                ' If no end reading is found for an index above 0, its list is cleared and left
+                ' empty, and nothing is removed, so those
                 ' readings pass down to the next lower level.
                 If Not IsNothing(MeasurementTimeEndItem) Or iCountTestTemp = 0 Then
 
@@ -471,7 +471,7 @@ Module mod_DALSATRO_Create0_Mainreport
 600:
                             gl_ListMeasurementValueTestTemp6.Clear()
 610:
-                            gl_ListMeasurementValueTestTemp6 = ListMeasurementValueTemp.FindAll(Function(c) c.lTimeInSec >= (MeasurementTimeEndItem.lTimeInSec - 1))
+                            gl_ListMeasurementValueTestTemp6 = ListMeasurementValueTemp.FindAll(Function(c) c.lTimeInSec > MeasurementTimeEndItem.lTimeInSec - 1)
 620:
                             ListMeasurementValueTemp.RemoveAll(Function(c) c.lTimeInSec > MeasurementTimeEndItem.lTimeInSec - 1)
 630:
@@ -523,6 +523,20 @@ Module mod_DALSATRO_Create0_Mainreport
 860:
                             ListMeasurementValueTemp.RemoveAll(Function(c) c.lTimeInSec > MeasurementTimeEndItem.lTimeInSec - 1)
 870:
+                    End Select
+                Else
+                    Select Case iCountTestTemp
+                        Case 1 : gl_ListMeasurementValueTestTemp2.Clear()
+                        Case 2 : gl_ListMeasurementValueTestTemp3.Clear()
+                        Case 3 : gl_ListMeasurementValueTestTemp4.Clear()
+                        Case 4 : gl_ListMeasurementValueTestTemp5.Clear()
+                        Case 5 : gl_ListMeasurementValueTestTemp6.Clear()
+                        Case 6 : gl_ListMeasurementValueTestTemp7.Clear()
+                        Case 7 : gl_ListMeasurementValueTestTemp8.Clear()
+                        Case 8 : gl_ListMeasurementValueTestTemp9.Clear()
+                        Case 9 : gl_ListMeasurementValueTestTemp10.Clear()
+                        Case 10 : gl_ListMeasurementValueTestTemp11.Clear()
+                        Case 11 : gl_ListMeasurementValueTestTemp12.Clear()
                     End Select
 880:
                 End If
