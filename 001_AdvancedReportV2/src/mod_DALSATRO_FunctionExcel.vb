@@ -275,7 +275,7 @@ Module mod_DALSATRO_FunctionExcel
 
 150:                For Each name In xlObj.ActiveWorkbook.Names
 160:                    iW = InStr(1, xlObj.ActiveWorkbook.Names.Item(name.name).Value, "!")
-170:                    sSheetnamecheck = Mid(xlObj.ActiveWorkbook.Names.Item(name.name).Value, 2, iW - 2)
+170:                    sSheetnamecheck = If(iW > 1, Mid(xlObj.ActiveWorkbook.Names.Item(name.name).Value, 2, iW - 2), "")
 180:                    If Left(sSheetnamecheck, 1) = "'" Then sSheetnamecheck = Mid(sSheetnamecheck, 2, Len(sSheetnamecheck) - 2)
 190:                    If sSheetnamecheck = sSheetname Then
                             ' we need to use the name not the value, because value is not clear on same sheetname
@@ -372,7 +372,7 @@ Module mod_DALSATRO_FunctionExcel
                 ' the text as written in the reference.
                 sSheetnamecheck = Mid(sNameValue, 2, iW - 2)
 
-                If sSheetnamecheck = sSourceSheet Then
+                If iW > 0 AndAlso sSheetnamecheck = sSourceSheet Then
                     sCellname = Mid(sNameValue, iW + 1, Len(sNameValue) - iW)
                     ' With destination "EU" and name "Q5_C1_CC1" this gives "XEUQ5_C1_CC1".
                     sTargetCellname = "X" & Trim(sDestinationSheet) & sIntCellname
