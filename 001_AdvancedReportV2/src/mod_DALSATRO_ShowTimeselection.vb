@@ -13,7 +13,7 @@ Module mod_DALSATRO_ShowTimeselection
         '==========================================================================
         sMsgFailed.Append("mod_ShowTimeselection.fkt_ShowTimeselection").AppendLine()
         Try
-            Dim frm_auswahl As New frm_stabilisation
+            Using frm_auswahl As New frm_stabilisation
 
             ' An empty preset falls back to the period start. Because the argument is ByRef, the
             ' caller's variable keeps that fallback after the call.
@@ -56,6 +56,7 @@ Module mod_DALSATRO_ShowTimeselection
                 fkt_lststatus(" >> sStabDate sStabTime = " + sStabDate + " " + sStabTime, True)
 
             End With
+            End Using
         Catch ex As Exception
             ' Err.Erl gives 0 here because this procedure has no numbered lines.
             sMsgFailed.Append("Error line: " & Err.Erl).AppendLine()
