@@ -170,7 +170,10 @@ Module mod_DALSATRO_create1_1_FirstSheet
                     iError = 530
                 End If
                 iError = 540
-                ExcelApp.ActiveWorkbook.SaveAs(gl_sTargetname, Excel.XlFileFormat.xlWorkbookNormal)
+                Dim iSaveFormat As Excel.XlFileFormat = Excel.XlFileFormat.xlWorkbookNormal
+                If UCase(gl_sTargetname).EndsWith(".XLSX") Then iSaveFormat = Excel.XlFileFormat.xlOpenXMLWorkbook
+                If UCase(gl_sTargetname).EndsWith(".XLSM") Then iSaveFormat = Excel.XlFileFormat.xlOpenXMLWorkbookMacroEnabled
+                ExcelApp.ActiveWorkbook.SaveAs(gl_sTargetname, iSaveFormat)
                 iError = 550
                 Wait(5000)
 
@@ -303,33 +306,33 @@ Module mod_DALSATRO_create1_1_FirstSheet
             sub_format(ExcelApp, ExcelWBk, ExcelWS)
             iError = 1010
             ' This needs at least one recorder entry, otherwise Item(0) throws and the rest of the
-            ' page is skipped. Start and end are both taken from TimeStart, of the first and last
-            ' entry respectively. The date part is parsed with gl_CultureOriginal, the time part
+            ' page is skipped. Start is taken from TimeStart of the first entry, end from TimeEnd
+            ' of the last entry. The date part is parsed with gl_CultureOriginal, the time part
             ' with the current culture.
             gl_sFileStartDate = System.Convert.ToDateTime(gl_ListRecorderData.Item(0).TimeStart, gl_CultureOriginal).ToShortDateString
             iError = 1020
             gl_sFileStartTime = CType(gl_ListRecorderData.Item(0).TimeStart, Date).ToLongTimeString
             iError = 1030
-            gl_sFileEndDate = System.Convert.ToDateTime(gl_ListRecorderData.Item(iRecorderCount - 1).TimeStart, gl_CultureOriginal).ToShortDateString
+            gl_sFileEndDate = System.Convert.ToDateTime(gl_ListRecorderData.Item(iRecorderCount - 1).TimeEnd, gl_CultureOriginal).ToShortDateString
             iError = 1040
-            gl_sFileEndTime = CType(gl_ListRecorderData.Item(iRecorderCount - 1).TimeStart, Date).ToLongTimeString
+            gl_sFileEndTime = CType(gl_ListRecorderData.Item(iRecorderCount - 1).TimeEnd, Date).ToLongTimeString
             iError = 1050
             '************************************************************************
             iError = 1060
             ' The loop runs 0 To iRecorderCount inclusive, covering the header row plus one row
-            ' per recorder. Each row gets four 3-column merges starting at iExcelC+4. With iExcelC
-            ' = 1 these are columns 5-7, 8-10, 11-13 and 14-16.
+            ' per recorder. Each row gets four 3-column merges starting at iExcelC+5. With iExcelC
+            ' = 1 these are columns 6-8, 9-11, 12-14 and 15-17.
             For iRLoop = 0 To iRecorderCount
                 iError = 1070
                 iOffset = iRLoop
                 iError = 1080
-                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 4), conn.Cells(iTableR + iOffset, iExcelC + 6)).MergeCells = True
+                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 5), conn.Cells(iTableR + iOffset, iExcelC + 7)).MergeCells = True
                 iError = 1090
-                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 7), conn.Cells(iTableR + iOffset, iExcelC + 9)).MergeCells = True
+                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 8), conn.Cells(iTableR + iOffset, iExcelC + 10)).MergeCells = True
                 iError = 1100
-                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 10), conn.Cells(iTableR + iOffset, iExcelC + 12)).MergeCells = True
+                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 11), conn.Cells(iTableR + iOffset, iExcelC + 13)).MergeCells = True
                 iError = 1110
-                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 13), conn.Cells(iTableR + iOffset, iExcelC + 15)).MergeCells = True
+                conn.Range(conn.Cells(iTableR + iOffset, iExcelC + 14), conn.Cells(iTableR + iOffset, iExcelC + 16)).MergeCells = True
                 iError = 1120
 
             Next
