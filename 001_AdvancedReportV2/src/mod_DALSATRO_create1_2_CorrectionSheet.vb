@@ -68,7 +68,7 @@ Module mod_DALSATRO_create1_2_CorrectionSheet
             iErrLine = 160
             xl.ActiveCell.Offset(0, 0).Font.Size = 14
             iErrLine = 170
-            xl.Range(xl.Cells(iApp_Row, iApp_Col), xl.Cells(iApp_Row + 1, iApp_Col + 6)).MergeCells = True
+            xl.Range(xl.Cells(iApp_Row + 1, iApp_Col), xl.Cells(iApp_Row + 1, iApp_Col + 6)).MergeCells = True
             iErrLine = 180
             xl.ActiveCell.Offset(1, 0).Value = Translate("nodata", "No data defined.")
             iErrLine = 190
@@ -206,7 +206,7 @@ Module mod_DALSATRO_create1_2_CorrectionSheet
                     ' Value column j is filled only when gl_iTempCount exceeds j, mirroring the
                     ' headings above, so that every heading has a value under it.
                     xl.ActiveCell.Offset(iRow, 4).Value = gl_ArrayCorretionData(iRow, 0)
-                    xl.ActiveCell.Offset(iRow, 4).NumberFormat = "0.0"
+                    xl.ActiveCell.Offset(iRow, 4).NumberFormat = "0.00"
 
 
                     'Zweite Temperatur
@@ -320,8 +320,8 @@ Module mod_DALSATRO_create1_2_CorrectionSheet
             iErrLine = 800
 
         Catch ex As Exception
+            sbErrTxt.Append("Error line: " & iErrLine).AppendLine()
             iErrLine = 810
-            sbErrTxt.Append("Error line: " & Err.Erl).AppendLine()
             iErrLine = 820
             sbErrTxt.Append(ex.ToString).AppendLine()
             iErrLine = 830
