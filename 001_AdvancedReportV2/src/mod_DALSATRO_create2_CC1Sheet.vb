@@ -122,7 +122,7 @@ Module mod_DALSATRO_create2_CC1Sheet
                         iOffsetX = 300
                         Dim clscc1 As New cls_ListCC1Data
                         iOffsetX = 310
-                        Dim reader As New IO.StreamReader(gl_sCC1ConfigFile)
+                        Using reader As New IO.StreamReader(gl_sCC1ConfigFile)
                         iOffsetX = 320
                         Dim strCurrentLine As String = ""
 
@@ -171,6 +171,7 @@ Module mod_DALSATRO_create2_CC1Sheet
                             iOffsetX = 490
                         End While
                         reader.Close()
+                        End Using
                         iOffsetX = 500
                     End If
 
@@ -314,8 +315,8 @@ Module mod_DALSATRO_create2_CC1Sheet
             iOffsetX = 1040
         Catch ex As Exception
 
+            strActLogLine.Append("Error line: " & iOffsetX).AppendLine()
             iOffsetX = 1050
-            strActLogLine.Append("Error line: " & Err.Erl).AppendLine()
 
             iOffsetX = 1060
             strActLogLine.Append(ex.ToString()).AppendLine()
