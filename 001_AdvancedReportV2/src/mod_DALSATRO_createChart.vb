@@ -209,7 +209,7 @@ Module mod_DALSATRO_createChart
 1310:
                 End If
 
-1320:               Dim dy_first As DateTime = Convert.ToDateTime(newArrayList(1, 1) + " " + newArrayList(1, 2))
+1320:               Dim dy_first As DateTime = Convert.ToDateTime(newArrayList(0, 1) + " " + newArrayList(0, 2))
 1330:               Dim dy_last As DateTime = Convert.ToDateTime(newArrayList(dy_endrowcount - 1, 1) + " " + newArrayList(dy_endrowcount - 1, 2))
 1340:               .Range("A6").Select()
 1350:
@@ -258,7 +258,7 @@ Module mod_DALSATRO_createChart
                 Dim dy_strChartSeriesYValue As String
 
 1540:               dy_strGrenze_x = .Sheets(dy_sTempShow).Cells(2, 8).AddressLocal
-1550:               dy_strGrenze_y = .Sheets(dy_sTempShow).Cells(dy_endrowcount, 8).AddressLocal
+1550:               dy_strGrenze_y = .Sheets(dy_sTempShow).Cells(dy_endrowcount + 1, 8).AddressLocal
 1560:               dy_strChartSeriesXValue = "='" & dy_sTempShow & "'!" & dy_strGrenze_x & ":" & dy_strGrenze_y   '= date/time vom ersten Channel
 1570:
 1580:
@@ -272,7 +272,7 @@ Module mod_DALSATRO_createChart
 1600:                   dy_strChartSeriesName = .Sheets(dy_sTempShow).Cells(1, x + 10).AddressLocal    'headers = TagName von Channel
 1610:                   dy_strChartSeriesName = "='" & dy_sTempShow & "'!" & dy_strChartSeriesName
 1620:                   dy_strGrenze_x2 = .Sheets(dy_sTempShow).Cells(2, x + 10).AddressLocal
-1630:                   dy_strGrenze_y2 = .Sheets(dy_sTempShow).Cells(dy_endrowcount, x + 10).AddressLocal
+1630:                   dy_strGrenze_y2 = .Sheets(dy_sTempShow).Cells(dy_endrowcount + 1, x + 10).AddressLocal
 1640:                   dy_strChartSeriesYValue = "='" & dy_sTempShow & "'!" & dy_strGrenze_x2 & ":" & dy_strGrenze_y2
 1650:
                     ' The sheet name is quoted in these formulas because it is the
