@@ -172,24 +172,25 @@ Module mod_DALSATRO_createoverviewchart
                         iErl = 520
                         _XBeg = .Sheets(dy_Temperatur).Cells(2, 8).AddressLocal
                         iErl = 530
-                        _XEnd = .Sheets(dy_Temperatur).Cells(dy_Sample, 8).AddressLocal
+                        _XEnd = .Sheets(dy_Temperatur).Cells(dy_Sample + 1, 8).AddressLocal
                         'Datum Werte
                         iErl = 540
                         ' _YValue holds the time stamps from column H and becomes the X values.
-                        ' _YTmp holds the channel column. Both cover rows 2 through dy_Sample, so
-                        ' row 1 is left out. The sheet name is quoted so names with spaces or
+                        ' _YTmp holds the channel column. Both cover rows 2 through dy_Sample + 1,
+                        ' so row 1 is left out. The sheet name is quoted so names with spaces or
                         ' signs still resolve.
                         _YValue = "='" & dy_Temperatur & "'!" & _XBeg & ":" & _XEnd
 
                         iErl = 550
                         _YBeg = .Sheets(dy_Temperatur).Cells(2, dy_Length + 13).AddressLocal
                         iErl = 560
-                        _YEnd = .Sheets(dy_Temperatur).Cells(dy_Sample, dy_Length + 13).AddressLocal
+                        _YEnd = .Sheets(dy_Temperatur).Cells(dy_Sample + 1, dy_Length + 13).AddressLocal
                         'Test Daten
                         iErl = 570
                         _YTmp = "='" & dy_Temperatur & "'!" & _YBeg & ":" & _YEnd
                         iErl = 580
                         dy_iCol = dy_iCol + 1
+                        dy_chartname = _XValue
                         iErl = 590
                         With .ActiveChart.SeriesCollection.NewSeries
                             iErl = 600
@@ -246,7 +247,7 @@ Module mod_DALSATRO_createoverviewchart
                 ' last one. The cell values are read as OLE date serials.
                 _MinimumScale = .Sheets(gl_sTemperaturen(0)).Range("H2")._Default
                 iErl = 820
-                _MaximumScale = .Sheets(gl_sTemperaturen(dy_iTestCount - 1)).Range("H" & CStr(gl_iScansProTemperatur(dy_iTestCount - 1)))._Default
+                _MaximumScale = .Sheets(gl_sTemperaturen(dy_iTestCount - 1)).Range("H" & CStr(gl_iScansProTemperatur(dy_iTestCount - 1) + 1))._Default
                 iErl = 830
 
                 'Automatische Skalierung bei der X-Achse
@@ -406,8 +407,8 @@ Module mod_DALSATRO_createoverviewchart
 
 
         Catch ex As Exception
+            sBuilder.Append("Error line: " & CStr(iErl)).AppendLine()
             iErl = 1460
-            sBuilder.Append("Error line: " & CStr(Err.Erl)).AppendLine()
             iErl = 1470
             sBuilder.Append(ex.ToString).AppendLine()
             iErl = 1480
