@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Text.RegularExpressions
 
 Module mod_DALSATRO_function
@@ -20,7 +21,11 @@ Module mod_DALSATRO_function
                 End If
             Next
         Else
-            result = Regex.Replace(text, "[\" & Chars & "]", "")
+            If Chars = "" Then
+                result = text
+            Else
+                result = Regex.Replace(text, "[" & String.Concat(Chars.Select(Function(c) "\u" & AscW(c).ToString("X4"))) & "]", "")
+            End If
         End If
 
         Return result
