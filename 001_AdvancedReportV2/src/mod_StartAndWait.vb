@@ -13,8 +13,8 @@ Module mod_StartAndWait
 
 	''' <summary>
 	''' Returns the program's exit code. It returns 0 when iWaitforExitMSec is 0 or less, since
-	''' there is no wait. It returns 1 on timeout or exception, which looks the same as a program
-	''' that exits with 1.
+	''' there is no wait, or when Start attached no new process (a running viewer took the document).
+	''' It returns 1 on timeout or exception, which looks the same as a program that exits with 1.
 	''' </summary>
 	Function fkt_startandwait(ByVal sFilename As String, Optional ByVal sArguments As String = "", Optional ByVal iWaitforExitMSec As Integer = 0, Optional ByVal sUserName As String = "", Optional ByVal sPassword As String = "", Optional ByVal sDomain As String = "") As Integer
 
@@ -84,17 +84,17 @@ Module mod_StartAndWait
 			End If
 
 310:
-			If clsFU.GetFileExtension(sFilename) <> "exe" Then
+			If clsFU.GetFileExtension(sFilename) <> "exe" And Not (sUserName.Length > 0 And sPassword.Length > 0) Then
 320:
 				dy_oExterneAnwendung.StartInfo.UseShellExecute = True
 330:
 			End If
 
 340:
-			dy_oExterneAnwendung.Start()
+			Dim bStarted As Boolean = dy_oExterneAnwendung.Start()
 
 350:
-			If iWaitforExitMSec > 0 Then
+			If bStarted And iWaitforExitMSec > 0 Then
 360:
 				If dy_oExterneAnwendung.WaitForExit(iWaitforExitMSec) Then
 370:
@@ -146,6 +146,7 @@ Module mod_StartAndWait
 
 530:
 						p.Start()
+						p.Dispose()
 540:
 
 					End If
@@ -192,8 +193,8 @@ Module mod_StartAndWait
 
 	''' <summary>
 	''' Starts a Process the caller prepared; the parameter hides the module field. For non-exe
-	''' targets, UseShellExecute is switched on in the caller's own StartInfo. Timeout handling and
-	''' return values match the first overload.
+	''' targets without a user name, UseShellExecute is switched on in the caller's own StartInfo.
+	''' Timeout handling and return values match the first overload.
 	''' </summary>
 	Function fkt_startandwait(ByVal dy_oExterneAnwendung As Process, Optional ByVal iWaitforExitMSec As Integer = 0) As Integer
 
@@ -215,17 +216,17 @@ Module mod_StartAndWait
 60:
 		Try
 70:
-			If clsFU.GetFileExtension(dy_oExterneAnwendung.StartInfo.FileName) <> "exe" Then
+			If clsFU.GetFileExtension(dy_oExterneAnwendung.StartInfo.FileName) <> "exe" And dy_oExterneAnwendung.StartInfo.UserName = "" Then
 80:
 				dy_oExterneAnwendung.StartInfo.UseShellExecute = True
 90:
 			End If
 
 100:
-			dy_oExterneAnwendung.Start()
+			Dim bStarted As Boolean = dy_oExterneAnwendung.Start()
 
 110:
-			If iWaitforExitMSec > 0 Then
+			If bStarted And iWaitforExitMSec > 0 Then
 120:
 				If dy_oExterneAnwendung.WaitForExit(iWaitforExitMSec) Then
 130:
@@ -273,6 +274,7 @@ Module mod_StartAndWait
 
 290:
 						p.Start()
+						p.Dispose()
 300:
 
 					End If
