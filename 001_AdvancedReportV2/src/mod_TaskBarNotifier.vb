@@ -24,6 +24,7 @@ Module mod_TaskBarNotifier
 
 	Friend Sub ShowNotify(ByVal Title As String, ByVal Text As String, Optional ByVal Raise As Integer = 100, Optional ByVal Duration As Integer = 3000, Optional ByVal Fall As Integer = 500, Optional ByVal bTextClickEnabled As Boolean = False, Optional ByVal aMessageType As TrayMessageType = TrayMessageType.TrayInformation)
 		Dim n As New TaskBarNotifier
+		taskbarNotifier1 = n
 
 		n.SetCloseBitmap(My.Resources.close, Color.FromArgb(255, 0, 255), New Point(226, 8))
 
