@@ -233,11 +233,14 @@ Partial Module mod_convert
 
                 End Select
                 iLineErl = 510
-                ' This is the only place that sets a return value. Every other path, including a
-                ' logged exception, returns the default 0. On this path nothing is written to the
+                ' A return value of 1 is set here and when an exception is logged. Every other
+                ' path returns the default 0. On this path nothing is written to the
                 ' target file.
                 fkt_DXconvertCSVXLS = 1
                 iLineErl = 520
+                If lHandle <> 0 Then
+                    lHandle = yAdvData.cDllDXcloseReadFile(lHandle)
+                End If
                 Exit Function
 
             End If
@@ -443,7 +446,7 @@ Partial Module mod_convert
                 iLineErl = 1260
                 fkt_convertsetvalue(dy_format, dy_col + 6, dy_row + dy_userdefrow + dy_lineno, "Date release", False)
                 iLineErl = 1270
-                fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, "Time release", True)
+                fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, "Time release", False)
                 iLineErl = 1280
                 fkt_convertsetvalue(dy_format, dy_col + 8, dy_row + dy_userdefrow + dy_lineno, "Serial no. release", True)
                 iLineErl = 1290
@@ -476,11 +479,14 @@ Partial Module mod_convert
                     iLineErl = 1390
                     fkt_convertsetvalue(dy_format, dy_col + 6, dy_row + dy_userdefrow + dy_lineno, sAlarmEndDate, False)
                     iLineErl = 1400
-                    fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, sAlarmEndTime, True)
+                    fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, sAlarmEndTime, False)
                     iLineErl = 1410
                     ' The release serial number is written only when the alarm has a release time.
+                    ' Either way the row ends here.
                     If Len(sAlarmEndTime) > 0 Then
                         fkt_convertsetvalue(dy_format, dy_col + 8, dy_row + dy_userdefrow + dy_lineno, lAlarmEndNo, True)
+                    Else
+                        fkt_convertsetvalue(dy_format, 0, 0, "", True)
                     End If
                     iLineErl = 1420
                 Next i
@@ -1213,13 +1219,14 @@ Partial Module mod_convert
 
         Catch ex As Exception
 
+            sbError.Append("Error line: " & iLineErl).AppendLine()
             iLineErl = 4290
-            sbError.Append("Error line: " & Err.Erl).AppendLine()
             iLineErl = 4300
             sbError.Append(ex.ToString).AppendLine()
             iLineErl = 4310
             clsLog.Eventlog(sbError, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
             iLineErl = 4320
+            fkt_DXconvertCSVXLS = 1
 
         End Try
 
