@@ -223,11 +223,11 @@ Partial Module mod_convert
                 '0---------------------------------------------------------------------
                 Case 0
 
-40:                 If (IsNumeric(vValue)) Then
+40:                 If IsNumeric(vValue) AndAlso Not vValue.ToString.Contains(gl_sListSeparator) Then
 50:                     vValue = vValue.ToString.Trim
 
 60:
-                    ElseIf gl_sListSeparator = gl_sDecSeparator Then
+                    ElseIf vValue IsNot Nothing AndAlso (gl_sListSeparator = gl_sDecSeparator OrElse vValue.ToString.Contains(gl_sListSeparator)) Then
 70:                     vValue = """" & vValue.ToString.Trim & """"
 
 80:
@@ -255,7 +255,7 @@ Partial Module mod_convert
                         Next
 
                         '----Remove first Listseparator
-180:                    If gl_sData.Substring(0, 1) = gl_sListSeparator Then
+180:                    If Left(gl_sData, 1) = gl_sListSeparator Then
                             ' The join loop puts a separator before every cell, including the
                             ' first one, so it is cut here. With ";" and cells "a","b": ";a;b"
                             ' becomes "a;b".
