@@ -190,18 +190,21 @@ Partial Module mod_convert
 
 480:
             ' A CRC error stops the conversion unless bManuel is True. In that case the report
-            ' file is not written and nothing is printed. Format 0 returns 0 here, other formats
-            ' return 1.
+            ' file is not written and nothing is printed. Every format returns 1 here.
             If lCRCStatus > 0 And bManuel = False Then
 490:
                 Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "File damaged [CRC Error]", True)
+
+                If lHandle <> 0 Then
+                    Call yAdvData.cDllDXADVCloseFile(lHandle)
+                End If
 
 500:
                 Select Case dy_format
                     Case 0
 510:
 
-                        Return 0
+                        Return 1
 
 
                     Case Else
@@ -461,7 +464,7 @@ Partial Module mod_convert
             ' the entries are channel tags, and channels are taken in the order of this selection.
             ' A tag found in the file is added once per occurrence. A tag not found in the file is
             ' dropped without a column.
-            If gl_sArrayChannelcsv(0) = 0 Then
+            If IsNumeric(gl_sArrayChannelcsv(0)) AndAlso gl_sArrayChannelcsv(0) = 0 Then
 1350:
 
                 listchannelinfounique = yAdvData.cDXADVGetChDataInfoEx(lHandle, sSourceFile)
@@ -1467,7 +1470,7 @@ Partial Module mod_convert
                 ' Values are added in the order of gl_sArrayChannelcsv so they line up with the
                 ' header columns. An exception for one channel is swallowed and only that
                 ' channel's values are left out.
-                For dy_k = 0 To listchannelinfo_.Count - 1
+                For dy_k = 0 To gl_sArrayChannelcsv.Length - 1
                     Try
 4590:
                         dy_IntDX = Convert.ToInt32(gl_sArrayChannelcsv(dy_k))
