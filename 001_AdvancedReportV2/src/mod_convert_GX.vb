@@ -11,8 +11,9 @@ Imports yadvdata
 Module mod_convert_GX
     Dim dy_bStatusOK As Boolean
     ''' <summary>
-    ''' Filled from the file header by cGXGetInfo. Any value above zero ends fkt_GXconvertCSV after
-    ''' the Filename and Software rows have been written.
+    ''' Filled from the file header by cGXGetInfo. Any value above zero ends the current pass after
+    ''' the Filename and Software rows, without writing its target file, and makes fkt_GXconvertCSV
+    ''' return 100.
     ''' </summary>
     Dim lCRCStatus As Integer
     Dim sFileType As String
@@ -339,14 +340,14 @@ Module mod_convert_GX
     ''' <summary>
     ''' Converts one recorder file into CSV text. The text is collected in gl_sbCSVFileData, written
     ''' to gl_sDyTargetFile and then optionally printed. Returns 0 when the pass loop completes, and
-    ''' 100 when an exception reaches the outer handler; that handler first closes an open handle
+    ''' 100 when a source file reports a CRC error or an exception reaches the outer handler; that handler first closes an open handle
     ''' and logs the exception together with the last numeric line label reached (Err.Erl).
     ''' </summary>
     Public Function fkt_GXconvertCSV(ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
 10:     Dim sb As New Text.StringBuilder
 
-        ' Stays 0 unless the outer handler sets 100. The CRC branch leaves the function without
-        ' reaching the Return.
+        ' Stays 0 unless the outer handler or the CRC branch sets 100. The CRC branch closes the
+        ' file and goes on with the next group.
         Dim iErr As Short
 
         ' Filled by cGXGetInfo. The serials, time zone, log digit and image count are written to
@@ -368,6 +369,7 @@ Module mod_convert_GX
 40:     Try
 
 80:         Dim sFileNamePart As String = ""
+            Dim sBaseTarget As String = sTargetFile
 90:         Dim iferstableeinsetzen As Integer = 1 ' Setze den Wert 1 der das Ergebnis der Schleife bestimmt 
 100:        Dim list_of_groups As New List(Of cls_ListGroups)
 110:        If gl_bEachGroupAFile = True Then
@@ -378,7 +380,7 @@ Module mod_convert_GX
 150:        For k = 1 To iferstableeinsetzen ' hier wird zuerst die Zahl der Gruppen überprüft um entsprechend zu bestimmen, wie oft die Macro für jede Gruppe geloopt 
                 ' muss 
 160:            If gl_bEachGroupAFile = True Then ' hier wird geprüft, ob die Option ausgewält ist, falls ja wird nur die Schleife ausgeführt 
-170:                sTargetFile = sTargetFile & "_" & list_of_groups(k - 1).sGroupName
+170:                sTargetFile = sBaseTarget & "_" & list_of_groups(k - 1).sGroupName
 180:                sFileNamePart = list_of_groups(k - 1).sGroupChannelList
 190:                gl_sArrayChannelcsv = sFileNamePart.Split(",")
 200:            End If
@@ -501,7 +503,8 @@ Module mod_convert_GX
                 '//CRC Überprüfung
 900:            If lCRCStatus > 0 Then
 910:                Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "File damaged [CRC Error]", True)
-920:                GoTo ENDE
+                    iErr = 100
+920:                GoTo 5370
 930:            End If
 
                 '//--------------------------------------------
@@ -1226,14 +1229,15 @@ Module mod_convert_GX
                         ' The number of passes follows the distinct channels found in the
                         ' measurement data, while the column order follows gl_sArrayChannelcsv.
                         ' Any exception while adding one channel, such as an index past the end of
-                        ' gl_sArrayChannelcsv, is swallowed: that channel adds no column and the
-                        ' loop continues. Each pass scans the whole measurement list, so the time
+                        ' gl_sArrayChannelcsv or a sample count that differs from the first channel,
+                        ' is passed on to the outer handler. Each pass scans the whole measurement list, so the time
                         ' grows with channels times samples.
                         Try
 5100:                       assign_ch = Convert.ToInt32(gl_sArrayChannelcsv(iCh))
 
 5110:                       list_Chunk = gl_ListMeasurementValueFile.FindAll(Function(y) y.Channel = assign_ch)
 5120:                       dblValueMin = (From Item In list_Chunk Select Item.ValueMin).ToArray
+                            If dblValueMin.Length <> lDatenanzahl Then Throw New InvalidDataException("Channel " & assign_ch.ToString() & " has " & dblValueMin.Length.ToString() & " samples, expected " & lDatenanzahl.ToString())
 5130:                       Call fkt_convertAddArrayToArray(dblValueMin, dataArray)
 
 5140:                       If DisplayFile_Load Then
@@ -1241,7 +1245,7 @@ Module mod_convert_GX
 5160:                           Call fkt_convertAddArrayToArray(dblValueMax, dataArray)
 5170:                       End If
                         Catch ex
-
+                            Throw
                         End Try
 5180:               Next iCh
 
@@ -1268,7 +1272,7 @@ Module mod_convert_GX
 
 5260:               Select Case dy_format
                         ' Prints sTargetFile & ".tmp", which is the file just written for format
-                        ' 0. In group mode this name already carries the group suffixes of this
+                        ' 0. In group mode this name carries the group suffix of this
                         ' pass.
                         Case 0  '//csv
                             '///     Auf drucker sdrucken
@@ -1323,8 +1327,7 @@ weiter2:
 
         'return when success
 5460:   Return iErr
-' Reached only through the jump taken on a CRC error. Nothing after the Try block runs on that
-' path, so the function returns the Short default of 0, and no further group is processed.
+' No statement jumps to this label; every path leaves the function through the Return above.
 ENDE:
     End Function
 
