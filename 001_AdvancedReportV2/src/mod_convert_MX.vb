@@ -301,10 +301,15 @@ Module mod_convert_MX
         ' 1, and the buffered text is never written to the target.
         If lCRCStatus > 0 Then
             Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "File damaged [CRC Error]", True)
+            If lHandle <> 0 Then
+                yAdvData.cDllMXCloseReadFile(lHandle)
+                lHandle = 0
+            End If
             Select Case mod_convert_main.dy_format
                 Case 0 'CSV
                     Return 1
                 Case 1 'XLSX
+                    Return 1
             End Select
             Exit Function
         End If
@@ -764,14 +769,14 @@ Module mod_convert_MX
                             End If
                         Next
                     End If
-                    ' This also runs for records skipped by the time window, because dy_bool is
-                    ' set only inside the written branch. Each skipped record still produces one
-                    ' line-ending call.
-                    If dy_bool = False Then
+                    ' This runs only for written records whose row was not yet ended, because
+                    ' dy_bool is set only inside the written branch. Records skipped by the time
+                    ' window produce no line-ending call.
+                    If dy_bool = False And bWriteData = True Then
                         Call fkt_convertsetvalue(dy_format, 0, 0, "", True)
                     End If
                 Next RecordCount
-            Case 2 'TLOG
+            Case "2" 'TLOG
                 dy_lineno = dy_lineno + 1
                 Call fkt_convertsetvalue(dy_format, dy_col + lofCHvar, dy_row + dy_userdefrow + dy_lineno, "TLOG-Files are not jet implemented", dy_bool)
             Case Else
@@ -780,6 +785,7 @@ Module mod_convert_MX
         '
         If lHandle <> 0 Then
             yAdvData.cDllMXCloseReadFile(lHandle)
+            lHandle = 0
         End If
         'Move to target
         mod_convert.fkt_convertwritefile(gl_sDyTargetFile, mod_globalvariable.gl_sbCSVFileData)
@@ -824,6 +830,7 @@ err_fkt_MXconvertCSVXLS:
         GoTo end_fkt_MXconvertCSVXLS_exit
 end_fkt_MXconvertCSVXLS_exit:
         On Error GoTo 0
+        fkt_MXconvertCSVXLS = 1
         Exit Function
 end_fkt_MXconvertCSVXLS:
         Return 0
