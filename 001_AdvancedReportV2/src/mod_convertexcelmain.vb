@@ -750,16 +750,18 @@ ErrorHandler:
 40:     Dim lFindSheet As Int16
 60:     Dim sSheetName As String
 70:     Dim iCh As Int16
+        Dim oAddedWBk As Excel.Workbook = Nothing
 
         Try
 90:         If sPathTemplate = "" Then
-100:            If clsFU.FolderExists(sPathName) Then Kill(sPathName)
+100:            If clsFU.FileExists(sPathName) Then Kill(sPathName)
 110:            bSetObject = True
 120:            ExcelApp.Visible = False
                 ' Events are off so event code in the new workbook does not run during Add and
                 ' SaveAs.
                 ExcelApp.EnableEvents = False
 130:            ExcelWBk = ExcelApp.Workbooks.Add()
+                oAddedWBk = ExcelWBk
 140:            lFindSheet = 1
 150:            ExcelApp.ActiveWorkbook.Sheets(1).Activate()
 160:            sSheetName = "=" & ExcelApp.ActiveWorkbook.Sheets(1).name & "!"
@@ -782,6 +784,8 @@ ErrorHandler:
                 ' The file is already saved, so the workbook is closed unsaved and callers have to
                 ' open sPathName to fill it.
                 ExcelWBk.Close(SaveChanges:=False)
+                oAddedWBk = Nothing
+                ExcelApp.EnableEvents = True
 350:            Wait(5000)
 360:            Return True
             End If
@@ -804,8 +808,11 @@ ErrorHandler:
                 ' created and saved.
                 ExcelApp.EnableEvents = False
 480:            ExcelWBk = ExcelApp.Workbooks.Add(sPathTemplate)
+                oAddedWBk = ExcelWBk
 490:            ExcelApp.ActiveWorkbook.SaveAs(Filename:=sPathName, FileFormat:=-4143)
                 ExcelWBk.Close(SaveChanges:=False)
+                oAddedWBk = Nothing
+                ExcelApp.EnableEvents = True
 520:            Wait(5000)
 
 530:        Else
@@ -827,6 +834,12 @@ ErrorHandler:
             sLogText.Append(ex.ToString).AppendLine()
 
             clsLog.Eventlog(sLogText, EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Try
+                If oAddedWBk IsNot Nothing Then oAddedWBk.Close(SaveChanges:=False)
+                If ExcelApp IsNot Nothing Then ExcelApp.EnableEvents = True
+            Catch exClose As Exception
+
+            End Try
             Return False
         End Try
 
