@@ -124,7 +124,7 @@ Module mod_convertexcelmainNetOffice
                     ' leaves the sheet name "Data".
                     CellNameSplitArr = ntful.RefersToR1C1.Split("!")
 240:
-                    nt.SheetName = CellNameSplitArr(0).Replace("=", "")
+                    nt.SheetName = CellNameSplitArr(0).Replace("=", "").Trim("'"c).Replace("''", "'")
 250:
                     nt.Cell = ntful.RefersToRange.Address
 260:
