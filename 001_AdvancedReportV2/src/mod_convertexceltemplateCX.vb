@@ -768,7 +768,7 @@ Module mod_convertexceltemplateCX
     Catch ex As Exception
 
 2400:  If lHandle > 0 Then yAdvData.cDllCXcloseReadFile(lHandle)
-2410:  If gl_bOptionOnlyPrintNotSave <> True Then ExcelWBk.Save()
+2410:  If gl_bOptionOnlyPrintNotSave <> True AndAlso ExcelWBk IsNot Nothing Then ExcelWBk.Save()
 
 
       ' Err.Erl returns the numeric label of the last labelled statement reached before the
@@ -954,10 +954,16 @@ Module mod_convertexceltemplateCX
     If gl_bOptionOnlyPrintNotSave <> True Then ExcelWBk.Save()
 
     Exit Function
-' Same cleanup as the normal end. The return value stays 0.
+' Same cleanup as the normal end, after the error is logged and gl_dontcopySourcefile is set. The
+' return value stays 0.
 L0:
+    Dim ErrLogOutput As New Text.StringBuilder
+    ErrLogOutput.Append("mod_convertexceltemplateCX.fkt_CXconvertXLSTPLALML").AppendLine()
+    ErrLogOutput.Append("Error " & CStr(Err.Number) & ": " & Err.Description).AppendLine()
+    clsLog.Eventlog(ErrLogOutput, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+    gl_dontcopySourcefile = 1
     If lHandle > 0 Then yAdvData.cDllCXcloseReadFile(lHandle)
-    If gl_bOptionOnlyPrintNotSave <> True Then ExcelWBk.Save()
+    If gl_bOptionOnlyPrintNotSave <> True AndAlso ExcelWBk IsNot Nothing Then ExcelWBk.Save()
 
     Exit Function
   End Function
@@ -1131,10 +1137,10 @@ L0:
     End If
 
 740: Exit Function
-' Errors end here without logging and without passing the error on. The calling function therefore
-' carries on, closes the handle and saves whatever rows were already written.
+' Errors are passed on to the calling function, whose handler logs them, closes the handle and
+' saves whatever rows were already written.
 L0:
-750:
+750: Err.Raise(Err.Number, Err.Source, Err.Description)
 760: Exit Function
   End Function
 End Module
