@@ -229,7 +229,7 @@ Module mod_convertexceltemplateCX_EPP
 
     Private dy_vValue As Object
     ''' <summary>
-    ''' Read handle from cDllCXopenReadFile. sub_ClearValues does not reset it, and every close call
+    ''' Read handle from cDllCXopenReadFile. sub_ClearValues resets it to 0, and every close call
     ''' only checks for a value greater than 0.
     ''' </summary>
     Private lHandle As Integer
@@ -248,6 +248,7 @@ Module mod_convertexceltemplateCX_EPP
     ''' </summary>
     Private Sub sub_ClearValues()
         'FileInfo Variablen
+        lHandle = 0
         lCRCStatus = 0
         sFileType = ""
         sDeviceType = ""
@@ -1327,7 +1328,13 @@ ErrorHandle:
         'Fehlerbehandlungsroutine
 ErrorHandle:
 750:
-760:
+        Dim exErr As Exception = Err.GetException()
+        Dim sOutput As New System.Text.StringBuilder
+        sOutput.Append("mod_convertexceltemplateCX_EPP.fkt_CXconvertXLSALML_EPP").AppendLine()
+        sOutput.Append("Error line: " & Err.Erl).AppendLine()
+        sOutput.Append(exErr.ToString()).AppendLine()
+        clsLog.Eventlog(sOutput, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+760:    Throw exErr
     End Function
 
 #End Region
