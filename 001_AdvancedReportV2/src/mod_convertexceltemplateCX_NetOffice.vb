@@ -274,6 +274,7 @@ Module mod_convertexceltemplateCX_NetOffice
     Private Sub sub_ClearValues()
         ' Resets the module fields before each conversion so values from a previous file do not
         ' carry into the next report.
+        dy_iReturnValue = 0
         lCRCStatus = 0
         sFileType = ""
         sDeviceType = ""
@@ -424,6 +425,8 @@ Module mod_convertexceltemplateCX_NetOffice
         Dim i As Integer
 
         Dim sbEventLog As New StringBuilder
+        ' Set once the normal path has tried to save, so the error path does not save again.
+        Dim bSaveTried As Boolean = False
         ' The first log line names this function, so an error entry shows where it came from.
         sbEventLog.Append("mod_convertexceltemplateCX_NetOffice.fkt_CXconvertXLSTPL_NetOffice").AppendLine()
 
@@ -744,9 +747,11 @@ L999:
 2370:       If lHandle > 0 Then
                 ' Closes the recorder file before the workbook is saved.
                 yAdvData.cDllCXcloseReadFile(lHandle)
+                lHandle = 0
             End If
 2380:       If gl_bOptionOnlyPrintNotSave = False Then
                 ' Saves to the workbook's own path. Skipped when the run only prints.
+                bSaveTried = True
                 ExcelWBkNO.Save()
             End If
 
@@ -759,7 +764,7 @@ L999:
                 yAdvData.cDllCXcloseReadFile(lHandle)
             End If
 
-2410:       If gl_bOptionOnlyPrintNotSave = False Then
+2410:       If gl_bOptionOnlyPrintNotSave = False And Not bSaveTried Then
                 ExcelWBkNO.Save()
             End If
             ' Err.Erl reports the last numeric line label passed, so the labels inside the Try are
