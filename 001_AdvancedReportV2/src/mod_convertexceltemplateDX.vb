@@ -317,7 +317,8 @@ Module mod_convertexceltemplateDX
     ''' Fills the opened template from one recorder file. It writes file info, header fields, batch
     ''' fields, channel headers, optional scale info, optional measured values, and then alarms and
     ''' events through fkt_DXconvertXLSALML. The workbook is saved unless the option is print-only.
-    ''' The result is 0 when the function ends normally. After an exception it is the last numeric
+    ''' The result is 0 when the function ends normally, or 1 for a CRC error that stops the
+    ''' conversion. After an exception it is the last numeric
     ''' label reached, and it fits Int16 because the labels stay below 32767. When bManuel is True,
     ''' a file with a CRC error is still converted and its message gets " &lt;File damaged [CRC
     ''' Error]&gt;" appended.
@@ -627,7 +628,7 @@ Module mod_convertexceltemplateDX
 1680:               Dim timestringarrayeasy = listMeasvaluesbag.Select(Function(Item) Item.sTimeEasy).ToArray
 1690:               Dim timestringarray = listMeasvaluesbag.Select(Function(Item) Item.sTime).ToArray
 1700:               Dim timestringarraymsec = listMeasvaluesbag.Select(Function(Item) Item.sTimeMsec).ToArray
-1710:               timestringarray = listMeasvaluesbag.Select(Function(Item) Item.sDateTime).ToArray
+1710:               timestringarray = listMeasvaluesbag.Select(Function(Item) Item.sTime).ToArray
 1720:
 1730:               Dim measdatetimevaluesformat = listMeasvaluesbag.Select(Function(Item) Item.sDateTime).ToArray
 1740:
@@ -667,6 +668,7 @@ Module mod_convertexceltemplateDX
 
 2040:                   Dim measvaluesDouble = listMeasvaluesbag.Select(Function(Item) Item.ValueMin).ToArray
 2050:                   Dim measvaluesDoubleMax = listMeasvaluesbag.Select(Function(Item) Item.ValueMax).ToArray
+                    If listMeasvaluesbag.Count = 0 Then Continue For
 
 2060:                   Dim measchannelname = "ch" & listMeasvaluesbag(0).Channel & "data"
 
@@ -722,7 +724,7 @@ Module mod_convertexceltemplateDX
                 yAdvData.cDllDXcloseReadFile(lHandle)
             End If
 
-2420:       fkt_DXconvertXLSTPL = 0
+2420:       If Not (lCRCStatus > 0 And bManuel = False) Then fkt_DXconvertXLSTPL = 0
 
             Exit Function
 
@@ -733,7 +735,7 @@ Module mod_convertexceltemplateDX
                 yAdvData.cDllDXcloseReadFile(lHandle)
             End If
 
-2450:       If gl_bOptionOnlyPrintNotSave = False Then
+2450:       If gl_bOptionOnlyPrintNotSave = False AndAlso ExcelWBk IsNot Nothing Then
                 ' The partly filled workbook is still saved after a failure unless the option is
                 ' print-only. Values written before the fault stay in the target file.
                 ExcelWBk.Save()
@@ -890,7 +892,7 @@ Module mod_convertexceltemplateDX
 ' Any runtime error jumps here. Whatever was written so far is saved unless the option is
 ' print-only, and the handle is closed. The result keeps the value set before the fault.
 LZ:
-1190:   If gl_bOptionOnlyPrintNotSave = False Then
+1190:   If gl_bOptionOnlyPrintNotSave = False AndAlso ExcelWBk IsNot Nothing Then
             ExcelWBk.Save()
         End If
         If lHandle <> 0 Then
