@@ -651,8 +651,8 @@ Module mod_convertexceltemplateDXADV_EPP
             ' channel has the same sample count and order as channel 0. Each channel is tried
             ' under two name forms: "chN" with the device number, and the channel name from its
             ' first entry. The "data" and "min" forms both receive ValueMin, and ValueMax goes to
-            ' the "max" forms only for display files. A channel with no values makes
-            ' listMeasurementValues(0) throw, which ends the conversion through the Catch.
+            ' the "max" forms only for display files. A channel with no values is skipped and
+            ' gets no data cells written.
             Dim listMeasurementValues As List(Of yadvdata.cls_ListMeasurementValues)
 
             '*************************************************************************************************
@@ -731,6 +731,7 @@ Module mod_convertexceltemplateDXADV_EPP
 
                 'special option alarm status
 1970:           dy_measAlarmChannelvalue = (From i In listMeasurementValues Select i.AlarmStatus).ToArray
+                If listMeasurementValues.Count = 0 Then Continue For
 
                 'define name
 1980:           arrayname = "ch" & listMeasurementValues(0).Channel.ToString & "data"
