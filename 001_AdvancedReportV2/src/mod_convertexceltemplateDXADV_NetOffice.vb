@@ -168,6 +168,7 @@ Module mod_convertexceltemplateDXADV_NetOffice
     ''' The arrays are ReDim'd later in each converter.
     ''' </summary>
     Private Sub sub_ClearValues()
+        dy_iReturnValue = 0
         lCRCStatus = 0
         sFileType = ""
         sDeviceType = ""
@@ -941,7 +942,7 @@ LDY_M_XLSFILE_ALARM:
             ' The helper checks each option again, so here it is enough that either option is on.
             If gl_bInsertEvents Or gl_bInsertAlarm Then
 2550:
-                fkt_DXADVconvertXLSALML_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
+                If Not fkt_DXADVconvertXLSALML_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo) Then Throw New Exception("Alarm, event, log or signature data could not be written")
 2560:
             End If
 
@@ -1202,7 +1203,7 @@ LDY_M_XLSFILE_END:
 830:
             fkt_excelInsertAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "alarmcount", lAlarmNum)
             ' the alarm and event lists, for which this workbook is made (as in the other families)
-            fkt_DXADVconvertXLSALML_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo)
+            If Not fkt_DXADVconvertXLSALML_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, lHandle, sSourceFile, lAlarmNum, lEventNum, dy_ArrayChNo) Then Throw New Exception("Alarm, event, log or signature data could not be written")
 
 ' Both the normal end and the CRC abort arrive here, so the handle is closed and the workbook
 ' saved on both paths.
@@ -1423,13 +1424,14 @@ LDY_M_XLSAML_END:
             End If
 
         Catch ex As Exception
-            ' The error is logged here and the function goes on to return normally.
+            ' The error is logged here and the function returns False.
             sMsg.Append("Error line: " & Err.Erl).AppendLine()
             sMsg.Append(ex.ToString()).AppendLine()
             clsLog.Eventlog(sMsg, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Return False
         End Try
 
-        ' This is reached on success and after a logged error alike, so the result is always True.
+        ' This is reached only on success, so the result here is True.
         fkt_DXADVconvertXLSALML_NetOffice = True
 
     End Function
