@@ -244,6 +244,7 @@ Module mod_convertexceltemplateDXP
         sSignDate1 = ""
         sSignTime1 = ""
         sSignHardw1 = ""
+        lHandle = 0
     End Sub
     ''' <summary>
     ''' Opens the target workbook (sTargetFile plus gl_sFileExtStr), fills its named cells from the
@@ -254,6 +255,7 @@ Module mod_convertexceltemplateDXP
         ' False converts to 0 as a Short. The caller sees 0 for a finished conversion and 1 for a
         ' file rejected on CRC.
         fkt_DXPconvertXLSTPL = False
+        Dim bWBkOpened As Boolean = False
         Dim sbStack As New System.Text.StringBuilder
         sbStack.Append("mod_convertexceltemplateDXP.fkt_DXPconvertXLSTPL").AppendLine()
 10:
@@ -302,6 +304,7 @@ Module mod_convertexceltemplateDXP
 
 120:
             ExcelWBk = ExcelApp.Workbooks.Open(sTargetFile & gl_sFileExtStr)
+            bWBkOpened = True
 
 130:
             ExcelWS = CType(ExcelWBk.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
@@ -891,9 +894,9 @@ Module mod_convertexceltemplateDXP
 
 1930:
                         ' Cell names use the Channel value stored in the measurement entries, not
-                        ' the loop index: an entry with Channel 3 targets "ch3data". If a channel
-                        ' has no entries, agEASY(0) throws, and the outer Catch logs the error,
-                        ' saves and sets gl_dontcopySourcefile.
+                        ' the loop index: an entry with Channel 3 targets "ch3data". A channel
+                        ' with no entries is skipped, and its cells stay as the template had them.
+                        If agEASY.Count = 0 Then Continue For
                         Dim sSelectedChannelNo As String = "ch" & agEASY(0).Channel & "data"
 
 1940:
@@ -982,6 +985,7 @@ Module mod_convertexceltemplateDXP
             ' opened.
             If lHandle > 0 Then
                 yAdvData.cDllDXPcloseReadFile(lHandle)
+                lHandle = 0
             End If
 
 2200:
@@ -1000,15 +1004,20 @@ Module mod_convertexceltemplateDXP
             End If
 
 2230:
-            ' The Catch also saves unless print-only is set, so whatever was written before the
-            ' failure is kept.
-            If gl_bOptionOnlyPrintNotSave = False Then
-                ExcelWBk.Save()
-            End If
-
             ' The numeric line labels exist so that Err.Erl can report the last label passed
             ' before the exception.
             sbStack.Append(String.Concat("Error line: ", CType(Err.Erl, String))).AppendLine()
+
+            ' The Catch also saves an opened workbook unless print-only is set, so whatever was
+            ' written before the failure is kept.
+            If gl_bOptionOnlyPrintNotSave = False AndAlso bWBkOpened Then
+                Try
+                    ExcelWBk.Save()
+                Catch exSave As Exception
+                    sbStack.Append(exSave.ToString).AppendLine()
+                End Try
+            End If
+
             sbStack.Append(ex.ToString).AppendLine()
 
             clsLog.Eventlog(sbStack, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
@@ -1030,6 +1039,7 @@ Module mod_convertexceltemplateDXP
     ''' </summary>
     Function fkt_DXPconvertXLSTPLALML(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, ByRef ExcelWS As Microsoft.Office.Interop.Excel.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
         fkt_DXPconvertXLSTPLALML = False
+        Dim bWBkOpened As Boolean = False
         Dim sbStack As New System.Text.StringBuilder
         sbStack.Append("mod_convertexceltemplateDXP.fkt_DXPconvertXLSTPLALML").AppendLine()
         Try
@@ -1057,6 +1067,7 @@ Module mod_convertexceltemplateDXP
             ExcelApp.Visible = False
             ExcelApp.EnableEvents = False
             ExcelWBk = ExcelApp.Workbooks.Open(sTargetFile & gl_sFileExtStr)
+            bWBkOpened = True
 
             ExcelWS = CType(ExcelWBk.Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
 
@@ -1215,6 +1226,7 @@ Module mod_convertexceltemplateDXP
 1210:
             If lHandle > 0 Then
                 yAdvData.cDllDXPcloseReadFile(lHandle)
+                lHandle = 0
             End If
 
 
@@ -1231,11 +1243,16 @@ Module mod_convertexceltemplateDXP
             End If
 
 
-            If gl_bOptionOnlyPrintNotSave = False Then
-                ExcelWBk.Save()
+            sbStack.Append(String.Concat("Error line: ", CType(Err.Erl, String))).AppendLine()
+
+            If gl_bOptionOnlyPrintNotSave = False AndAlso bWBkOpened Then
+                Try
+                    ExcelWBk.Save()
+                Catch exSave As Exception
+                    sbStack.Append(exSave.ToString).AppendLine()
+                End Try
             End If
 
-            sbStack.Append(String.Concat("Error line: ", CType(Err.Erl, String))).AppendLine()
             sbStack.Append(ex.ToString).AppendLine()
 
             clsLog.Eventlog(sbStack, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
