@@ -635,10 +635,9 @@ Partial Module mod_convertexceltemplateDXP_EPP
                         dTMValue = plMeasValueCh.Select(Function(td) td.ValueMax).ToArray
 
 1850:
-                        ' plMeasValueCh(0) throws when a channel has no rows in the file. The
-                        ' Catch block then closes the file, logs the error and sets
-                        ' gl_dontcopySourcefile, and every cell still to be written for this file
-                        ' stays as the template had it.
+                        ' A channel with no rows in the file is skipped, and its cells stay as
+                        ' the template had them.
+                        If plMeasValueCh.Count = 0 Then Continue For
                         sMAddr = "ch" & CStr(plMeasValueCh(0).Channel) & "data"
 
 1860:
