@@ -200,6 +200,7 @@ Partial Module mod_convertexceltemplateDXP_EPP
             '----------------------------------------------------------------------------------------
             ' Fehlerabfangroutine
         Catch ex As Exception
+            sb.Append(String.Concat("Error line: ", CStr(i))).AppendLine()
             i = 530
             ' Handle an open an active reader.
             If lHandle > 0 Then
@@ -208,7 +209,6 @@ Partial Module mod_convertexceltemplateDXP_EPP
 
             ' The error line and the full exception text are added to the header that names this
             ' function. The whole message is then written to the event log as one entry.
-            sb.Append(String.Concat("Error line: ", CStr(Err.Erl))).AppendLine()
             sb.Append(ex.ToString()).AppendLine()
             clsLog.Eventlog(sb, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 
