@@ -514,8 +514,8 @@ Partial Module mod_convertexceltemplateDXP_EPP
             lErr = 1440
 
         Catch ex As Exception
-            lErr = 1450
             sbuilder.Append("Error line: " & lErr).AppendLine()
+            lErr = 1450
             sbuilder.Append(ex.ToString).AppendLine()
             clsLog.Eventlog(sbuilder, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 
