@@ -611,9 +611,9 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
                         ' -------------------------------------
                         dy_linecounter = 1850
                         ' The cell name comes from the Channel value of the first matching record,
-                        ' not from iSubVar. At least one record must match each sub-channel index,
-                        ' because an empty result makes ListMeasValuesRec(0) throw and the run
-                        ' ends in the Catch block.
+                        ' not from iSubVar. A sub-channel index with no records is skipped, and its
+                        ' cells stay as the template had them.
+                        If ListMeasValuesRec.Count = 0 Then Continue For
                         sName = "ch" & CStr(ListMeasValuesRec(0).Channel) & "data"
                         dy_linecounter = 1860
                         ' A series is only written when the template defines the cell name, so a
@@ -685,20 +685,26 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
             ' Datei jetzt Abspeichern....
             dy_linecounter = 2080
             ' The data file is closed before saving, on both the normal and the CRC-error path.
-            If lHandle > 0 Then yAdvData.cDllDXPcloseReadFile(lHandle)
+            If lHandle > 0 Then yAdvData.cDllDXPcloseReadFile(lHandle) : lHandle = 0
             dy_linecounter = 2090
             ' With the print-only option set, the filled workbook is not saved.
             If gl_bOptionOnlyPrintNotSave = False Then ExcelWBkNO.Save()
             dy_linecounter = 2100
 
         Catch ex As Exception
+            objStringBuilder.Append("Error line: " & dy_linecounter).AppendLine()
             dy_linecounter = 2110
             ' The error path closes the file and saves the partly filled workbook as well. If Save
-            ' throws here, that exception leaves the function without being logged.
+            ' throws here, that exception is added to the log text.
             If lHandle > 0 Then yAdvData.cDllDXPcloseReadFile(lHandle)
             dy_linecounter = 2120
-            If gl_bOptionOnlyPrintNotSave = False Then ExcelWBkNO.Save()
-            objStringBuilder.Append("Error line: " & Err.Erl).AppendLine()
+            If gl_bOptionOnlyPrintNotSave = False Then
+                Try
+                    ExcelWBkNO.Save()
+                Catch exSave As Exception
+                    objStringBuilder.Append(exSave.ToString).AppendLine()
+                End Try
+            End If
             objStringBuilder.Append(ex.ToString).AppendLine()
             clsLog.Eventlog(objStringBuilder, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
             dy_linecounter = 2150
