@@ -216,6 +216,7 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
                 ' The handle is opened before the CRC check, so it is closed here for both the
                 ' CRC-error branch and the normal branch.
                 yAdvData.cDllDXPcloseReadFile(lHandle)
+                lHandle = 0
             End If
             'solved: convert_main function fkt_Targetdirectorycopy
             'be sure and no CTS (now improvement by bPrintfirst in fkt_save2file()
@@ -226,6 +227,7 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
             End If
 520:
         Catch ex As Exception
+            Dim iErrLine As Integer = Err().Erl
 530:        If lHandle > 0 Then
                 ' The exception may come after cDllDXPopenReadFile has handed out a handle, so the
                 ' catch path closes it too. Only a positive handle is closed.
@@ -236,12 +238,16 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
 540:        If gl_bOptionOnlyPrintNotSave = False Then
                 ' Saving on the error path as well keeps the fields filled before the failure,
                 ' unless the print-only option is set.
-                ExcelWBkNO.Save()
+                Try
+                    ExcelWBkNO.Save()
+                Catch exSave As Exception
+                    sLOG.Append(exSave.ToString).AppendLine()
+                End Try
             End If
             ' Err().Erl gives the numeric label (10 to 580) of the last labelled line run before
             ' the exception, so the log shows which step failed. A line without a label reports
             ' the label before it, and renumbering the labels changes what the log points to.
-            sLOG.Append("Error line: " & Err().Erl).AppendLine()
+            sLOG.Append("Error line: " & iErrLine).AppendLine()
             sLOG.Append(ex.ToString).AppendLine()
             ' Logs one error event holding the function name, the failing label and the full
             ' exception text.
