@@ -624,15 +624,14 @@ Module mod_convertexceltemplateDX_EPP
 
                 lErrorStep = 1040
                 ' Indexes 0 and 1 get the trigger date and time just below, so index 1 must exist.
-                ' With lValidDataCount = 0 the upper bound is 0, the assignment at step 1120
-                ' throws, and the run ends in the Catch.
-                ReDim dy_messdatetimearray(0 To lValidDataCount)
+                ' The upper bound is therefore at least 1, even when lValidDataCount is 0.
+                ReDim dy_messdatetimearray(0 To Math.Max(1, lValidDataCount))
 
                 lErrorStep = 1050
-                ReDim dy_messdatearray(0 To lValidDataCount)
+                ReDim dy_messdatearray(0 To Math.Max(1, lValidDataCount))
 
                 lErrorStep = 1060
-                ReDim dy_messtimearray(0 To lValidDataCount)
+                ReDim dy_messtimearray(0 To Math.Max(1, lValidDataCount))
 
                 lErrorStep = 1070
                 ReDim dy_messtimearrayeasy(0 To lValidDataCount)
@@ -748,7 +747,7 @@ Module mod_convertexceltemplateDX_EPP
 
                 'Datenschreibenmit datenfeld LB_inhalt ==1
                 lErrorStep = 1460
-                If gl_bMesurementdata Then
+                If gl_bMesurementdata And lValidDataCount > 0 Then
                     Dim iChannelIdx As Integer
 
                     '############################################################
@@ -803,7 +802,7 @@ Module mod_convertexceltemplateDX_EPP
                     zeitmsec = (From Item In l_measdata_single Select Item.sTimeMsec).ToArray
                     lErrorStep = 1700
                     'Datum und Zeit zusammen Easy
-                    zeit = (From Item In l_measdata_single Select Item.sDateTime).ToArray
+                    zeit = (From Item In l_measdata_single Select Item.sTime).ToArray
 
 
                     lErrorStep = 1710
@@ -952,6 +951,7 @@ Module mod_convertexceltemplateDX_EPP
 
             If lDXHandle <> 0 Then
                 Call yAdvData.cDllDXcloseReadFile(lDXHandle)
+                lDXHandle = 0
             End If
             lErrorStep = 2220
             ' Returns 0 on success, or 1 when a CRC error stopped a non-manual run. The Catch
@@ -962,6 +962,7 @@ Module mod_convertexceltemplateDX_EPP
         Catch eCatch As Exception
             If lDXHandle <> 0 Then
                 Call yAdvData.cDllDXcloseReadFile(lDXHandle)
+                lDXHandle = 0
             End If
 
             sbtrace.Append("Error line: " & lErrorStep).AppendLine()
@@ -1072,6 +1073,7 @@ Module mod_convertexceltemplateDX_EPP
             ' runs only on an error or after the CRC branch.
             If lDXHandle <> 0 Then
                 Call yAdvData.cDllDXcloseReadFile(lDXHandle)
+                lDXHandle = 0
             End If
 
             Return dy_iReturnValue
@@ -1083,6 +1085,7 @@ Module mod_convertexceltemplateDX_EPP
 L0:
         If lDXHandle <> 0 Then
             Call yAdvData.cDllDXcloseReadFile(lDXHandle)
+            lDXHandle = 0
         End If
 
         Return 1
