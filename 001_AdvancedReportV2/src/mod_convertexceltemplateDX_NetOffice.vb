@@ -304,6 +304,7 @@ Module mod_convertexceltemplateDX_NetOffice
 40:
 50:
 60:         Call sub_ClearValues()
+            dy_iReturnValue = 0
 
 70:         bSetObject = False
 
@@ -670,7 +671,7 @@ Module mod_convertexceltemplateDX_NetOffice
 
 1810:               Call fkt_excelInsertArrayAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "meastimeeasy", sTimeEasy)
 
-1820:               Call fkt_excelInsertArrayAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "meastime", sTime)
+1820:               Call fkt_excelInsertArrayAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "meastime", gl_ListMeasurementValues.Select(Function(Item) Item.sTime).ToArray())
 
 1830:               Call fkt_excelInsertArrayAdvanced_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, "meastimemsec", sTimeMsec)
 
@@ -795,6 +796,7 @@ Module mod_convertexceltemplateDX_NetOffice
             ' the filename, userdef1 to userdef4 and software cells filled in.
             If lHandle <> 0 Then
                 Call yAdvData.cDllDXcloseReadFile(lHandle)
+                lHandle = 0
             End If
 2350:       If gl_bOptionOnlyPrintNotSave = False Then
                 ' Skipped when the option is print-only, leaving the template file on disk
@@ -809,6 +811,7 @@ Module mod_convertexceltemplateDX_NetOffice
             ' not leave it open.
             If lHandle <> 0 Then
                 Call yAdvData.cDllDXcloseReadFile(lHandle)
+                lHandle = 0
             End If
 
 2380:       If gl_bOptionOnlyPrintNotSave = False Then
@@ -842,6 +845,7 @@ Module mod_convertexceltemplateDX_NetOffice
 50:     On Error GoTo L0
 
 60:     Call sub_ClearValues()
+        dy_iReturnValue = 0
 
 70:     bSetObject = False
 80:     dy_strfkt = "fkt_DXconvertXLSTPLALML(" & sSourceFile & " " & sTargetFile & ")"
@@ -944,6 +948,7 @@ Module mod_convertexceltemplateDX_NetOffice
             ' Closes the reader only when a handle was obtained.
             If lHandle <> 0 Then
                 Call yAdvData.cDllDXcloseReadFile(lHandle)
+                lHandle = 0
             End If
 
             fkt_DXconvertXLSTPLALML_NetOffice = dy_iReturnValue
@@ -957,6 +962,7 @@ Module mod_convertexceltemplateDX_NetOffice
 L0:
         If lHandle <> 0 Then
             Call yAdvData.cDllDXcloseReadFile(lHandle)
+            lHandle = 0
         End If
 
 1190:   If gl_bOptionOnlyPrintNotSave = False Then
@@ -977,6 +983,7 @@ L0:
     ''' </summary>
     Public Function fkt_DXconvertXLSALML_NetOffice(ByRef ExcelAppNO As NetOffice.ExcelApi.Application, ByRef ExcelWBkNO As NetOffice.ExcelApi.Workbook, ByRef ExcelWSNO As NetOffice.ExcelApi.Worksheet, ByRef lHandle As Integer, ByRef sSourceFile As String, ByRef lAlarmNum As Integer, ByRef lEventNum As Integer)
 10:     On Error Resume Next
+        Dim bReadOk As Boolean = True
 
 20:     dy_strfkt = "fkt_DXconvertXLSALML_NetOffice" & "(" & sSourceFile & ")"
 30:     dy_errorstrfkt = dy_strfkt
@@ -988,7 +995,9 @@ L0:
             ' describes the same alarm.
             Dim gl_ListAlarmValues As New List(Of yadvdata.cls_ListAlarmValues)
 
+            Err.Clear()
 1940:       gl_ListAlarmValues = yAdvData.cDXGetAlarmInfoEx(lHandle, sSourceFile, AppStatus.bDemoVersion)
+            If Err.Number <> 0 Then bReadOk = False
 
             ' These local arrays shadow the module fields of the same names. The module fields are
             ' not changed here.
@@ -1047,7 +1056,12 @@ L0:
 
 490:        For i = 0 To lEventNum - 1
 500:            dy_lineno = dy_lineno + 1
+                Err.Clear()
 510:            yAdvData.cDXGetEventInfo(lHandle, sSourceFile, i, lEventScanNo, sEventDate, sEventTime, sEventDataType, lEventMessageNo, lEventUserInfo, sEventStr, sEventUser)
+                If Err.Number <> 0 Then
+                    bReadOk = False
+                    Continue For
+                End If
 520:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(1), dy_ArrayAlrmChannelCol(1), lEventScanNo, i + 1, 0, dy_ArrayAlrmChannelSheet(1))
 530:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(2), dy_ArrayAlrmChannelCol(2), sEventDate, i + 1, 0, dy_ArrayAlrmChannelSheet(2))
 540:            Call fkt_excelinsertfest_NetOffice(ExcelAppNO, ExcelWBkNO, ExcelWSNO, dy_ArrayAlrmChannelRow(3), dy_ArrayAlrmChannelCol(3), sEventTime, i + 1, 0, dy_ArrayAlrmChannelSheet(3))
@@ -1060,9 +1074,9 @@ L0:
 600:
         End If
 
-        ' Because of On Error Resume Next this line is reached even when a reader call or cell
-        ' write failed, so True does not mean every alarm or event was written.
-        Return True
+        ' Because of On Error Resume Next this line is reached even when a cell write failed, so
+        ' True does not mean every alarm or event was written. A failed reader call gives False.
+        Return bReadOk
 
     End Function
 
