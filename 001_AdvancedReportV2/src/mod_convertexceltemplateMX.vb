@@ -355,7 +355,7 @@ Module mod_convertexceltemplateMX
 260:        If lCRCStatus > 0 And Not bManuel Then
 270:            dy_errorstrfkt = dy_strfkt & " - CRC Error: Check file"
 280:            fkt_MXconvertXLSTPL = 1
-290:
+290:            GoTo 2640
             End If
 
 300:        fkt_excelinsertAdvanced(ExcelApp, ExcelWBk, ExcelWS, "recordertype", sDeviceType, Nothing)
@@ -664,7 +664,7 @@ Module mod_convertexceltemplateMX
                 ' filled before the exception is kept in the template file.
                 yAdvData.cDllMXCloseReadFile(lHandle)
             End If
-            If Not gl_bOptionOnlyPrintNotSave Then
+            If Not gl_bOptionOnlyPrintNotSave AndAlso ExcelWBk IsNot Nothing Then
                 ExcelWBk.Save()
             End If
 2800:       gl_dontcopySourcefile = True
@@ -831,6 +831,12 @@ Schluss:
 ' Runtime errors land here. The source file is closed and the workbook saved as in Schluss, and
 ' the return value stays 0.
 RUNERR:
+        gl_dontcopySourcefile = True
+        Dim sbErr As New System.Text.StringBuilder
+        sbErr.Append("mod_convertexceltemplateMX.fkt_MXconvertXLSTPLALML").AppendLine()
+        sbErr.Append("Error line: " & Err.Erl).AppendLine()
+        sbErr.Append(Err.Description).AppendLine()
+        clsLog.Eventlog(sbErr, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 1530:   If lHandle > 0 Then
             yAdvData.cDllMXCloseReadFile(lHandle)
         End If
