@@ -187,6 +187,7 @@ Module mod_convertexceltemplateMX_EPP
     Private Sub sub_ClearValues()
         ' Assigning Nothing to a numeric field sets it to 0.
         lCRCStatus = Nothing
+        dy_iReturnValue = 0
         sFileType = ""
         sDeviceType = ""
         sSerialNo = ""
@@ -314,6 +315,7 @@ Module mod_convertexceltemplateMX_EPP
 230:        fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "software", gl_sExeName & " " & gl_sExeVersion)
 
             'Open the File
+            lHandle = 0
 240:        i = yAdvData.cDllMXOpenReadFile(sSourceFile, lHandle)
             'PASS FILEINFO
 250:        yAdvData.cMXGetInfo(lHandle, sSourceFile, lCRCStatus, sFileType, sDeviceType, sSerialNo, sFileStatus, sPost, sFileMessage, lMeasChannelCount, _
@@ -325,6 +327,7 @@ Module mod_convertexceltemplateMX_EPP
 
 270:            dy_errorstrfkt = dy_strfkt & " - CRC Error: Check file"
 280:            dy_iReturnValue = 1
+                GoTo 2640
             End If
 
             'INSERT RECORDERTYPE
@@ -335,8 +338,8 @@ Module mod_convertexceltemplateMX_EPP
             'SET FILENAME RECORDERTYPE SERIALNO
 
 320:        If lCRCStatus > 0 Then
-                ' This also runs when bManuel is True. In this function a damaged file is still
-                ' converted in full, and only this note and a return value of 1 mark it.
+                ' Reached with a CRC error only when bManuel is True; the damaged file is then
+                ' converted in full and marked by this note.
                 sFileMessage = sFileMessage & " <File damaged [CRC Error]>"
             End If
 330:        fkt_excelInsertAdvanced_EPP(ExcelAppEPP, ExcelWBk, ExcelWS, "filemessage", sFileMessage)
@@ -457,11 +460,13 @@ Module mod_convertexceltemplateMX_EPP
             'TRIGGER POINT
             'MSDateTime setzen
 1090:       dy_messdatetimearray(0) = dy_TriggerDate & " " & dy_TriggerTime
-1100:       dy_messdatetimearray(1) = dy_messdatetimearray(0)
-            'MSDate
-1110:       dy_messdatearray(1) = dy_TriggerDate
-            'MSTime
-1120:       dy_messtimearray(1) = dy_TriggerTime
+            If lValidDataCount > 0 Then
+1100:           dy_messdatetimearray(1) = dy_messdatetimearray(0)
+                'MSDate
+1110:           dy_messdatearray(1) = dy_TriggerDate
+                'MSTime
+1120:           dy_messtimearray(1) = dy_TriggerTime
+            End If
 1130:       If gl_triggerpoint = 0 Then
                 ' A trigger point of 0 is raised to 1, so it counts as the first sample.
                 gl_triggerpoint = 1
@@ -522,7 +527,7 @@ Module mod_convertexceltemplateMX_EPP
 
 
             'Untersuchung Messung
-1430:       If gl_bMesurementdata Then
+1430:       If gl_bMesurementdata And lValidDataCount > 0 Then
                 ' Rows of gl_ListMeasurementValueFile for one channel index. If a channel index
                 ' has no rows, ListMeasurementCollection(0) throws, and the whole conversion ends
                 ' in the Catch block.
