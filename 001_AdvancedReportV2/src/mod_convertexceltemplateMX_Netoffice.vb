@@ -382,9 +382,9 @@ Module mod_convertexceltemplateMX_Netoffice
 
 
          dy_lineno = 280
-         ' A damaged file without bManuel only sets the return value to 1. Conversion continues,
-         ' and the workbook is still filled and saved. With bManuel the return value stays 0, and
-         ' only the file message below records the CRC error.
+         ' A damaged file without bManuel sets the return value to 1 and goes straight to closing
+         ' the file and saving the workbook. With bManuel the return value stays 0, and only the
+         ' file message below records the CRC error.
          If lCRCStatus > 0 And bManuel = False Then
             ' File is CRC damaged
             dy_lineno = 290
@@ -392,6 +392,7 @@ Module mod_convertexceltemplateMX_Netoffice
             dy_lineno = 300
             dy_iReturnValue = 1
             dy_lineno = 310
+            GoTo 2080
          End If
 
          dy_lineno = 320
@@ -859,7 +860,7 @@ Module mod_convertexceltemplateMX_Netoffice
          dy_lineno = 2070
          ' Leaves the first sheet active when the workbook is saved.
          ExcelAppNO.ActiveWorkbook.Sheets(1).Activate()
-         dy_lineno = 2080
+2080:    dy_lineno = 2080
          ' The DLL handle is closed only when the open call set it above 0.
          If lHandle > 0 Then
             yAdvData.cDllMXCloseReadFile(lHandle)
@@ -871,6 +872,7 @@ Module mod_convertexceltemplateMX_Netoffice
          End If
          dy_lineno = 2100
       Catch ex As Exception
+         Dim dy_iErrorLine As Integer = dy_lineno
          dy_lineno = 2110
          ' The error path mirrors the normal cleanup: close the file and save the partial result
          ' unless print-only mode is set. It then logs the last dy_lineno with the exception and
@@ -884,7 +886,7 @@ Module mod_convertexceltemplateMX_Netoffice
             ExcelWBKNO.Save()
          End If
          dy_lineno = 2130
-         sbError.Append("Error line: " & CStr(dy_lineno)).AppendLine()
+         sbError.Append("Error line: " & CStr(dy_iErrorLine)).AppendLine()
          dy_lineno = 2140
          sbError.Append(ex.ToString).AppendLine()
          dy_lineno = 2150
@@ -1040,6 +1042,12 @@ Module mod_convertexceltemplateMX_Netoffice
 ' Reached only through On Error GoTo; the Return above keeps normal flow from falling into it. The
 ' error path still saves whatever was written unless print-only mode is set.
 L0:
+      Dim sbErrorAlml As New StringBuilder
+      sbErrorAlml.Append("mod_convertexceltemplateMX_Netoffice.fkt_MXconvertXLSTPLALML_NetOffice").AppendLine()
+      sbErrorAlml.Append("Error line: " & CStr(Erl())).AppendLine()
+      sbErrorAlml.Append(Err.GetException().ToString).AppendLine()
+      clsLog.Eventlog(sbErrorAlml, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+      gl_dontcopySourcefile = True
 1530: If lHandle > 0 Then
          yAdvData.cDllMXCloseReadFile(lHandle)
       End If
