@@ -192,12 +192,18 @@ Module mod_createziperror
 
 170:
             Dim lRet As Integer
-            lRet = BackupEventLog(hEventLogExcelSheets, sFile)
+            Try
+                lRet = BackupEventLog(hEventLogExcelSheets, sFile)
+            Catch
+                CloseEventLog(hEventLogExcelSheets)
+                Throw
+            End Try
 180:
             If lRet = 0 Then
 
 190:
                 Debug.Write("BackupEventLog Failed")
+                CloseEventLog(hEventLogExcelSheets)
 200:
                 Return False
             End If
@@ -272,11 +278,16 @@ Module mod_createziperror
             pack = Package.Open(sErrorFile, FileMode.OpenOrCreate, FileAccess.ReadWrite)
 
 150:
-            For Each o As String In lstFiles
+            Try
+                For Each o As String In lstFiles
 160:
-                Sub_AddToArchive(pack, o)
+                    Sub_AddToArchive(pack, o)
 170:
-            Next
+                Next
+            Catch
+                pack.Close()
+                Throw
+            End Try
 
 180:
             ' Close writes the parts to disk. Originals are deleted only after this, so a packing
