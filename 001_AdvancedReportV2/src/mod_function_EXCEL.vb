@@ -48,9 +48,9 @@ Module mod_function_EXCEL
 
             '------------------------------
 170:
-            ' A macro-enabled target is needed so the macro can run and be saved. The check is
-            ' case-sensitive, so ".XLSX" keeps format 51.
-            If bRunMacro And gl_sFileExtStr = ".xlsx" Then
+            ' A macro-enabled target is needed so the macro can run and be saved. The check
+            ' ignores case, so ".XLSX" also gets format 52.
+            If bRunMacro And gl_sFileExtStr.ToLower = ".xlsx" Then
 180:
                 gl_sFileExtStr = ".xlsm"
 190:
@@ -437,10 +437,11 @@ Module mod_function_EXCEL
                 bKeyExist = clsReg.DoesKeyExist(cls_NGSRegistry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sTrustedFunctionsKey)
                 If bKeyExist Then
 250:
-                    ' This deletes every LocationN key from Location0 up to the first missing
-                    ' number, whatever its Path; sPath is only written to the log. Entries after a
-                    ' gap in the numbering are kept.
-                    clsReg.DeleteKey(cls_NGSRegistry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sTrustedFunctionsKey, True)
+                    ' This deletes each LocationN key from Location0 up to the first missing
+                    ' number whose Path matches sPath. Entries after a gap in the numbering are kept.
+                    If clsReg.QueryValue(cls_NGSRegistry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sTrustedFunctionsKey, "Path", "") = clsFU.AddBackSlash(sPath) Then
+                        clsReg.DeleteKey(cls_NGSRegistry.ERegistryPossibleRoots.HKEY_CURRENT_USER, sTrustedFunctionsKey, True)
+                    End If
 260:
                 End If
 
@@ -532,6 +533,7 @@ Module mod_function_EXCEL
 180:
             Dim sPrinter As String = sPrinterName
 
+            Try
 190:
             ' The default system printer is switched for PrintOut and restored below. Restore
             ' failures are swallowed so that a completed print still returns 0.
@@ -545,9 +547,8 @@ Module mod_function_EXCEL
             If gl_sPrintpage.Length > 0 Then
 230:
                 ' gl_sPrintpage is a list separated by "|". A numeric entry is a sheet index and
-                ' anything else a sheet name. An empty entry selects nothing, so the sheet still
-                ' active is printed again. For example, "1|Summary|" prints sheet 1, then Summary,
-                ' then Summary again.
+                ' anything else a sheet name. An empty entry is skipped. For example,
+                ' "1|Summary|" prints sheet 1, then Summary.
                 Dim svPrintpage() As String = gl_sPrintpage.Split("|")
 240:
                 For i = 0 To UBound(svPrintpage)
@@ -574,7 +575,7 @@ Module mod_function_EXCEL
                     End If
 
 340:
-                    ExcelWBk.ActiveSheet.PrintOut()
+                    If Len(svPrintpage(i)) > 0 Then ExcelWBk.ActiveSheet.PrintOut()
 350:
                 Next
 360:
@@ -586,6 +587,7 @@ Module mod_function_EXCEL
 380:
             End If
 
+            Finally
 390:
             Try
 400:
@@ -597,6 +599,7 @@ Module mod_function_EXCEL
 430:
             Catch ex As Exception
 440:
+            End Try
             End Try
 450:
 460:
@@ -637,6 +640,7 @@ Module mod_function_EXCEL
 60:
             Dim arrPrintPage() As String
             Dim i As Integer
+            Dim bFirstSheet As Boolean = True
             Dim typ As Excel.XlFixedFormatType = Excel.XlFixedFormatType.xlTypePDF
             Dim Qual As Excel.XlFixedFormatQuality = Excel.XlFixedFormatQuality.xlQualityStandard
 
@@ -666,12 +670,14 @@ Module mod_function_EXCEL
                     End If
 
 170:
-                    ' Every listed sheet is exported to the same sPathAndFilename. Arguments:
-                    ' standard quality, document properties included, print areas honoured,
-                    ' starting at page 1, no viewer opened.
-                    ExcelWS.ExportAsFixedFormat(typ, sPathAndFilename, Qual, True, False, 1, , False)
+                    ' Every listed sheet is added to the selection, and the selection is exported
+                    ' once to sPathAndFilename. Arguments: standard quality, document properties
+                    ' included, print areas honoured, starting at page 1, no viewer opened.
+                    ExcelWS.Select(bFirstSheet)
+                    bFirstSheet = False
 180:
                 Next
+                DirectCast(ExcelWBk.ActiveSheet, Excel.Worksheet).ExportAsFixedFormat(typ, sPathAndFilename, Qual, True, False, 1, , False)
 190:
             Else
 200:
