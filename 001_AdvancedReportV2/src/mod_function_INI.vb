@@ -381,6 +381,7 @@ Module mod_function_INI
             intErl = 680
             clsLog.Eventlog(dyError, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
             intErl = 690
+            Return False
         End Try
 
         intErl = 700
