@@ -107,6 +107,7 @@ Module mod_main
                     '// there is no reportproject or no sourcefile 
 290:
                     dy_sErrorMessage = "Reportproject or Sourcefile does not exist!"
+                    gl_iExitCode = 3
 300:
                     clsLog.Eventlog("Startup Main Prozedure:" & vbNewLine &
                                 dy_sErrorMessage & vbNewLine & gl_sCommandSourceFile & vbNewLine & gl_sCommandProject, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, False)
@@ -185,9 +186,11 @@ Module mod_main
 590:
                     clsLog.Eventlog("Startup Main Prozedure: " & dy_sErrorMessage & vbNewLine & gl_sCommandProject, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, False)
 600:
-                    Environment.ExitCode = 3
+                    gl_iExitCode = 3
+                    Environment.ExitCode = gl_iExitCode
 610:
                     Application.Exit()
+                    Return gl_iExitCode
 620:
                 End If
 630:
@@ -233,8 +236,8 @@ Module mod_main
 780:
             clsLog.Eventlog(sb, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 790:
-            ' An exception is only logged, and the process still returns 0.
-            gl_iExitCode = 0
+            ' An exception is logged, and the process returns a nonzero code.
+            gl_iExitCode = 1
 800:
         End Try
 810:
