@@ -54,10 +54,11 @@ Module mod_msinfo
             intErl = 150
             mod_ShellAndWait.ShellAndWait(mtShellAndWait)
             intErl = 160
+            fkt_ExportMsinfo = True
 
         Catch ex As Exception
+            dyError.Append("Error line: " & CStr(intErl)).AppendLine()
             intErl = 170
-            dyError.Append("Error line: " & CStr(Err.Erl)).AppendLine()
             intErl = 180
             dyError.Append(ex.ToString).AppendLine()
 
