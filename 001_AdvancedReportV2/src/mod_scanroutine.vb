@@ -14,7 +14,7 @@ Module mod_scanroutine
     Public gl_aProjectData As New List(Of String)
     Public gl_iDayPrev As Integer
     Public gl_iHourPrev As Integer
-    Public gl_iMinutePrev As Integer
+    Public gl_iMinutePrev As Integer = -1
     Private mtShellAndWait As udtShellAndWait
     Private dy_oldsProjectName As String
     Private mtShellAndWaitTerminate As udtShellAndWait
@@ -84,7 +84,7 @@ Module mod_scanroutine
                 Else
                     clsLog.Eventlog("tm_starttime_Elapsed" & vbNewLine & "Error scaning... try again in 20 sec...", cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Warning, True)
                     tm_scantimer.Interval = 20000 '' give software time to clear error... and restart from 0 Time zu korrigieren
-                    tm_scantimer.Enabled = False
+                    tm_scantimer.Enabled = True
                 End If
             Else
                 clsLog.Eventlog("tm_starttime_Elapsed" & vbNewLine & "Error reading Projects... try again in 20 sec...", cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Warning, True)
@@ -107,7 +107,7 @@ Module mod_scanroutine
         Dim dy_ListBoxData As List(Of String)
         Dim dy_sProjectName As String
         ' Searches gl_sSourcepath with the patterns left by fkt_ReadConversionElement. A file that
-        ' matches two patterns is listed, and converted, twice. A missing directory throws, and
+        ' matches two patterns is listed, and converted, once. A missing directory throws, and
         ' the whole project is skipped.
         Dim dy_sCurItem As String
         Dim dy_arSplit() As String
@@ -186,6 +186,7 @@ Module mod_scanroutine
         Dim i_weekday As Integer = Now.DayOfWeek
 30:     Dim i_hour As Integer = Now.Hour
 40:     Dim i_minute As Integer = Now.Minute
+        Dim b_newminute As Boolean = Not (i_weekday = gl_iDayPrev And i_hour = gl_iHourPrev And i_minute = gl_iMinutePrev)
         '-------------------------------------------
 50:
         Try
@@ -195,7 +196,7 @@ Module mod_scanroutine
                         '' weekday / hour / minute 
 80:                     If i_weekday = gl_ListScanRoutineData(i_arrayindex).iWeekday Then
 90:                         If i_hour = gl_ListScanRoutineData(i_arrayindex).iHour Then
-100:                            If i_minute = gl_ListScanRoutineData(i_arrayindex).iMinute Then
+100:                            If i_minute = gl_ListScanRoutineData(i_arrayindex).iMinute AndAlso b_newminute Then
 110:                                fkt_scanproject(gl_ListScanRoutineData(i_arrayindex).sProjectName)
 120:
                                 End If
@@ -209,7 +210,7 @@ Module mod_scanroutine
                     Case 1
                         '' weekdays / hour / minute
 160:                    If i_hour = gl_ListScanRoutineData(i_arrayindex).iHour Then
-170:                        If i_minute = gl_ListScanRoutineData(i_arrayindex).iMinute Then
+170:                        If i_minute = gl_ListScanRoutineData(i_arrayindex).iMinute AndAlso b_newminute Then
 180:                            fkt_scanproject(gl_ListScanRoutineData(i_arrayindex).sProjectName)
 190:
                             End If
@@ -221,7 +222,7 @@ Module mod_scanroutine
                     ' and so on.
                     Case 2
                         '' minute
-220:                    If i_minute = gl_ListScanRoutineData(i_arrayindex).iMinute Then
+220:                    If i_minute = gl_ListScanRoutineData(i_arrayindex).iMinute AndAlso b_newminute Then
 230:                        fkt_scanproject(gl_ListScanRoutineData(i_arrayindex).sProjectName)
 240:
                         End If
@@ -281,7 +282,9 @@ Module mod_scanroutine
 80:         arrLines.Clear()
 
 90:         For Each sSource As String In gl_arFormatfile
-100:            arrLines.AddRange(Directory.GetFiles(gl_sSourcepath, sSource, SearchOption.AllDirectories))
+100:            For Each sFound As String In Directory.GetFiles(gl_sSourcepath, sSource, SearchOption.AllDirectories)
+                    If Not arrLines.Contains(sFound) Then arrLines.Add(sFound)
+                Next
 
 110:
             Next
