@@ -95,6 +95,7 @@ Module mod_translate
 
 330:
             Next
+            Return True
 
 340:
         Catch ex As Exception
@@ -163,6 +164,7 @@ Module mod_translate
                 End If
 170:
             Next
+            Return True
 180:
         Catch ex As Exception
 190:
