@@ -63,10 +63,10 @@ Public Class TextBoxDate
         End Get
         Set(ByVal value As DateOrTimeFormat)
             m_DateOrTimeFormat = value
-            ' MaxLength follows the length of the culture pattern string, e.g. "dd.MM.yyyy" gives
-            ' 10.
+            ' MaxLength follows the length of the culture pattern string (for dates, of a date with
+            ' two-digit day and month written in it), e.g. "dd.MM.yyyy" gives 10.
             If value = DateOrTimeFormat.DateFormat Then
-                Me.MaxLength = Me.DateFormat.Length
+                Me.MaxLength = New Date(2000, 12, 31).ToString(Me.DateFormat).Length
             ElseIf value = DateOrTimeFormat.TimeFormatLong Then
                 Me.MaxLength = Me.TimeFormatLong.Length
             ElseIf value = DateOrTimeFormat.TimeFormatShort Then
@@ -268,7 +268,7 @@ Public Class TextBoxDate
 
             ' Candidate is the current text with the clipboard text inserted at the caret.
             Dim s As String =
-                Text.Insert(SelectionStart, Clipboard.GetText())
+                Text.Remove(SelectionStart, SelectionLength).Insert(SelectionStart, Clipboard.GetText())
             ' With everything selected the paste replaces the whole text, so only the clipboard
             ' text is checked.
             If SelectionLength = Text.Length Then
@@ -304,7 +304,7 @@ Public Class TextBoxDate
                     e.Handled = True
                 Else
 
-                    Dim s As String = Text.Insert(SelectionStart, Clipboard.GetText())
+                    Dim s As String = Text.Remove(SelectionStart, SelectionLength).Insert(SelectionStart, Clipboard.GetText())
                     If SelectionLength = Text.Length Then
                         s = Clipboard.GetText()
                     End If
@@ -417,6 +417,10 @@ Public Class TextBoxDate
 
         'add the year if it missing
         ReDim Preserve s(2)
+        ' A year-first pattern is rearranged to month, day, year here and rejoined in its own order below.
+        Dim yearFirst As Boolean = Me.DateFormat.ToLower().StartsWith("y")
+        If yearFirst Then s = New String() {s(1), s(2), s(0)}
+        If String.IsNullOrEmpty(s(0)) Then Return False
         If String.IsNullOrEmpty(s(2)) Then _
             s(2) = Date.Today.Year.ToString()
 
@@ -448,6 +452,7 @@ Public Class TextBoxDate
         End If
 
         Dim datestring As String = String.Join(DateSeparator, s)
+        If yearFirst Then datestring = String.Join(DateSeparator, s(2), s(0), s(1))
         If Date.TryParse(datestring, m_Date) Then
             Return True
         Else
@@ -464,7 +469,11 @@ Public Class TextBoxDate
         'assume valid
         If String.IsNullOrEmpty(Text) Then Return True
 
+        ' Text written on Validated may carry the AM/PM marker, so it is taken as it stands when it parses.
+        If Date.TryParse(Text, m_Date) Then Return True
+
         Dim s() As String = Text.Split(TimeSeparator)
+        If String.IsNullOrEmpty(s(0)) Then Return False
 
         'only 2 separators allowed
         If s.GetUpperBound(0) > 2 Then Return False
