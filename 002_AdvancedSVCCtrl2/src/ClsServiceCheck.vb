@@ -116,8 +116,8 @@ Public Class ClsServiceCheck
         sErrMsg.Append(ServiceName).AppendLine()
         Try
             ServiceName = RealServiceName(ServiceName)
-            Dim sController As New ServiceController(ServiceName, mvar_sHost)
             If ServiceInstalled(ServiceName) = False Then Return True
+            Dim sController As New ServiceController(ServiceName, mvar_sHost)
             If sController.Status = ServiceControllerStatus.Stopped Then Return True
             sController.Stop()
             WaitCount = 0
@@ -139,7 +139,7 @@ Public Class ClsServiceCheck
             sErrMsg.Append("Could not Stop service.  Ensure it is not disabled or check User Rights!").AppendLine()
             sErrMsg.Append(ex.ToString).AppendLine()
             clsLog.Eventlog(sErrMsg, cls_LogEvents.EventPriority.Events0Main, EventLogEntryType.Error, True)
-            Return True
+            Return False
         End Try
     End Function
     Public Function StartService(ByVal ServiceName As String) As Boolean
@@ -217,6 +217,7 @@ Public Class ClsServiceCheck
                 sErrMsg.Append("InstallService: Unable to open Service Control Manager." & _
                                "Error: " & GetLastError().ToString & vbNewLine & _
                                "Start Program as User with administrative Rights (Administrator User).").AppendLine()
+                clsLog.Eventlog(sErrMsg, cls_LogEvents.EventPriority.Events0Main, EventLogEntryType.Error, True)
                 Return False
             End If
             ' The default binary is the service name plus ".exe" in the application folder, e.g.
@@ -238,6 +239,7 @@ Public Class ClsServiceCheck
                 CloseServiceHandle(lSCMHandle)
                 sErrMsg.Append("Unable to install service, could not create service handle. Error: " & GetLastError().ToString()).AppendLine()
                 sErrMsg.Append("  Check Username for Service Installation!!").AppendLine()
+                clsLog.Eventlog(sErrMsg, cls_LogEvents.EventPriority.Events0Main, EventLogEntryType.Error, True)
                 MsgBox("Unable to install service, could not create service handle. Error: " + GetLastError().ToString & vbNewLine & "Check Username for Service Installation!!")
                 Return False
             End If
@@ -301,13 +303,13 @@ Public Class ClsServiceCheck
     ''' Matches the service name, not the display name, ignoring case.
     ''' </summary>
     Public Function ServiceInstalled(ByVal ServiceName As String) As Boolean
-        For Each sc As ServiceController In ServiceController.GetServices
+        For Each sc As ServiceController In ServiceController.GetServices(mvar_sHost)
             If String.Compare(sc.ServiceName, ServiceName, True) = 0 Then Return True
         Next
         Return False
     End Function
     Public Function RealServiceName(ByVal ServiceName As String) As String
-        For Each sc As ServiceController In ServiceController.GetServices
+        For Each sc As ServiceController In ServiceController.GetServices(mvar_sHost)
             ' Returns the spelling the service manager reports, so later calls use the exact
             ' stored form of the name.
             If String.Compare(sc.ServiceName, ServiceName, True) = 0 Then Return sc.ServiceName
