@@ -80,7 +80,7 @@ Public Class frm_main
     Try
       iProgramCount = 40
       iProgramCount = 50
-      Dim rntClsService As ClsServiceCheck = New ClsServiceCheck("")
+      Dim rntClsService As ClsServiceCheck = New ClsServiceCheck(gl_sLocalPCName)
 
       iProgramCount = 60
       Dim readwritesetting As New frm_username
@@ -294,14 +294,13 @@ Public Class frm_main
   End Sub
 
   Private Sub cmd_uninstallservice_Click(sender As System.Object, e As System.EventArgs) Handles cmd_uninstallservice.Click
-    Dim rntClsService As ClsServiceCheck = New ClsServiceCheck("")
+    Dim rntClsService As ClsServiceCheck = New ClsServiceCheck(gl_sLocalPCName)
     If MsgBox("Do you realy want to uninstall the service?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-      ' StopService is repeated until it reports success, so uninstalling starts only after a stop
+      ' StopService is called once, so uninstalling starts only after a stop
       ' has succeeded.
-      While rntClsService.StopService(gl_sServiceName) = False
-      End While
+      Dim bStopped As Boolean = rntClsService.StopService(gl_sServiceName)
 
-      If rntClsService.ServiceInstalled(gl_sServiceName) = True Then
+      If bStopped AndAlso rntClsService.ServiceInstalled(gl_sServiceName) = True Then
         rntClsService.UninstallService(gl_sServiceName)
       End If
       rntClsService = Nothing
