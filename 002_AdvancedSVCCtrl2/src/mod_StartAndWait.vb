@@ -25,6 +25,7 @@ Module mod_StartAndWait
 40:
 50:
         Try
+            If dy_oExterneAnwendung IsNot Nothing Then dy_oExterneAnwendung.Dispose()
 60:         dy_oExterneAnwendung = New Process()
 
 70:         dy_oExterneAnwendung.StartInfo.FileName = sFilename
@@ -119,6 +120,7 @@ Module mod_StartAndWait
 500:                    dy_oWmic.StartInfo.Arguments = sPara
 
 510:                    dy_oWmic.Start()
+                        dy_oWmic.Dispose()
 
 520:
                     End If
