@@ -18,14 +18,15 @@ Public Class frm_main
     Private dy_sIniFile As String = gl_sPathAllUserApplication & gl_sPrgName & ".ini"
 
     ''' <summary>
-    ''' Runs on every activation, so the tree is rebuilt each time the window regains focus. The
+    ''' Runs on every activation, so the tree is rebuilt each time the window regains focus, unless
+    ''' there are unsaved edits. The
     ''' change flag is cleared before each selection because selecting a node raises AfterSelect,
     ''' which would otherwise ask to save.
     ''' </summary>
     Private Sub frm_main_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         TranslateForm(Me)
 
-        gl_bSettingsChange = False
+        If gl_bSettingsChange Then Return
 
         fkt_loadSettings()
 
@@ -62,6 +63,9 @@ Public Class frm_main
         pic_lock.Visible = AppStatus.PasswordLocked
 
         clsFU.INIRead(dy_sIniFile, "settings", "LastSelectedConvertionProject", lbl_projectname.Text)
+
+        ' The designer's initial tick of "Project Active" raised CheckedChanged; it is no edit.
+        gl_bSettingsChange = False
 
         Return
     End Sub
@@ -432,6 +436,7 @@ Public Class frm_main
             sb.Append("Error line: " & Err.Erl()).AppendLine()
             sb.Append(ex.ToString()).AppendLine()
             clsLog.Eventlog(sb, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Return False
         End Try
 
 660:    Return True
