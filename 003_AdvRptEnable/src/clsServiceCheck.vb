@@ -137,7 +137,7 @@ Public Class ClsServiceCheck
             Case ServiceControllerStatus.ContinuePending
                 Return "continue pending"
             Case ServiceControllerStatus.PausePending
-                Return ServiceControllerStatus.ContinuePending.ToString
+                Return "pause pending"
             Case Else
                 Return "error"
         End Select
@@ -291,8 +291,8 @@ Public Class ClsServiceCheck
             Return False
         End If
         ' gl_sPathApplication must end with a path separator; "C:\App\" and "Svc" give
-        ' "C:\App\Svc.exe".
-        CrString = gl_sPathApplication & ServiceName & ".exe"
+        ' "C:\App\Svc.exe", enclosed in double quotes.
+        CrString = """" & gl_sPathApplication & ServiceName & ".exe" & """"
         ' Own process, automatic start, normal error control. The null account and password make
         ' it run as LocalSystem, and no group or dependencies are set.
         hSvc = CreateService(hSCM, _
