@@ -50,7 +50,7 @@ Public Class clsThisApp
             ThisApp = AppDomain.CurrentDomain
 
             mAppPath = ThisApp.SetupInformation.ApplicationBase
-            mExeName = Dir(mAppPath)
+            mExeName = System.IO.Path.GetFileName(Reflection.Assembly.GetExecutingAssembly().Location)
             oWords = Split(mExeName, ".")
             ' The program name is the text before the first dot, so "Report.Tool.exe" gives
             ' "Report".
