@@ -156,6 +156,7 @@ Public Class cls_FileUtilities
 #End Region
 
     Private mFilename As String '  vars for INI
+    Private mWavHandle As GCHandle
     Dim IniData As List(Of String) '  vars for INI
 
 #Region "Basic File & Directory Functions"
@@ -211,7 +212,7 @@ Public Class cls_FileUtilities
         ' return any line from a text file
         ' return empty string if out of range
         Try
-            Dim arr() As String = My.Computer.FileSystem.ReadAllText(mfile, System.Text.Encoding.Default).Split(vbCr)
+            Dim arr() As String = My.Computer.FileSystem.ReadAllText(mfile, System.Text.Encoding.Default).Split(New String() {vbCrLf, vbCr, vbLf}, StringSplitOptions.None)
             If line > 0 Then
                 Return arr(line - 1)
             ElseIf line < 0 Then
@@ -287,7 +288,7 @@ Public Class cls_FileUtilities
 
     Public Function GetFileExtension(ByVal mPath As String) As String
         Dim mFile As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(mPath)
-        Return mFile.Extension.Substring(1, mFile.Extension.Length - 1)
+        Return mFile.Extension.TrimStart("."c)
 
     End Function
 
@@ -305,7 +306,7 @@ Public Class cls_FileUtilities
             sReturnPath = PathReplace(mPath)
         End If
 
-        If mPath.Contains("%") Then
+        If sReturnPath <> mPath AndAlso sReturnPath.Contains("%") Then
             sReturnPath = CheckPath(sReturnPath)
         End If
         Return sReturnPath
@@ -492,7 +493,7 @@ Public Class cls_FileUtilities
     Public Function FolderNameOnly(ByVal mPath As String) As String
         ' return C:\Temp\
         ' FilePath C:\Temp\New Folder
-        Return GetPathOnly(Path.GetDirectoryName(mPath))
+        Return GetPathOnly(RemoveBackSlash(mPath))
     End Function
 
     Public Function AddBackSlash(ByVal mPath As String) As String
@@ -618,8 +619,9 @@ Public Class cls_FileUtilities
             Dim files = (From file In foundFiles Where file.LastWriteTime < System.DateTime.Now.AddDays(iDateOlderThan) Select file.FullName).ToArray()
 
             For Each sEachFile In files
+                Dim dLastWrite As Date = File.GetLastWriteTime(sEachFile)
 140:            bDeleted = DeleteFile(sEachFile)
-150:            dy_ListDeletedFiles.Add(sEachFile & vbTab & File.GetLastWriteTime(sEachFile) & vbTab & "Delete:" & bDeleted.ToString)
+150:            dy_ListDeletedFiles.Add(sEachFile & vbTab & dLastWrite & vbTab & "Delete:" & bDeleted.ToString)
 160:
             Next
 170:
@@ -677,6 +679,10 @@ Public Class cls_FileUtilities
         g.DrawImage(TransparentBitmap, _
                     New Rectangle(0, 0, SourceBitmap.Width, SourceBitmap.Height), _
                     0, 0, SourceBitmap.Width, SourceBitmap.Height, GraphicsUnit.Pixel, ia)
+        TransparentBitmap.Dispose()
+        SourceBitmap.UnlockBits(bitmapData)
+        SourceBitmap.Dispose()
+        ia.Dispose()
     End Sub
 
     Public Sub FitImageToPicturebox(ByVal mImage As Image, ByVal Pic As PictureBox, ByVal WH As Integer)
@@ -769,7 +775,9 @@ Public Class cls_FileUtilities
         Dim thisAsm As Assembly = Assembly.GetExecutingAssembly()
         ResFileName = thisAsm.GetName.Name & "." & ResFileName
         Dim stmReader As Stream = thisAsm.GetManifestResourceStream(ResFileName)
-        returnIcon = Image.FromStream(stmReader)
+        Using tmpImage As Image = Image.FromStream(stmReader)
+            returnIcon = New Bitmap(tmpImage)
+        End Using
         stmReader.Close()
         Return returnIcon
     End Function
@@ -801,7 +809,13 @@ Public Class cls_FileUtilities
         Dim stmReader As Stream = thisAsm.GetManifestResourceStream(ResFileName)
         Dim returnBytes(stmReader.Length - 1) As Byte
         stmReader.Read(returnBytes, 0, stmReader.Length)
-        PlaySound(returnBytes, 0, 8215)
+        Dim hWav As GCHandle = GCHandle.Alloc(returnBytes, GCHandleType.Pinned)
+        If PlaySound(returnBytes, 0, 8215) Then
+            If mWavHandle.IsAllocated Then mWavHandle.Free()
+            mWavHandle = hWav
+        Else
+            hWav.Free()
+        End If
         stmReader.Close()
     End Sub
 
@@ -868,8 +882,8 @@ Public Class cls_FileUtilities
 
     Public Function CompareHashes(ByVal mHash1 As Byte(), ByVal mHash2 As Byte()) As Boolean
         Dim mEncoding As System.Text.Encoding = System.Text.Encoding.ASCII
-        Dim mStr1 As String = mEncoding.GetString(mHash1)
-        Dim mStr2 As String = mEncoding.GetString(mHash2)
+        Dim mStr1 As String = Convert.ToBase64String(mHash1)
+        Dim mStr2 As String = Convert.ToBase64String(mHash2)
         Return mStr1.Equals(mStr2)
     End Function
 
@@ -980,12 +994,11 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function AreStringArraysIdentical(ByVal Array1() As String, ByVal Array2() As String) As Boolean
-        Const Delim As String = " "
-        If Join(Array1, Delim) = Join(Array2, Delim) Then
-            Return True
-        Else
-            Return False
-        End If
+        If Array1.Length <> Array2.Length Then Return False
+        For i As Integer = 0 To Array1.Length - 1
+            If Array1(i) <> Array2(i) Then Return False
+        Next
+        Return True
     End Function
 
 #End Region
@@ -993,7 +1006,7 @@ Public Class cls_FileUtilities
 #Region "Version Functions"
     Public Function VersionString() As String
         Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly.Location)
-        Return fvi.FileMajorPart & "." & fvi.FileMinorPart & "." & fvi.FileBuildPart.ToString.Substring(0, 1) & "." & fvi.FilePrivatePart.ToString.Substring(0, 1)
+        Return fvi.FileMajorPart & "." & fvi.FileMinorPart & "." & fvi.FileBuildPart & "." & fvi.FilePrivatePart
     End Function
 
 
@@ -1169,7 +1182,11 @@ Public Class cls_FileUtilities
 
         If FindWhat.Length Then
             Do
-                iRetVal = LV.FindString(FindWhat, iRetVal)
+                If WholeItemText Then
+                    iRetVal = LV.FindStringExact(FindWhat, iRetVal)
+                Else
+                    iRetVal = LV.FindString(FindWhat, iRetVal)
+                End If
                 If iRetVal <> -1 Then Exit Do
             Loop While iRetVal <> -1
 
@@ -1275,7 +1292,7 @@ Public Class cls_FileUtilities
 
     Public Function RandomNumber(ByVal Max As Double, ByVal min As Double)
         Randomize()
-        Return CInt((Max - min + 1) * Rnd() + min)
+        Return CInt(Int((Max - min + 1) * Rnd() + min))
     End Function
 
     Public Function PlainBoboIt(ByVal ToBobo As String) As String
