@@ -202,6 +202,7 @@ Module mod_function_INI
             clsLog.Eventlog(dy_sts, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
             dy_Start = 680
             Err.Clear()
+            Return False
         End Try
 
         dy_Start = 690
@@ -239,15 +240,17 @@ Module mod_function_INI
 
         dy_Start = 50
         Dim lstReturn As New List(Of String)
+        Dim f As IO.FileStream = Nothing
+        Dim sr As IO.StreamReader = Nothing
         dy_Start = 60
         Try
 
             dy_Start = 70
             ' FileShare.ReadWrite lets the file be opened even when another process holds it open
             ' for writing. SequentialScan only hints at front-to-back reading.
-            Dim f As New IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite, 4096, System.IO.FileOptions.SequentialScan)
+            f = New IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite, 4096, System.IO.FileOptions.SequentialScan)
             dy_Start = 80
-            Dim sr As New IO.StreamReader(f)
+            sr = New IO.StreamReader(f)
             dy_Start = 90
             line = sr.ReadLine()
             dy_Start = 100
@@ -279,6 +282,9 @@ Module mod_function_INI
             clsLog.Eventlog(dy_sts, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, False)
             dy_Start = 220
             Err.Clear()
+        Finally
+            If sr IsNot Nothing Then sr.Close()
+            If f IsNot Nothing Then f.Close()
         End Try
 
         dy_Start = 230
