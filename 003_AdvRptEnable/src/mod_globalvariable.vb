@@ -20,7 +20,7 @@ Module mod_globalvariable
         Dim lpSecurityDescriptor As Integer
         Dim bInheritHandle As Integer
     End Structure
-    Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
+    Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
 
 #End Region
 
