@@ -43,7 +43,7 @@ Module mod_main
         Catch ex As Exception
 650:        dy_sErrorMessage = "Error line: " & Err.Erl
 660:        fkt_Eventlog("mod_main.Main", dy_sErrorMessage & vbCrLf & ex.ToString, EventPriority.Events0Main, EventLogEntryType.Error, True)
-670:        gl_iExitCode = 0
+670:        gl_iExitCode = 1
 680:
         End Try
 
