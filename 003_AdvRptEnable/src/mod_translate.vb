@@ -43,6 +43,7 @@ Module mod_translate
                     If dy_sTxT.Length > 0 Then ctrl.Text = dy_sTxT
                 End If
             Next
+            TranslateForm = True
         Catch ex As Exception
             dy_sErrorMessage = "Error line: " & Err.Erl
             fkt_Eventlog("AdvancedReportV2.mod_translate.TranslateForm", dy_sErrorMessage & vbCrLf & ex.ToString, EventPriority.Events0Main, EventLogEntryType.Error, True)
