@@ -141,7 +141,7 @@ Public Class cls_FileUtilities
 
     Public Function GetFileExtension(ByVal mPath As String) As String
         Dim mInfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(mPath)
-        Dim retStr As String = mInfo.Extension.Substring(1, mInfo.Extension.Length - 1)
+        Dim retStr As String = mInfo.Extension.TrimStart("."c)
         Return retStr
     End Function
 
@@ -258,7 +258,7 @@ Public Class cls_FileUtilities
         Return mRet
     End Function
     Public Function FolderNameOnly(ByVal mPath As String) As String
-        Return GetPathOnly(IO.Path.GetDirectoryName(mPath))
+        Return GetPathOnly(RemoveBackSlash(mPath))
     End Function
 
     Public Function AddBackSlash(ByVal mPath As String) As String
@@ -531,6 +531,10 @@ Public Class cls_FileUtilities
         Dim bp As New Bitmap(bmpdata.Width, bmpdata.Height, bmpdata.Stride, Imaging.PixelFormat.Format32bppArgb, bmpdata.Scan0)
         g.DrawImage(bp, New Rectangle(0, 0, bmp.Width, bmp.Height), _
                                             0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, drawAttr)
+        bp.Dispose()
+        bmp.UnlockBits(bmpdata)
+        bmp.Dispose()
+        drawAttr.Dispose()
     End Sub
 
     Public Sub FitImageToPicturebox(ByVal mImage As Image, ByVal Pic As PictureBox, ByVal WH As Integer)
@@ -614,7 +618,9 @@ Public Class cls_FileUtilities
         Dim ResAsm As System.Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly()
         ResFileName = ResAsm.GetName.Name & "." & ResFileName
         Dim ResStream As System.IO.Stream = ResAsm.GetManifestResourceStream(ResFileName)
-        ImageFromResource = Image.FromStream(ResStream)
+        Dim mBytes(Convert.ToInt32(ResStream.Length) - 1) As Byte
+        ResStream.Read(mBytes, 0, Convert.ToInt32(ResStream.Length))
+        ImageFromResource = Image.FromStream(New IO.MemoryStream(mBytes))
         ResStream.Close()
     End Function
 
@@ -642,7 +648,7 @@ Public Class cls_FileUtilities
         Dim ResStream As System.IO.Stream = ResAsm.GetManifestResourceStream(ResFileName)
         Dim mRet(Convert.ToInt32(ResStream.Length) - 1) As Byte
         ResStream.Read(mRet, 0, Convert.ToInt32(ResStream.Length))
-        PlaySound(mRet, 0, 8215)
+        PlaySound(mRet, 0, 8214)
         ResStream.Close()
     End Sub
 
@@ -707,7 +713,7 @@ Public Class cls_FileUtilities
 
     Public Function CompareHashes(ByVal mHash1() As Byte, ByVal mHash2() As Byte) As Boolean
         Dim enc As System.Text.Encoding = System.Text.Encoding.ASCII
-        Return enc.GetString(mHash1).Equals(enc.GetString(mHash2))
+        Return BitConverter.ToString(mHash1).Equals(BitConverter.ToString(mHash2))
     End Function
 
     Public Function MakeBase64(ByVal Text As String) As String
@@ -818,12 +824,16 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function AreStringArraysIdentical(ByVal Array1() As String, ByVal Array2() As String) As Boolean
-        Return Join(Array1) = Join(Array2)
+        If Array1.Length <> Array2.Length Then Return False
+        For i As Integer = 0 To Array1.Length - 1
+            If Array1(i) <> Array2(i) Then Return False
+        Next
+        Return True
     End Function
 
     Public Function VersionString() As String
         Dim versionInfo As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)
-        Return versionInfo.FileMajorPart & "." & versionInfo.FileMinorPart & "." & versionInfo.FileBuildPart.ToString.Substring(0, 1) & "." & versionInfo.FilePrivatePart.ToString.Substring(0, 1)
+        Return versionInfo.FileMajorPart & "." & versionInfo.FileMinorPart & "." & versionInfo.FileBuildPart & "." & versionInfo.FilePrivatePart
     End Function
 #End Region
 
@@ -896,8 +906,8 @@ Public Class cls_FileUtilities
                         strTmp = temp(0) & SplitChar
                         If temp.Length > 1 Then
                             strTmp &= temp(1)
-                            For i = 2 To temp.Length - 2
-                                strTmp &= temp(i) & AssignChar
+                            For i = 2 To temp.Length - 1
+                                strTmp &= AssignChar & temp(i)
                             Next
                         End If
                         IniData.Add(strTmp)
@@ -966,7 +976,11 @@ Public Class cls_FileUtilities
 
         If FindWhat.Length <> 0 Then
             Do
-                lastIndex = LV.FindString(FindWhat, lastIndex)
+                If WholeItemText Then
+                    lastIndex = LV.FindStringExact(FindWhat, lastIndex)
+                Else
+                    lastIndex = LV.FindString(FindWhat, lastIndex)
+                End If
                 If lastIndex <> -1 Then
                     Exit Do
                 End If
@@ -1058,11 +1072,13 @@ Public Class cls_FileUtilities
     End Function
 
     Public Sub SaveSerializedObject(ByVal mPath As String, ByVal obj As Object)
-        If IO.File.Exists(mPath) Then DeleteFile(mPath, True)
         Dim mBinary As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        Dim mBuffer As New IO.MemoryStream
+        mBinary.Serialize(mBuffer, obj)
+        If IO.File.Exists(mPath) Then DeleteFile(mPath, True)
         Dim mStream As New IO.FileStream(mPath, IO.FileMode.Create, IO.FileAccess.ReadWrite)
         Try
-            mBinary.Serialize(mStream, obj)
+            mBuffer.WriteTo(mStream)
         Catch ex As Exception
         End Try
         mStream.Close()
@@ -1083,7 +1099,7 @@ Public Class cls_FileUtilities
 
     Public Function RandomNumber(ByVal Max As Short, ByVal min As Short) As Short
         Call Randomize()
-        Return Convert.ToInt16(((Max - min) + 1) * Rnd() + min)
+        Return Convert.ToInt16(Int(((Max - min) + 1) * Rnd() + min))
     End Function
 
     Public Function PlainBoboIt(ByVal ToBobo As String) As String
