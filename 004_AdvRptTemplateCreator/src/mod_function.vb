@@ -28,7 +28,7 @@ Module mod_function
         ' Den Pfad der Anwendung einlesen und evtl. alte ini-Date laden
         bRetValue = fkt_ReadVersion()
         'Versionsinformationen einlesen. Diese sind immer aktuell. 
-        bRetValue = fkt_ReadRegistrySettings(True)
+        bRetValue = fkt_ReadRegistrySettings(True) AndAlso bRetValue
         'Einstellungen aus der Registry einlesen
         Return bRetValue
     End Function
@@ -88,7 +88,7 @@ Module mod_function
     Public Function fkt_IstExcel64Bit() As Integer
         ' GetValue gives Nothing for an absent key; CStr makes that an empty string, leaving just
         ' EXCEL.EXE.
-        Dim dy_sFile As String = CStr(GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\excel.exe", "Path", "Key does not exist")) + "EXCEL.EXE"
+        Dim dy_sFile As String = CStr(GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\excel.exe", "Path", "")) + "EXCEL.EXE"
         If dy_sFile = "EXCEL.EXE" Then
             MessageBox.Show("No Excel installed")
             Return False
