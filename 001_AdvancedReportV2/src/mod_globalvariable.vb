@@ -10,7 +10,7 @@ Module mod_globalvariable
     ''' instances can detect each other. The A alias passes lpName as an ANSI string.
     ''' </summary>
     Public Declare Function CreateMutex Lib "kernel32" Alias "CreateMutexA" (ByRef lpMutexAttributes As SECURITY_ATTRIBUTES, ByVal bInitialOwner As Integer, ByVal lpName As String) As Integer
-    Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
+    Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
     Public gl_lMutexHandle As Long
     Public gl_ApplicationMode As ApplicationModeStatus
     Public gl_iMeasurementcountStart As Integer
