@@ -76,11 +76,10 @@ Module mod_main
 
 230:                If gl_bCommandInstall Then
                         'Den Service erst stoppen
-240:                    While dy_objClsServiceCheck.StopService(gl_sServiceName) = False
+240:                    Dim bStopped As Boolean = dy_objClsServiceCheck.StopService(gl_sServiceName)
 250:
-                        End While
 
-260:                    If dy_objClsServiceCheck.ServiceInstalled(gl_sServiceName) = True Then
+260:                    If bStopped AndAlso dy_objClsServiceCheck.ServiceInstalled(gl_sServiceName) = True Then
                             'Service ist Installiert, jetzt deinstallieren
 270:
 280:                        Dim dy_objClsServiceCheck2 As ClsServiceCheck
@@ -113,11 +112,10 @@ Module mod_main
 400:
                     ElseIf gl_bCommandUnInstall Then
                         'Den Service erst stoppen
-410:                    While dy_objClsServiceCheck.StopService(gl_sServiceName) = False
+410:                    Dim bStopped As Boolean = dy_objClsServiceCheck.StopService(gl_sServiceName)
 420:
-                        End While
 
-430:                    If dy_objClsServiceCheck.ServiceInstalled(gl_sServiceName) = True Then
+430:                    If bStopped AndAlso dy_objClsServiceCheck.ServiceInstalled(gl_sServiceName) = True Then
                             'Service ist Installiert, jetzt deinstallieren
 440:                        dy_objClsServiceCheck.UninstallService(gl_sServiceName)
 
