@@ -109,6 +109,7 @@ Public Class frm_channelselection
                 Dim ifor As Integer
                 ' gl_sFileInfo is read as rows of name/value pairs. Length counts both columns, so
                 ' 10 rows give Length 20 and the loop runs 0 to 9.
+                dy_sGroups = ""
                 For ifor = 0 To (gl_sFileInfo.Length() / 2 - 1)
                     If gl_sFileInfo(ifor, 0) = "sGroupName" Then
                         dy_sGroups = gl_sFileInfo(ifor, 1)
