@@ -44,7 +44,7 @@ Partial Public Class frm_mdic_conversion
             txt_targetpathsourcefile.Text = FolderBrowserDialog1.SelectedPath
         End If
         'Path TargetSource a Path Source kann nicht sammen sein
-        If InStr(txt_targetpathsourcefile.Text, txt_sourcepath.Text) > 0 Or InStr(txt_sourcepath.Text, txt_targetpathsourcefile.Text) > 0 Then
+        If InStr(txt_targetpathsourcefile.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, txt_sourcepath.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0 Or InStr(txt_sourcepath.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar, txt_targetpathsourcefile.Text.TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar) > 0 Then
             ' InStr finds a zero-length search string at position 1, so a blank path on one side
             ' also counts as overlapping and turns the box red.
             txt_targetpathsourcefile.BackColor = Color.LightCoral
