@@ -263,6 +263,7 @@ Module mod_Function_NetOffice
                 Dim sResult As String
 
 
+                Try
                 ' If the printer cannot be set, printing still goes ahead on the current default
                 ' printer.
                 If clsPrinter.SetDefaultSystemPrinter1(sPrint) = False Then
@@ -298,8 +299,8 @@ Module mod_Function_NetOffice
                             End If
                             iRefForErl = 330
                         End If
-                        ' Runs even for an empty entry, so "1|" prints sheet 1 twice.
-                        iRefForErl = 340 : ExcelWBk.ActiveSheet.PrintOut()
+                        ' An empty entry prints nothing, so "1|" prints sheet 1 once.
+                        iRefForErl = 340 : If Len(aPrintpage(ipage)) > 0 Then ExcelWBk.ActiveSheet.PrintOut()
                         iRefForErl = 350
                     Next
                     iRefForErl = 360
@@ -308,10 +309,10 @@ Module mod_Function_NetOffice
                     iRefForErl = 370 : ExcelWBk.PrintOut()
                     iRefForErl = 380
                 End If
+                Finally
                 iRefForErl = 390
                 ' A failure to restore the default printer is swallowed, so the result stays 0. An
-                ' exception thrown while printing skips the restore and leaves sPrinterName as the
-                ' system default.
+                ' exception thrown while printing still restores the default printer first.
                 Try
                     iRefForErl = 400
                     If clsPrinter.SetDefaultSystemPrinter1(sDeviceName) = False Then
@@ -324,6 +325,7 @@ Module mod_Function_NetOffice
                     iRefForErl = 440
                     'Don´t break the program skip the break makes trouble with super visor !!!!
                     'even if the program does not run through 430 continue....
+                End Try
                 End Try
                 iRefForErl = 450
             End If
@@ -362,6 +364,7 @@ Module mod_Function_NetOffice
             iRefForErl = 60
             Dim aPrintpage As String()
             Dim ipage As Integer
+            Dim bFirstSheet As Boolean = True
 
             ' Nothing yields each enum's zero member: XlFixedFormatType.xlTypePDF and
             ' XlFixedFormatQuality.xlQualityStandard.
@@ -378,8 +381,7 @@ Module mod_Function_NetOffice
                     If IsNumeric(aPrintpage(ipage)) Then
                         iRefForErl = 110
                         ' ExcelWS is ByRef, so the caller's variable ends up on the last exported
-                        ' sheet. An empty entry leaves ExcelWS unchanged, and that sheet is
-                        ' exported again.
+                        ' sheet. An empty entry leaves ExcelWS unchanged.
                         ExcelWS = ExcelWBk.Sheets(CType(aPrintpage(ipage), Short))
                         iRefForErl = 120
                     Else
@@ -392,11 +394,14 @@ Module mod_Function_NetOffice
                         iRefForErl = 160
                     End If
                     iRefForErl = 170
-                    ' The arguments keep document properties, honour print areas, limit output to
-                    ' pages 1 to 60 and do not open the file afterwards.
-                    ExcelWS.ExportAsFixedFormat(iType, sPathAndFilename, iQuality, True, False, 1, 60, False)
+                    ' Every listed sheet is added to the selection, and the selection is exported
+                    ' once. The arguments keep document properties, honour print areas, limit
+                    ' output to pages 1 to 60 and do not open the file afterwards.
+                    ExcelWS.Select(bFirstSheet)
+                    bFirstSheet = False
                     iRefForErl = 180
                 Next
+                DirectCast(ExcelWBk.ActiveSheet, NetOffice.ExcelApi.Worksheet).ExportAsFixedFormat(iType, sPathAndFilename, iQuality, True, False, 1, 60, False)
                 iRefForErl = 190
             Else
                 iRefForErl = 200
