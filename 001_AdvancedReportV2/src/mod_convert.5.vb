@@ -108,7 +108,7 @@ Partial Module mod_convert
 
             ' Scheduled runs stop on a CRC error and return 1. With bManuel = True, conversion
             ' goes on, and the damage is shown in the File Message row instead. The And evaluates
-            ' both operands. Every other exit leaves the Short return value at its default 0.
+            ' both operands. An exception also returns 1; every other exit returns the default 0.
             If lCRCStatus > 0 And bManuel = False Then
                 'Damaged and Scheduled
                 Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "File damaged [CRC Error]", True)
@@ -253,13 +253,13 @@ Partial Module mod_convert
                 Call fkt_convertsetvalue(dy_format, dy_col + 4, dy_row + dy_userdefrow + dy_lineno, "Time occurence")
                 Call fkt_convertsetvalue(dy_format, dy_col + 5, dy_row + dy_userdefrow + dy_lineno, "Serial no. occurence")
                 Call fkt_convertsetvalue(dy_format, dy_col + 6, dy_row + dy_userdefrow + dy_lineno, "Date release")
-                Call fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, "Time release", True)
-                Call fkt_convertsetvalue(dy_format, dy_col + 8, dy_row + dy_userdefrow + dy_lineno, "Serial no. release", True)
+                Call fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, "Time release")
+                Call fkt_convertsetvalue(dy_format, dy_col + 8, dy_row + dy_userdefrow + dy_lineno, "Serial no. release")
                 Call fkt_convertsetvalue(dy_format, dy_col + 9, dy_row + dy_userdefrow + dy_lineno, "Serial no. ackn.")
                 Call fkt_convertsetvalue(dy_format, dy_col + 10, dy_row + dy_userdefrow + dy_lineno, "Date ackn.")
                 Call fkt_convertsetvalue(dy_format, dy_col + 11, dy_row + dy_userdefrow + dy_lineno, "Time ackn.")
                 Call fkt_convertsetvalue(dy_format, dy_col + 12, dy_row + dy_userdefrow + dy_lineno, "User ackn.")
-                Call fkt_convertsetvalue(dy_format, dy_col + 13, dy_row + dy_userdefrow + dy_lineno, "User flag ackn.")
+                Call fkt_convertsetvalue(dy_format, dy_col + 13, dy_row + dy_userdefrow + dy_lineno, "User flag ackn.", True)
 
                 dy_readpos = 320 + (gl_noofchannels * 64)
                 For dy_autonummer = 0 To lAlarmNum - 1
@@ -276,17 +276,17 @@ Partial Module mod_convert
                         Call fkt_convertsetvalue(dy_format, dy_col + 5, dy_row + dy_userdefrow + dy_lineno, lAlarmStartNo)
                     End If
                     Call fkt_convertsetvalue(dy_format, dy_col + 6, dy_row + dy_userdefrow + dy_lineno, sAlarmEndDate)
-                    Call fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, sAlarmEndTime, True)
+                    Call fkt_convertsetvalue(dy_format, dy_col + 7, dy_row + dy_userdefrow + dy_lineno, sAlarmEndTime)
                     ' The release serial number is written only when the alarm has a release time.
                     ' An alarm that has not been released leaves that cell empty.
                     If Len(sAlarmEndTime) > 0 Then
-                        Call fkt_convertsetvalue(dy_format, dy_col + 8, dy_row + dy_userdefrow + dy_lineno, lAlarmEndNo, True)
+                        Call fkt_convertsetvalue(dy_format, dy_col + 8, dy_row + dy_userdefrow + dy_lineno, lAlarmEndNo)
                     End If
                     Call fkt_convertsetvalue(dy_format, dy_col + 9, dy_row + dy_userdefrow + dy_lineno, lAlarmAckNo)
                     Call fkt_convertsetvalue(dy_format, dy_col + 10, dy_row + dy_userdefrow + dy_lineno, sAlarmAckDate)
                     Call fkt_convertsetvalue(dy_format, dy_col + 11, dy_row + dy_userdefrow + dy_lineno, sAlarmAckTime)
                     Call fkt_convertsetvalue(dy_format, dy_col + 12, dy_row + dy_userdefrow + dy_lineno, sAlarmAckUser)
-                    Call fkt_convertsetvalue(dy_format, dy_col + 13, dy_row + dy_userdefrow + dy_lineno, lAlarmAckUserFlag)
+                    Call fkt_convertsetvalue(dy_format, dy_col + 13, dy_row + dy_userdefrow + dy_lineno, lAlarmAckUserFlag, True)
                 Next
                 dy_lineno = dy_lineno + 1
                 Call fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, " ", True)
@@ -992,6 +992,7 @@ Partial Module mod_convert
             If lHandle > 0 Then
                 yAdvData.cDllDXPcloseReadFile(lHandle)
             End If
+            fkt_DXPconvertCSVXLS = 1
             Select Case dy_format
                 Case 0
 
