@@ -410,14 +410,16 @@ Module mod_convert_CX
         '--------------------------------------------------
         yAdvData.cDllCXopenReadFile(sSourceFile, lHandle)
         ' The handle from the open call is used by every later DLL call in this function. It is
-        ' closed at writefile only when it is non-zero.
+        ' closed at writefile, or at once on a CRC error, only when it is non-zero.
         yAdvData.cCXGetInfo(lHandle, sSourceFile, lCRCStatus, sFileType, sDeviceType, sSerialNo, sFileMessage, lMeasChannelCount, lMathChannelCount, lExtChannelCount, lCtrlChannelCount, lValidDataCount, sStartTime, sEndTime, sSampleRate, sTimeCorrect, sTriggerDateTime, sTriggerDate, sTriggerTime, lTriggerNo, lUserInfo, sStartUser, sStopUser, sStartingCond, sDividingCond, lGroupNum, lChInGrpNum, sGroupName, lAlarmNum, lEventNum, lBlockNum, lAlarmON, lAlarmLevels, lCtrlEventNum, lPVEventNum)
         yAdvData.cCXGetBatchInfo(lHandle, sSourceFile, lBatchFlag, sBatchName, lBatchNo, sBatchApplication, sStartedBy, sBatchStartUser, sStoppedBy, sBatchStopUser, sBatchComment1, sBatchComment2, sBatchComment3, lBatchCommentCount)
 
-        ' On a CRC error only this single line is produced. All remaining sections, writing of the
-        ' target file and printing sit inside the Else branch.
+        ' On a CRC error only this single line is produced and 1 is returned. All remaining
+        ' sections, writing of the target file and printing sit inside the Else branch.
         If lCRCStatus > 0 Then
             fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "File damaged [CRC Error]", True)
+            If (lHandle <> 0) Then yAdvData.cDllCXcloseReadFile(lHandle)
+            fkt_CXconvertCSV = 1
         Else
             dy_lineno = dy_lineno + 1
             fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "Recorder", False)
