@@ -94,6 +94,10 @@ Public Class AdvRptEnableTests
         f.cbx_binfilemodusMOVEnoconversion.Checked = True
         Assert.True(f.lbl_deactiv.Visible)
         Assert.True(gl_bSettingsChange)
+        ' Activating the window again keeps the unsaved change.
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+        Assert.True(f.cbx_ProjectActive.Checked)
+        Assert.True(gl_bSettingsChange)
     End Sub
 
     <Fact>

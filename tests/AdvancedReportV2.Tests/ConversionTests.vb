@@ -198,6 +198,10 @@ Public Class ConversionTests
             frm.cmd_fileselect.PerformClick()
             tm.Dispose()
             Assert.Equal(sFiles, frm.lst_filesin.Items.Cast(Of String).Select(Function(s) s.Replace("\", "/")).ToArray)
+            ' Activating the window again keeps the files chosen, and a file chosen again is found in the list.
+            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {EventArgs.Empty})
+            Assert.Equal(sFiles.Length, frm.lst_filesin.Items.Count)
+            Assert.Equal(1, clsFU.ListboxFind(frm.lst_filesin, frm.lst_filesin.Items(1).ToString))
             ' The details of the file last added are shown.
             Assert.Contains("sSerialNo: SN4711", frm.lst_fileinfo.Items.Cast(Of String))
             frm.cmd_manuelstart.PerformClick()
@@ -270,6 +274,12 @@ Public Class ConversionTests
         Assert.False(File.Exists(sFile))
         Assert.True(File.Exists(Path.Combine(sDone, "failing.Error.mxd")))
         Assert.DoesNotContain("failing.mxd", File.ReadAllLines(sErrorDb))
+        ' A damaged file of the GX and CX families is kept as well.
+        For Each sName In {"failing.gds", "failing.cds"}
+            File.WriteAllText(Path.Combine(sIn, sName), "no recorder file")
+            Assert.NotEqual(0, fkt_convertmain(Path.Combine(sIn, sName)))
+            Assert.True(File.Exists(Path.Combine(sIn, sName)))
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
