@@ -212,7 +212,7 @@ Module mod_function
 
         ' When the key is absent, GetValue returns Nothing and CStr turns it into "", which leaves
         ' only the file name. The Path value is used as a folder, so it must end with a backslash.
-        Dim vPath As String = CStr(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\excel.exe", "Path", "Key does not exist")) & "EXCEL.EXE"
+        Dim vPath As String = CStr(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\excel.exe", "Path", "")) & "EXCEL.EXE"
         If vPath = "EXCEL.EXE" Then
             MessageBox.Show("No Excel installed")
             Return 0
