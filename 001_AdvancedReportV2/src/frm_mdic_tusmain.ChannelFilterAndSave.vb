@@ -114,7 +114,6 @@ Partial Public Class frm_mdic_tusmain
                         yAdvData.cMXGetChDataInfo(grp_ErrorCode, dy_sFilename, i, iChannelSerialNo, sChannelUnit, sChannelString, sChannelType, iChannelNumbers, iChannelDigits, iOutput, dScale, dOffset, iOutputType, sChannelMUnit)
                         x = 260
                     Case "CEV", "CDS"
-                        'P0001125: Collar
                         yAdvData.cCXGetChDataInfo(grp_ErrorCode, dy_sFilename, i, iChannelSerialNo, sChannelUnit, sChannelString, sChannelType, iChannelNumbers, iChannelDigits, iOutput, dScale, dOffset, iQuantCounts, iQuantReserve, iQuantUnit, iDILCBase, iDILCChan, iDIHCBase, iDIHCChan, iDILCType, iDIHCType)
                         x = 262
                     Case "GEV", "GDS", "GSE", "GSD"

@@ -229,7 +229,7 @@ Partial Public Class frm_settings
         step_ = 20
         log.Append("frm_settings.frm_settings_Load").AppendLine()
 
-        step_ = 30: '#2.4.1#
+        step_ = 30
 
         step_ = 40
         Try
@@ -525,7 +525,7 @@ Partial Public Class frm_settings
         step_ = 20
         Try
 
-            step_ = 30: '#2.4.1#
+            step_ = 30
 
             step_ = 40: ' Template Title; changes by Conversioneditor
 

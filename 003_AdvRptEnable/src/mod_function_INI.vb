@@ -14,7 +14,7 @@ Module mod_function_INI
     ''' </summary>
     Public Function fkt_checkIniWriteFunction() As Boolean
 
-        If clsFU.FileExists(gl_sIniFile) = False Then      '@T915 if the Ini-file isn't there open with the read-only option
+        If clsFU.FileExists(gl_sIniFile) = False Then      ' if the Ini-file isn't there open with the read-only option
             Return True
         End If
 
@@ -100,7 +100,7 @@ Module mod_function_INI
             gl_sProtectSheetsPassword = cs.Delic(gl_sProtectSheetsPassword, gl_sCryKey)
 
             dy_Start = 230
-            gl_bEachGroupAFile = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "EachGroupAFile", "0"))   '@V4337 
+            gl_bEachGroupAFile = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "EachGroupAFile", "0"))
             dy_Start = 240
             gl_sTargetnamebinfileSettings = clsFU.INIRead(dy_sIniFile, sProjectName, "targetnamebinfile", "$O")
             dy_Start = 250
@@ -119,29 +119,29 @@ Module mod_function_INI
             ' Channels are separated by "|", so "1|5|12" gives {"1", "5", "12"}.
             gl_sArrayChannelcsv = gl_sChannelcsv.Split("|")
             dy_Start = 310
-            gl_bMsectimestamp = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "msectimestamp", "1"))   '@P11291
+            gl_bMsectimestamp = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "msectimestamp", "1"))
             dy_Start = 320
-            gl_btimeselection = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "timeselection", "0"))   'CNR545
+            gl_btimeselection = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "timeselection", "0"))
             dy_Start = 330
             gl_sTimestart = clsFU.INIRead(dy_sIniFile, sProjectName, "timestart", "")
             dy_Start = 340
             gl_sTimestop = clsFU.INIRead(dy_sIniFile, sProjectName, "timestop", "")
             dy_Start = 350
-            gl_bInsertAlarm = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "alarm", "0"))    '@P10089
+            gl_bInsertAlarm = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "alarm", "0"))
             dy_Start = 360
-            gl_bInsertEvents = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "events", "0"))    '@V5827
+            gl_bInsertEvents = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "events", "0"))
             dy_Start = 370
-            gl_bInsertAudittrail = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "audittrail", "0"))    '@V8519
+            gl_bInsertAudittrail = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "audittrail", "0"))
             dy_Start = 380
-            gl_bInsertSignature = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "signature", "0"))    '@V6645
+            gl_bInsertSignature = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "signature", "0"))
             dy_Start = 390
-            gl_bInsertControlevents = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "controlevents", "0"))    '@V6813
+            gl_bInsertControlevents = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "controlevents", "0"))
             dy_Start = 400
-            gl_bInsertControlPV = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "controlPV", "0"))    '@V9518
+            gl_bInsertControlPV = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "controlPV", "0"))
             dy_Start = 410
-            gl_bScaleInfoInclusive = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "ScaleInfoInclusive", "0"))   '@V7772
+            gl_bScaleInfoInclusive = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "ScaleInfoInclusive", "0"))
             dy_Start = 420
-            gl_bExcelsourcefileAlEvSeparate = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "ExcelsourcefileAlEvSeparate", "0"))    '@CNR515
+            gl_bExcelsourcefileAlEvSeparate = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "ExcelsourcefileAlEvSeparate", "0"))
 
             dy_Start = 430
             gl_sTargetnameAlEv = clsFU.INIRead(dy_sIniFile, sProjectName, "targetnameAlEv", "$O")
@@ -171,11 +171,11 @@ Module mod_function_INI
             gl_sUserdef4 = clsFU.INIRead(dy_sIniFile, sProjectName, "userdef4", "")
 
             dy_Start = 560
-            gl_bDelfilesafterxdays = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "delfilesafterxdays", "0"))   '@CNR517
+            gl_bDelfilesafterxdays = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "delfilesafterxdays", "0"))
             dy_Start = 570
-            gl_bDelfilesafterxdaysinclsubfolder = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "delfilesafterxdaysinclsubfolder", "0"))   '@T854
+            gl_bDelfilesafterxdaysinclsubfolder = CBool(clsFU.INIRead(dy_sIniFile, sProjectName, "delfilesafterxdaysinclsubfolder", "0"))
             dy_Start = 580
-            gl_iDelfilesafterxdays = CInt(clsFU.INIRead(dy_sIniFile, sProjectName, "delfilesafterxdayscounter", "365"))    '@CNR517
+            gl_iDelfilesafterxdays = CInt(clsFU.INIRead(dy_sIniFile, sProjectName, "delfilesafterxdayscounter", "365"))
             dy_Start = 590
             ' The schedule values are converted with CInt, so a non-numeric value ends the read
             ' with a logged error.

@@ -239,36 +239,36 @@ Module mod_globalvariable
     Public gl_sFormatfile As String = "*.*"
     Public gl_bRunExcelMacro As Boolean = False
 
-    Public gl_bEachGroupAFile As Boolean = False   '@V4337 add option if user want every measurement group in a new file  22.02.2012
+    Public gl_bEachGroupAFile As Boolean = False   ' add option if user want every measurement group in a new file  22.02.2012
     Public gl_bMesurementdata As Boolean = True
-    Public gl_bMsectimestamp As Boolean = True '@V5511
-    Public gl_btimeselection As Boolean = False   'CNR545
+    Public gl_bMsectimestamp As Boolean = True
+    Public gl_btimeselection As Boolean = False
 
     Public gl_bScaleInfoInclusive As Boolean = False
 
-    Public gl_bInsertAlarm As Boolean = False   '@P10089
-    Public gl_bInsertEvents As Boolean = False    '@V5827
-    Public gl_bInsertAudittrail As Boolean = False    '@V8519
-    Public gl_bInsertSignature As Boolean = False    '@V6645
-    Public gl_bInsertControlevents As Boolean = False    '@V6813
-    Public gl_bInsertControlPV As Boolean = False '@V9518
+    Public gl_bInsertAlarm As Boolean = False
+    Public gl_bInsertEvents As Boolean = False
+    Public gl_bInsertAudittrail As Boolean = False
+    Public gl_bInsertSignature As Boolean = False
+    Public gl_bInsertControlevents As Boolean = False
+    Public gl_bInsertControlPV As Boolean = False
 
-    Public gl_bPrinter1 As Boolean = False 'V2534EnablePrinter'@CNR519
-    Public gl_bPrinter2 As Boolean = False 'V2521EnablePrinter'@CNR519
-    Public gl_bDelreportfile As Boolean = False  'CNR512  #25842.06.2010
+    Public gl_bPrinter1 As Boolean = False 'EnablePrinter
+    Public gl_bPrinter2 As Boolean = False 'EnablePrinter
+    Public gl_bDelreportfile As Boolean = False
     Public gl_bPrinterorientationLand As Boolean = False
-    Public gl_bExcelsourcefileAlEvSeparate As Boolean = False  '@CNR515
+    Public gl_bExcelsourcefileAlEvSeparate As Boolean = False
 
-    Public gl_bDelfilesafterxdays As Boolean = False    'CNR517
-    Public gl_bDelfilesafterxdaysinclsubfolder As Boolean = False   '@T854
+    Public gl_bDelfilesafterxdays As Boolean = False
+    Public gl_bDelfilesafterxdaysinclsubfolder As Boolean = False
     ''' <summary>
     ''' This default of 365 matches the default that fkt_ReadConversionElement uses for
     ''' delfilesafterxdayscounter.
     ''' </summary>
-    Public gl_iDelfilesafterxdays As Integer = 365     'CNR517
-    Public gl_iMinute As Integer = 1                 'CNR517
-    Public gl_iHour As Integer = 12                    'CNR517
-    Public gl_iWeekday As Integer = 1                  'CNR517
+    Public gl_iDelfilesafterxdays As Integer = 365
+    Public gl_iMinute As Integer = 1
+    Public gl_iHour As Integer = 12
+    Public gl_iWeekday As Integer = 1
     ''' <summary>
     ''' The default here is 1, but fkt_ReadConversionElement uses 0 when the intervalindex key is
     ''' missing.
