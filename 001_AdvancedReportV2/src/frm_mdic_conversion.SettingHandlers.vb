@@ -352,7 +352,7 @@ Partial Public Class frm_mdic_conversion
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles cmd_default2.Click
+    Private Sub cmd_default2_Click(sender As Object, e As EventArgs) Handles cmd_default2.Click
         clsPrinter.SetDefaultSystemPrinter2(cmb_printer1.Text)
     End Sub
 
