@@ -1013,7 +1013,6 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function CompareHashes(ByVal mHash1() As Byte, ByVal mHash2() As Byte) As Boolean
-        Dim Ascii As Encoding = Encoding.ASCII
         Return BitConverter.ToString(mHash1).Equals(BitConverter.ToString(mHash2))
     End Function
 

@@ -41,10 +41,9 @@ Partial Public Class frm_mdic_tusmain
         Dim j, objCount01 As Integer
 10:     Dim sBuilder As New StringBuilder
 20:     sBuilder.Append("frm_main.fkt_correctionfactor").AppendLine()
-        ' These hold the counts from before gl_iChannelCount is reset below. intTempCount sets the
-        ' temperature columns of the dy_txt_Temp grid.
-        Dim intChannelCount, intTempCount As Integer
-30:     intChannelCount = gl_iChannelCount
+        ' intTempCount sets the temperature columns of the dy_txt_Temp grid.
+        Dim intTempCount As Integer
+30:
 40:     intTempCount = gl_iTempCount
 
 60:     Dim objTop, objLeft, separatorInt As Integer

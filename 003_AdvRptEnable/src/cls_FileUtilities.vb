@@ -881,7 +881,6 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function CompareHashes(ByVal mHash1 As Byte(), ByVal mHash2 As Byte()) As Boolean
-        Dim mEncoding As System.Text.Encoding = System.Text.Encoding.ASCII
         Dim mStr1 As String = Convert.ToBase64String(mHash1)
         Dim mStr2 As String = Convert.ToBase64String(mHash2)
         Return mStr1.Equals(mStr2)

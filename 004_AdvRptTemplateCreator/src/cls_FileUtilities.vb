@@ -712,7 +712,6 @@ Public Class cls_FileUtilities
     End Function
 
     Public Function CompareHashes(ByVal mHash1() As Byte, ByVal mHash2() As Byte) As Boolean
-        Dim enc As System.Text.Encoding = System.Text.Encoding.ASCII
         Return BitConverter.ToString(mHash1).Equals(BitConverter.ToString(mHash2))
     End Function
 
