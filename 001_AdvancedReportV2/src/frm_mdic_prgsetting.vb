@@ -669,11 +669,12 @@ Public Class frm_mdic_prgsetting
 
     Private Sub cmd_servicectrl_Click(sender As System.Object, e As System.EventArgs) Handles cmd_servicectrl.Click
         ' Runs only when LockedPrg() returns True. It passes the service name, program name and
-        ' service account credentials on the command line.
+        ' service account on the command line; the password is "****", which 002 replaces with the
+        ' one it reads from the same .crc file, so no process listing shows it.
         If LockedPrg() Then
             Dim sCmd As String = gl_sPathApplication & "AdvancedSVCCtrl2.exe"
             Dim sArg As String = "/SERVICENAME:" & gl_sServiceName & " /APPLICATION:" & gl_sPrgName
-            sArg &= " /USERNAME:" & gl_sServiceUserName & " /PASSWORT:" & gl_sServicePassword
+            sArg &= " /USERNAME:" & gl_sServiceUserName & " /PASSWORT:****"
             Dim iRC As Integer = fkt_startandwait(sCmd, sArg, 0, "", "", "")
         End If
 

@@ -145,7 +145,9 @@ Public Class PrgSettingTests
                                     sCmdLine = File.ReadAllText("/proc/" & oCtrl.Id & "/cmdline").Replace(ChrW(0), " ")
                                     Return sCmdLine.Contains("AdvancedSVCCtrl2.exe")
                                 End Function))
-            Assert.Contains(gl_sPathApplication & "AdvancedSVCCtrl2.exe /SERVICENAME:" & sService & " /APPLICATION:AdvancedReportV2 /USERNAME:prg001user /PASSWORT:prg001pw", sCmdLine)
+            Assert.Contains(gl_sPathApplication & "AdvancedSVCCtrl2.exe /SERVICENAME:" & sService & " /APPLICATION:AdvancedReportV2 /USERNAME:prg001user /PASSWORT:****", sCmdLine)
+            ' 002 reads the password from the .crc file; no process listing shows it.
+            Assert.DoesNotContain("prg001pw", sCmdLine)
             ' 002 waits in its window for the service.
             Assert.False(oCtrl.WaitForExit(3000))
         Finally
