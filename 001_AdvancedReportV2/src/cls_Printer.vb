@@ -14,15 +14,15 @@ Public Class cls_Printer
         Alias "WriteProfileStringA" ( _
         ByVal lpszSection As String, _
      ByVal lpszKeyName As String, _
-     ByVal lpszString As String) As Long
+     ByVal lpszString As String) As Integer
 
     Private Declare Ansi Function SendMessage _
         Lib "user32" _
         Alias "SendMessageA" ( _
-        ByVal hwnd As Long, _
-     ByVal wMsg As Long, _
-     ByVal wParam As Long, _
-     ByVal lparam As String) As Long
+        ByVal hwnd As IntPtr, _
+     ByVal wMsg As Integer, _
+     ByVal wParam As IntPtr, _
+     ByVal lparam As String) As IntPtr
 
     ''' <summary>
     ''' HWND_BROADCAST sends the message to every top-level window, so running programs hear that
