@@ -372,7 +372,7 @@ Module mod_convert_main
 
                         ' Excel Control Settings
                         Dim objExcel As NetOffice.ExcelApi.Application
-990:                    objExcel = New NetOffice.ExcelApi.Application
+990:
 1000:                   Dim objBook As NetOffice.ExcelApi.Workbook
 1010:                   Dim objSheet As NetOffice.ExcelApi.Worksheet
 
@@ -815,17 +815,16 @@ Module mod_convert_main
 
 3460:               Case 3   'use EXCEL for conversion
 
-3470:                   Dim iEXCELPIDS As Integer = 0
+3470:                   Dim iEXCELPIDS As New List(Of Integer)
 3480:                   Dim iEXCELPIDS2 As Integer = 0
-                        ' The Excel instance started below is found by summing the ids of all
-                        ' Excel processes before and after the start. Example: ids 1200 and 3400
-                        ' before (sum 4600), then 1200, 3400 and 5120 after (sum 9720); the
-                        ' difference 5120 is the new id. The result is a real process id only when
-                        ' exactly one Excel process appeared between the two scans and none ended.
+                        ' The Excel instance started below is the Excel process found after the
+                        ' start whose id was not there before it, whatever other Excel processes
+                        ' end in between. Example: ids 1200 and 3400 before, then 3400 and 5120
+                        ' after; 5120 is the new id.
                         Dim iExcelPID As Integer
 
 3490:                   For Each p As Process In Process.GetProcessesByName("Excel")
-3500:                       iEXCELPIDS += p.Id
+3500:                       iEXCELPIDS.Add(p.Id)
 3510:                   Next
 
 3520:                   Dim objExcel As New Microsoft.Office.Interop.Excel.Application
@@ -839,10 +838,10 @@ Module mod_convert_main
 3560:                   fkt_CreateExcelFileFromTemplate(objExcel, objWorkbook, objSheet, gl_sExcelsourcefile, sTargetFile & gl_sFileExtStr)
 
 3570:                   For Each p As Process In Process.GetProcessesByName("Excel")
-3580:                       iEXCELPIDS2 += p.Id
+3580:                       If Not iEXCELPIDS.Contains(p.Id) Then iEXCELPIDS2 = p.Id
 3590:                   Next
 
-3600:                   iExcelPID = iEXCELPIDS2 - iEXCELPIDS
+3600:                   iExcelPID = iEXCELPIDS2
 
 3610:                   gl_iExcelProcID = iExcelPID
 3620:                   sbfktErrormessage.Append("Excel started with ProgID: " & gl_iExcelProcID.ToString).AppendLine()
@@ -1318,7 +1317,8 @@ Module mod_convert_main
     End Function
 
     ''' <summary>
-    ''' Releases one COM wrapper and then tries to end an Excel process. Setting obj to Nothing
+    ''' Releases one COM wrapper and then tries to end the program's own Excel process,
+    ''' gl_iExcelProcID. Setting obj to Nothing
     ''' clears only this ByVal copy; the caller's variable still refers to the released wrapper. No
     ''' exception leaves this method.
     ''' </summary>
@@ -1344,15 +1344,14 @@ Module mod_convert_main
                 ProcListBefore = New Process(10) {}
                 ProcListBefore = Diagnostics.Process.GetProcessesByName("EXCEL")
 
-                ' The first process in the list is the reference. The loop picks the first process
-                ' after it, in list order, that started later; this is not necessarily the newest
-                ' one. Example: start times 0, 5 and 2 in that order select the second process.
-                ' With no Excel process, index 0 throws and the empty Catch ends the attempt. With
-                ' no later start, ProcNewId stays 0 and nothing is killed.
+                ' The first process in the list is the reference. The loop picks the process
+                ' gl_iExcelProcID if it started later; an Excel process the user started is never
+                ' picked. With no Excel process, index 0 throws and the empty Catch ends the
+                ' attempt. Otherwise ProcNewId stays 0 and nothing is killed.
                 ProcNewTime = ProcListBefore(0).StartTime
 
                 For Each p In ProcListBefore
-                    If ProcNewTime < p.StartTime Then
+                    If ProcNewTime < p.StartTime AndAlso p.Id = gl_iExcelProcID Then
                         ProcNewId = p.Id
                         Exit For
                     End If

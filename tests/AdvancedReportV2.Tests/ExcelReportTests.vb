@@ -246,6 +246,25 @@ Public Class ExcelReportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AnExcelClassicReportLeavesTheExcelWindowsOfTheUserOpen()
+        ' Two Excel processes of the user, started one after the other.
+        Dim sExcel As String = Path.Combine(sDir, "EXCEL")
+        File.Copy("/bin/sleep", sExcel)
+        Dim oUser As New List(Of Process)
+        For i As Integer = 1 To 2
+            oUser.Add(Process.Start(sExcel, "60"))
+            Threading.Thread.Sleep(300)
+        Next
+        Try
+            WriteProject(3, WriteTemplate("template.xlsx"))
+            Assert.Equal(0, fkt_convertmain(WriteRecorderFile("dx.dev")))
+            Assert.False(oUser.Any(Function(p) p.HasExited))
+        Finally
+            oUser.Where(Function(p) Not p.HasExited).ToList.ForEach(Sub(p) p.Kill())
+        End Try
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If sTrustedMade IsNot Nothing Then Registry.CurrentUser.DeleteSubKeyTree(sTrustedMade, False)
         oFiles.Dispose()
