@@ -269,6 +269,7 @@ Module mod_Function_NetOffice
                 If clsPrinter.SetDefaultSystemPrinter1(sPrint) = False Then
                     iRefForErl = 200
                     sResult = sPrint & " has failed to be set as the default printer."
+                    clsLog.Eventlog(sResult, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Warning)
                     iRefForErl = 210
                 End If
                 iRefForErl = 220

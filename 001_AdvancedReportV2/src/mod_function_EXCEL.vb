@@ -540,6 +540,7 @@ Module mod_function_EXCEL
             If clsPrinter.SetDefaultSystemPrinter1(sPrinter) = False Then
 200:
                 Dim sMsg As String = sPrinter & " has failed to be set as the default printer."
+                clsLog.Eventlog(sMsg, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Warning)
 210:
             End If
 
