@@ -332,6 +332,7 @@ Public Class frm_calibrationfactor
             lErl = 290
             clsLog.Eventlog(lsbError, EventFunction.Events0Main, EventLogEntryType.Error, True)
             lErl = 300
+            Return False
         End Try
         lErl = 310
         Return True

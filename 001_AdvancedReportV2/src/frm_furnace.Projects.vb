@@ -119,6 +119,7 @@ Partial Public Class frm_furnace
 340:        sb.Append("Error line: " & Err.Erl).AppendLine()
 350:        sb.Append(ex.ToString()).AppendLine()
 360:        clsLog.Eventlog(sb, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
+            Return False
 370:    End Try
 380:    Return True
     End Function

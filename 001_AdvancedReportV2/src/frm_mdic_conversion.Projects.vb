@@ -143,7 +143,7 @@ Partial Public Class frm_mdic_conversion
 170:            trv_projects.Refresh()
 180:            cbx_ProjectActive.Checked = True
 190:            lbl_projectcounter.Text = "Total:" & trv_projects.Nodes.Count.ToString
-200:
+200:            Return True
             Else
 210:            dlgNewProject.Dispose()
 220:
@@ -155,9 +155,9 @@ Partial Public Class frm_mdic_conversion
             clsLog.Eventlog(sbErrLog, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
         End Try
 270:
-        ' Reached on every path, including a cancelled dialog and a logged exception, so the
-        ' caller cannot tell whether a node was added.
-        Return True
+        ' Reached after a cancelled dialog or a logged exception, so the caller neither selects
+        ' nor saves a project.
+        Return False
     End Function
 
     Private Function fkt_treeviewFill() As Integer

@@ -160,6 +160,9 @@ Public Class ConversionEditorTests
         Assert.Equal({"p9b", "Settings", "PROJECTS"}, lstRefused)
         Assert.Equal({"P9A", "P9B"}, NodeNames())
         Assert.Equal("--", IniRead("Projects", "Settings"))
+        ' Cancelled: the project shown stays, and none is saved.
+        Assert.Equal("P9A", frm.lbl_projectname.Text)
+        Assert.Equal("--", IniRead("P9B", "lastchangetime"))
 
         ' A one-project licence allows no second project: no dialog, only the notice.
         AppStatus.bLicenceOneProject = True
