@@ -5,9 +5,9 @@ Partial Public Class frm_stabilisation
             DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Else
-            ' An out-of-range or unparsable entry is shown with the heading text, and confirming
-            ' the message still closes the dialog with OK.
-            If MessageBox.Show(lbl_message2.Text & " " & txt_date.Text & " " & txt_time.Text) = Windows.Forms.DialogResult.OK Then
+            ' An out-of-range or unparsable entry is shown with the heading text: OK still closes
+            ' the dialog with OK, Cancel marks both boxes and keeps the dialog open.
+            If MessageBox.Show(lbl_message2.Text & " " & txt_date.Text & " " & txt_time.Text, "", MessageBoxButtons.OKCancel) = Windows.Forms.DialogResult.OK Then
                 DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
             Else

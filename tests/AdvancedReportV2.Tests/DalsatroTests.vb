@@ -172,14 +172,22 @@ Public Class DalsatroTests
             frm.cmb_correctionfactor.SelectedIndex = frm.cmb_correctionfactor.Items.IndexOf("TCSet")
             frm.cmd_next.PerformClick()
             ' Step 3: the report, saved where the save dialog says; the stabilisation point of the
-            ' test temperature is asked for.
+            ' test temperature is asked for. A time before the band is shown in a message whose
+            ' Cancel keeps the dialog open for another.
             oAnswers.FileDialog(sReport)
+            Dim bOpenAfterCancel As Boolean
             oAnswers.Add(Of frm_stabilisation)(Sub(dlg)
-                                                  dlg.txt_time.Text = "10:20:00"
+                                                  dlg.txt_time.Text = "09:00:00"
+                                                  oAnswers.Add(Function(f) f.GetType.Name = "MessageBoxForm",
+                                                               Sub(f) f.Controls.OfType(Of Button).Last.PerformClick())
                                                   dlg.OK_Button.PerformClick()
+                                                  bOpenAfterCancel = dlg.Visible
+                                                  dlg.txt_time.Text = "10:20:00"
+                                                  If dlg.Visible Then dlg.OK_Button.PerformClick()
                                               End Sub)
             frm.cmd_next.PerformClick()
             oAnswers.AssertAllUsed()
+            Assert.True(bOpenAfterCancel)
         Finally
             CloseWizard(frm)
         End Try
