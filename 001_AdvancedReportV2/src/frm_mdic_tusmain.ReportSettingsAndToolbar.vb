@@ -56,7 +56,7 @@ Partial Public Class frm_mdic_tusmain
 210:        sTolerance = sTolerance.Replace(".", gl_sSeparatorDec)
 220:        sTolerance = sTolerance.Replace(",", gl_sSeparatorDec)
 230:        gl_dStabilisationTolerance = Convert.ToDouble(sTolerance)
-240:        gl_iAnzahlMinimumWerteImToleranzbereich = Convert.ToInt32(clsFU.INIRead(gl_sIniFileDALSATRO, gl_sIniFileDALSATRO, "MinimumStabilistionCounter", "10"))
+240:        gl_iAnzahlMinimumWerteImToleranzbereich = Convert.ToInt32(clsFU.INIRead(gl_sIniFileDALSATRO, "settings", "MinimumStabilistionCounter", "10"))
 
 250:        gl_ListFieldText.Clear()
 260:
@@ -203,7 +203,7 @@ Partial Public Class frm_mdic_tusmain
         If InvokeRequired Then
             BeginInvoke(New Action(AddressOf ShowModalForm_frm_settings))
         Else
-            frm_settings.Show()
+            frm_settings.ShowDialog(Me)
         End If
     End Sub
 

@@ -297,48 +297,54 @@ Public Class DalsatroTests
         gl_sLanguageFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "english.lng")
         Dim frm As frm_mdic_tusmain = ShowWizard()
         Try
+            ' The settings window is modal: what is saved there reaches the wizard when it closes.
+            oAnswers.Add(Of frm_settings)(
+                Sub(frmSettings)
+                    ' The colour boxes are filled by a one-shot timer after the window opens.
+                    Dim dtEnd As Date = Date.Now.AddSeconds(20)
+                    While frmSettings.pancolor.Controls.Count < 48 AndAlso Date.Now < dtEnd
+                        Application.DoEvents()
+                    End While
+                    ' Each node of the tree opens its own page, by the page titles of english.lng.
+                    frmSettings.trv_projects.SelectedNode = frmSettings.trv_projects.Nodes(4)
+                    Assert.Same(frmSettings.tab_5, frmSettings.tab_settings.SelectedTab)
+                    frmSettings.panel_infos.Controls("txt_fieldtext1").Text = "Customer"
+                    frmSettings.cmd_colormin.SelectColorRGB(System.Drawing.Color.Green.ToArgb)
+                    frmSettings.txt_TempUnit.Text = "°F"
+                    frmSettings.txt_stabilisation.Text = "0.5"
+                    frmSettings.tsb_save.PerformClick()
+                    Assert.Equal("Customer", ReadIni(gl_sIniFileDALSATRO, "settings", "mtxt_fieldtext1"))
+                    Assert.Equal(System.Drawing.Color.Green.ToArgb.ToString, ReadIni(gl_sIniFileDALSATRO, "settings", "colormin"))
+                    ' Export writes the DALSATRO settings under the name asked for.
+                    oAnswers.FileDialog(sExport)
+                    frmSettings.tsb_export.PerformClick()
+                    oAnswers.AssertAllUsed()
+                    Assert.Equal(File.ReadAllText(gl_sIniFileDALSATRO.Replace("\", "/")), File.ReadAllText(sExport))
+                    ' Import takes another settings file in.
+                    File.WriteAllText(sExport, File.ReadAllText(sExport).Replace("tempunit=°F", "tempunit=K").Replace("Customer", "Site"))
+                    oAnswers.FileDialog(sExport)
+                    frmSettings.tsb_import.PerformClick()
+                    oAnswers.AssertAllUsed()
+                    Assert.Equal("K", frmSettings.txt_TempUnit.Text)
+                    Assert.Equal("K", ReadIni(gl_sIniFileDALSATRO, "settings", "tempunit"))
+                    ' A channel colour the user picks is a change: closing asks whether to save it.
+                    DirectCast(frmSettings.pancolor.Controls("cmb_channelcolor0"), ComboBoxColors).SelectColorRGB(System.Drawing.Color.Olive.ToArgb)
+                    oAnswers.MessageBox("No")
+                    frmSettings.Close()
+                    oAnswers.AssertAllUsed()
+                End Sub)
             frm.tsb_settings.PerformClick()
-            Dim frmSettings As frm_settings = Application.OpenForms.OfType(Of frm_settings).Single
-            ' The colour boxes are filled by a one-shot timer after the window opens.
-            Dim dtEnd As Date = Date.Now.AddSeconds(20)
-            While frmSettings.pancolor.Controls.Count < 48 AndAlso Date.Now < dtEnd
-                Application.DoEvents()
-            End While
-            ' Each node of the tree opens its own page, by the page titles of english.lng.
-            frmSettings.trv_projects.SelectedNode = frmSettings.trv_projects.Nodes(4)
-            Assert.Same(frmSettings.tab_5, frmSettings.tab_settings.SelectedTab)
-            frmSettings.panel_infos.Controls("txt_fieldtext1").Text = "Customer"
-            frmSettings.cmd_colormin.SelectColorRGB(System.Drawing.Color.Green.ToArgb)
-            frmSettings.txt_TempUnit.Text = "°F"
-            frmSettings.txt_stabilisation.Text = "0.5"
-            frmSettings.tsb_save.PerformClick()
-            Assert.Equal("Customer", ReadIni(gl_sIniFileDALSATRO, "settings", "mtxt_fieldtext1"))
-            Assert.Equal(System.Drawing.Color.Green.ToArgb.ToString, ReadIni(gl_sIniFileDALSATRO, "settings", "colormin"))
-            ' Export writes the DALSATRO settings under the name asked for.
-            oAnswers.FileDialog(sExport)
-            frmSettings.tsb_export.PerformClick()
-            oAnswers.AssertAllUsed()
-            Assert.Equal(File.ReadAllText(gl_sIniFileDALSATRO.Replace("\", "/")), File.ReadAllText(sExport))
-            ' Import takes another settings file in.
-            File.WriteAllText(sExport, File.ReadAllText(sExport).Replace("tempunit=°F", "tempunit=K").Replace("Customer", "Site"))
-            oAnswers.FileDialog(sExport)
-            frmSettings.tsb_import.PerformClick()
-            oAnswers.AssertAllUsed()
-            Assert.Equal("K", frmSettings.txt_TempUnit.Text)
-            Assert.Equal("K", ReadIni(gl_sIniFileDALSATRO, "settings", "tempunit"))
-            ' A channel colour the user picks is a change: closing asks whether to save it.
-            DirectCast(frmSettings.pancolor.Controls("cmb_channelcolor0"), ComboBoxColors).SelectColorRGB(System.Drawing.Color.Olive.ToArgb)
-            oAnswers.MessageBox("No")
-            frmSettings.Close()
             oAnswers.AssertAllUsed()
             ' The wizard takes the texts, unit, stabilisation tolerance and colours into the report.
-            frm.fkt_loadSettings()
             Assert.Equal("K", gl_sTempUnit)
             Assert.Equal(0.5, gl_dStabilisationTolerance)
             Assert.Equal("Site (01)", frm.panel_infos.Controls("lbl_fieldlabel1").Text)
+            ' A minimum stabilisation counter set by hand in [settings] is read too.
+            clsFU.INIWrite(gl_sIniFileDALSATRO, "settings", "MinimumStabilistionCounter", "3")
             frm.fkt_ReadReportSettings()
             Assert.Equal(System.Drawing.Color.Green.ToArgb, gl_iColorMin)
             Assert.Equal(0.5, gl_dStabilisationTolerance)
+            Assert.Equal(3, gl_iAnzahlMinimumWerteImToleranzbereich)
         Finally
             CloseWizard(frm)
         End Try
