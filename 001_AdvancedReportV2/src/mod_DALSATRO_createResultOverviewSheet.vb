@@ -1330,7 +1330,7 @@ Module mod_DALSATRO_createResultOverviewSheet
                 fltDifference = -999999
 
                 lErrLine = 2750
-                For k = 0 To gl_ListTestTemperatur.Count - 1
+                For k = 0 To gl_sArrChannelListTagName.Count - 1
                     lErrLine = 2760
                     dy_iValueResult1(k) = 999999
 
@@ -1499,16 +1499,15 @@ Module mod_DALSATRO_createResultOverviewSheet
                 If gl_ListTestTemperatur(dy_iTestTemperatur).Recoverytest = True Then
 
                     lErrLine = 3220
-                    ' Column offset 0 + index * 3 is one column left of this test's Minimum
-                    ' column. For index 0 it is the label column, where the caller wrote the
-                    ' recovery row label.
-                    .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 4, 0 + dy_iTestTemperatur * 3).NumberFormat = "@" 'Text
+                    ' The recovery time goes to this test's own Minimum column, as the
+                    ' stabilisation point does; the label column keeps the caller's row label.
+                    .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 4, 3 + dy_iTestTemperatur * 3).NumberFormat = "@" 'Text
                     lErrLine = 3230
                     .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 4, 1 + dy_iTestTemperatur * 3).NumberFormat = "@" 'Text
                     lErrLine = 3240
                     .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 4, 2 + dy_iTestTemperatur * 3).NumberFormat = "@" 'Text
                     lErrLine = 3250
-                    .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 4, 0 + dy_iTestTemperatur * 3).Value = dalsatroResults.sRecoveryTestDate & " " & dalsatroResults.sRecoveryTestTime
+                    .ActiveCell.Offset(2 + gl_sArrChannelList.Count + 4, 1 + dy_iTestTemperatur * 3).Value = dalsatroResults.sRecoveryTestDate & " " & dalsatroResults.sRecoveryTestTime
                     lErrLine = 3260
 
                 End If

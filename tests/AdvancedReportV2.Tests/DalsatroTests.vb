@@ -128,7 +128,7 @@ Public Class DalsatroTests
         Dim sReport As String = Path.Combine(sDir, "survey.xlsx")
         ' A furnace template (as frm_furnace writes it), with the report settings' Advanced View on.
         WriteIni(gl_sIniFileDALSATRO, "[Projects]", "Oven3=1", "[Oven3]", "measurementcount=1", "mtxt_temp1=100", "mtxt_uniformity1=5",
-                 "mtxt_controllersetpoint1=100", "mcbx_recoverytest1=0", "template=" & sTemplate, "configfile=" & sCC1, "defaultdir=" & sDir,
+                 "mtxt_controllersetpoint1=100", "mcbx_recoverytest1=1", "template=" & sTemplate, "configfile=" & sCC1, "defaultdir=" & sDir,
                  "defaulttargetdir=" & sDir, "stabilityperiod=30", "dataperiod=30", "correcteddata=1", "mtxt_fieldtext1=Oven 3", "mcbx_infotextVisible1=1",
                  "[Settings]", "mtxt_fieldtext1=Furnace", "mcbx_infotextFooterVisible1=1", "SaveAsFileName=$O", "AdvancedView=1")
         ' The group finder's file dialog lists the files of the last conversion project's pattern
@@ -171,10 +171,14 @@ Public Class DalsatroTests
             frm.tsp_cmd_2.PerformClick()
             frm.cmb_correctionfactor.SelectedIndex = frm.cmb_correctionfactor.Items.IndexOf("TCSet")
             frm.cmd_next.PerformClick()
-            ' Step 3: the report, saved where the save dialog says; the stabilisation point of the
-            ' test temperature is asked for. A time before the band is shown in a message whose
-            ' Cancel keeps the dialog open for another.
+            ' Step 3: the report, saved where the save dialog says; the recovery and the
+            ' stabilisation point of the test temperature are asked for. A time before the band is
+            ' shown in a message whose Cancel keeps the dialog open for another.
             oAnswers.FileDialog(sReport)
+            oAnswers.Add(Of frm_stabilisation)(Sub(dlg)
+                                                  dlg.txt_time.Text = "10:10:00"
+                                                  dlg.OK_Button.PerformClick()
+                                              End Sub)
             Dim bOpenAfterCancel As Boolean
             oAnswers.Add(Of frm_stabilisation)(Sub(dlg)
                                                   dlg.txt_time.Text = "09:00:00"
@@ -206,9 +210,11 @@ Public Class DalsatroTests
             Assert.Equal(0.5, CDbl(sheets("TEST_DATA2").Cells("E9").Value))
             Assert.Equal("100.5", sheets("CORRECTIONFACTOR").Cells("C10").Value)
             ' The overview: the maximum of channel 1, the first sample in the band (of all
-            ' channels) and the stabilisation point set by hand.
+            ' channels), the recovery and the stabilisation point set by hand, each below its label.
             Assert.Equal(100.05, CDbl(sheets("Overview").Cells("C8").Value), 6)
             Assert.Equal("2024/03/01 10:08:00 [1]", sheets("Overview").Cells("B13").Value)
+            Assert.Equal("2024/03/01 10:10:00", sheets("Overview").Cells("B14").Value)
+            Assert.NotEqual("2024/03/01 10:10:00", sheets("Overview").Cells("A14").Value)
             Assert.Equal("2024/03/01 10:20:00", sheets("Overview").Cells("B15").Value)
             ' The data sheet: the readings of channels 1 and 2, corrected by the table.
             Dim data As ExcelWorksheet = sheets("100_DATA")
