@@ -251,8 +251,8 @@ Module mod_PrgFunction
 
 			' Separators are dropped and the digits compared as a number: "9:05" gives 905,
 			' "10:30" gives 1030. Both times need the same number of parts, since "9:05" against
-			' "9:05:00" compares 905 with 90500. Within one suffix, "12:30 PM" (1230) ranks after
-			' "1:00 PM" (100).
+			' "9:05:00" compares 905 with 90500. Within one AM/PM suffix hour 12 counts as 0
+			' below, so "12:30 PM" (30) ranks before "1:00 PM" (100).
 			t1 = Replace(sTT1(0), ":", "")
 			t2 = Replace(sTT2(0), ":", "")
 
@@ -269,6 +269,9 @@ Module mod_PrgFunction
 			End If
 
 			If (sPT1 = sPT2) Then
+				' Hour 12 opens its half day. An even digit count means a two-digit hour.
+				If (sPT1 = "AM" Or sPT1 = "PM") And Len(t1) Mod 2 = 0 And Left(t1, 2) = "12" Then t1 = Mid(t1, 3)
+				If (sPT1 = "AM" Or sPT1 = "PM") And Len(t2) Mod 2 = 0 And Left(t2, 2) = "12" Then t2 = Mid(t2, 3)
 				' beide Zeiten werden zu Integer-Werte konvertiert und verglichen
 				If (Val(t1) > Val(t2)) Then
 					Return 1
@@ -290,6 +293,11 @@ Module mod_PrgFunction
 
 			t1 = Replace(t1, ".", "")
 			t2 = Replace(t2, ".", "")
+
+			' A time without seconds, as the project keeps start and stop ("10:00"), counts from the
+			' start of its minute against one with seconds ("10:00:00").
+			If UBound(Split(sTime1, ":")) > UBound(Split(sTime2, ":")) Then t2 = t2 & "00"
+			If UBound(Split(sTime2, ":")) > UBound(Split(sTime1, ":")) Then t1 = t1 & "00"
 
 			' The same numeric compare applies here, so "23:15" (2315) ranks after "08:00" (800).
 			If (Val(t1) > Val(t2)) Then

@@ -129,6 +129,19 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub ATimeWindowKeepsTheRowsFromItsStartToItsStop()
+        ' The project editor keeps start and stop as hours and minutes; the rows have seconds.
+        WriteProject(0, {"targetformat=0", "targetfileextension=csv", "timeselection=1", "timestart=10:00", "timestop=10:01"})
+        Assert.True(fkt_ReadConversionElement(sProject))
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("cx.cds")))
+        AssertReport("cx.cds")
+        ' Twelve o'clock opens its half of the day.
+        Dim bWrite As Boolean
+        sub_CompStartStopTime("12:30 PM", "12:00 PM", "1:00 PM", bWrite)
+        Assert.True(bWrite)
+    End Sub
+
+    <Fact>
     Public Sub CommandLineConvertsTheSourceWithTheProjectGiven()
         WriteRecorderFile("cmd.cds")
         RunProgram("/PROJECT:" & sProject & " ""/SOURCE:" & Path.Combine(sIn, "cmd.cds") & """")
