@@ -75,6 +75,8 @@ Module mod_convertexcelmainEPPlus
         With ExcelAppEpp
 
             For Each myNamed As ExcelNamedRange In ExcelWBk.Names
+                ' A name for a value or formula (=0.5, =OFFSET(...)) has no sheet and no cell to fill.
+                If myNamed.Worksheet Is Nothing Then Continue For
                 tNamedCellDef = New CellNameDefinition
                 tNamedCellDef.CellName = myNamed.Name
                 tNamedCellDef.Address = myNamed.Address

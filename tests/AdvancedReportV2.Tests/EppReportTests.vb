@@ -23,8 +23,8 @@ Public Class EppReportTests
 
     ''' <summary>
     ''' A template: the names adv1&lt;key&gt; on sheet sSheet at the cells given (key=cell), and the
-    ''' alarm and event tables' first row on the sheet "Alarms and events". The first name's cell
-    ''' carries a marker comment, as a placeholder may.
+    ''' alarm and event tables' first row on the sheet "Alarms and events", and a name for a value.
+    ''' The first name's cell carries a marker comment, as a placeholder may.
     ''' </summary>
     Private Shared Sub WriteTemplate(ByVal sFile As String, ByVal sSheet As String, ByVal sNames() As String)
         Using pck As New ExcelPackage
@@ -36,6 +36,8 @@ Public Class EppReportTests
             For Each sName As String In {"alchannelno=A2", "altype=B2", "evmessage=D2", "evuser=E18"}
                 pck.Workbook.Names.Add("adv1" & sName.Split("="c)(0), wsAlarms.Cells(sName.Split("="c)(1)))
             Next
+            ' A workbook name for a value, which no sheet holds.
+            pck.Workbook.Names.AddValue("rate", 0.5)
             ws.Cells(sNames(0).Split("="c)(1)).AddComment("placeholder", "template")
             pck.SaveAs(New FileInfo(sFile))
         End Using
