@@ -471,8 +471,8 @@ Module mod_convert_CX
             fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "Sample Rate", False)
             fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, sSampleRate, True)
             ' A sample rate without a fractional part switches the data rows to the plain time
-            ' column.
-            If fkt_NachKommaWertvorhanden(sSampleRate) = False Then dy_bSamplerateSec = True
+            ' column; one with a fraction keeps the time with milliseconds.
+            dy_bSamplerateSec = Not fkt_NachKommaWertvorhanden(sSampleRate)
             dy_lineno = dy_lineno + 1
             fkt_convertsetvalue(dy_format, dy_col, dy_row + dy_userdefrow + dy_lineno, "Trigger Time", False)
             fkt_convertsetvalue(dy_format, dy_col + 1, dy_row + dy_userdefrow + dy_lineno, sTriggerDateTime, True)

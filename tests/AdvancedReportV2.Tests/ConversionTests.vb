@@ -126,6 +126,13 @@ Public Class ConversionTests
         Assert.True(File.Exists(Path.Combine(sDone, sName)))
         ' CX reports the alarm's acknowledgement user flag in its last column.
         If sName = "cx.cds" Then Assert.Contains(File.ReadAllLines(Path.Combine(sOut, "cx.csv")), Function(l) l.Contains(gl_sListSeparator & "High limit" & gl_sListSeparator) AndAlso l.EndsWith(gl_sListSeparator & "1"))
+        ' A CX file after it whose sample rate has a fraction gets the times with milliseconds.
+        If sName = "cx.cds" Then
+            Dim sFraction As String = WriteRecorderFile("cxfraction.cds")
+            File.WriteAllText(sFraction, File.ReadAllText(sFraction).Replace("sSampleRate=1", "sSampleRate=0.5"))
+            Assert.Equal(0, fkt_convertmain(sFraction))
+            Assert.Contains(File.ReadAllLines(Path.Combine(sOut, "cxfraction.csv")), Function(l) l.StartsWith("2024/03/01" & gl_sListSeparator & "10:00:02.000" & gl_sListSeparator))
+        End If
     End Sub
 
     <Fact>
