@@ -28,6 +28,8 @@ Partial Module mod_convertexceltemplateDXP_EPP
         Dim i As Integer = 10
 
         Try
+            ' Module-level result. 0 means success, and the CRC check sets it to 1.
+            dy_iReturnValue = 0
             ' Variable clean
             i = 20
             ' The module fields keep their values from one call to the next. They are cleared
@@ -103,7 +105,7 @@ Partial Module mod_convertexceltemplateDXP_EPP
                 dy_errorstrfkt = String.Concat(dy_strfkt, " - CRC Error: Check file")
                 i = 230
                 ' The rejection is recorded in the module field together with the status text set
-                ' just above. The function's own return value is not set on this path.
+                ' just above, and returned at the end.
                 dy_iReturnValue = 1
                 i = 240
             Else
@@ -216,9 +218,11 @@ Partial Module mod_convertexceltemplateDXP_EPP
 
             '20150629 auch ohne protokoll kopieren
             gl_dontcopySourcefile = True
+            dy_iReturnValue = 1
 
             i = 580
         End Try
+        Return CShort(dy_iReturnValue)
     End Function
 
 

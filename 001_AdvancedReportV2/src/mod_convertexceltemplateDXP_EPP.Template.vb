@@ -66,6 +66,8 @@ Partial Module mod_convertexceltemplateDXP_EPP
 
 
 20: 'Workstart-Try
+            ' Module-level result. 0 means success, and the CRC check sets it to 1.
+            dy_iReturnValue = 0
 
             '################################################################
             '-Variablen leeren
@@ -728,8 +730,10 @@ Partial Module mod_convertexceltemplateDXP_EPP
 2150:
             ' After any failure the source file is marked not to be copied.
             gl_dontcopySourcefile = True
+            dy_iReturnValue = 1
 2160:
         End Try
+        Return CShort(dy_iReturnValue)
 
     End Function
 

@@ -44,6 +44,8 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
         ' is caught.
         sLOG.Append("mod_convertexceltemplateDXP_NetOffice.fkt_DXPconvertXLSTPLALML_NetOffice").AppendLine()
 10:     Try
+            ' Module-level result. 0 means success, and the CRC check sets it to 1.
+            dy_iReturnValue = 0
 20:         Call sub_ClearValues()
 30:         yAdvData.cDXPClearValues()
 
@@ -255,9 +257,11 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
             'and abbruch the file from excel_load, copy and Callback-Function and
             'present a info which file has prob
 570:        gl_dontcopySourcefile = True
+            dy_iReturnValue = 1
             'marker for the disabled "Callback-Function"
 580:
         End Try
+        Return CShort(dy_iReturnValue)
     End Function
 
 End Module

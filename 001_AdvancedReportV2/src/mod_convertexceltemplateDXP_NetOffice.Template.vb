@@ -59,7 +59,8 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
         Dim ListMeasValuesRec As List(Of cls_ListMeasurementValues)
 
         Try
-
+            ' Module-level result. 0 means success, and the CRC check sets it to 1.
+            dy_iReturnValue = 0
             dy_linecounter = 20
             dy_linecounter = 30
             ' Both clears run first so that values from a previously converted file cannot end up
@@ -711,8 +712,10 @@ Partial Module mod_convertexceltemplateDXP_NetOffice
             ' This flag is set only on the error path. A successful run or a CRC-skipped run
             ' leaves it unchanged.
             gl_dontcopySourcefile = True
+            dy_iReturnValue = 1
             dy_linecounter = 2160
         End Try
+        Return CShort(dy_iReturnValue)
 
     End Function
 

@@ -67,6 +67,10 @@ Public Class EppReportTests
     <InlineData("gx.gds")>
     Public Sub EachRecorderFamilyFillsTheTemplatesNamesWithTheValuesOfItsFile(ByVal sName As String)
         WriteProject()
+        ' A damaged file of the family is not reported as converted.
+        Dim sDamaged As String = Path.Combine(oText.sIn, "damaged" & Path.GetExtension(sName))
+        File.WriteAllText(sDamaged, "no recorder file")
+        Assert.NotEqual(0, fkt_convertmain(sDamaged))
         Assert.Equal(0, fkt_convertmain(oText.WriteRecorderFile(sName)))
         Using pck As New ExcelPackage(New FileInfo(Path.Combine(oText.sOut, Path.GetFileNameWithoutExtension(sName) & ".xlsx")))
             Dim ws As ExcelWorksheet = pck.Workbook.Worksheets("Report")
