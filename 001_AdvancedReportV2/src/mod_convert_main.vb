@@ -204,6 +204,8 @@ Module mod_convert_main
 
 160:        sbfktErrormessage.Append(sFile).AppendLine()
 170:        bIsFileinDB = False
+            ' A failure of an earlier file keeps only that file where it is.
+            gl_dontcopySourcefile = False
 
 180:        If gl_iBinfilemodus = 1 Then
 

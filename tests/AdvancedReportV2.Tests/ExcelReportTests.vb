@@ -133,6 +133,12 @@ Public Class ExcelReportTests
         AssertNoErrorLogged()
         AssertReport(Path.Combine(sOut, Path.GetFileNameWithoutExtension(sName) & ".xlsx"), sName)
         Assert.True(File.Exists(Path.Combine(sDone, sName)))
+        ' A damaged file of the family is not reported as converted, and the next file is moved as before.
+        Dim sDamaged As String = Path.Combine(sIn, "damaged" & Path.GetExtension(sName))
+        File.WriteAllText(sDamaged, "no recorder file")
+        Assert.NotEqual(0, fkt_convertmain(sDamaged))
+        Assert.Equal(0, fkt_convertmain(WriteRecorderFile("next" & Path.GetExtension(sName))))
+        Assert.True(File.Exists(Path.Combine(sDone, "next" & Path.GetExtension(sName))))
     End Sub
 
     <Theory>
