@@ -777,6 +777,7 @@ Module mod_convertexceltemplateCX
       ErrLogOutput.Append(ex.ToString).AppendLine()
       clsLog.Eventlog(ErrLogOutput, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 2440:  gl_dontcopySourcefile = 1
+       fkt_CXconvertXLSTPL = 1
 2450:  Exit Function
     End Try
     ' Reached after a normal run. The return value stays 0 unless the CRC check set 1.
@@ -954,9 +955,10 @@ Module mod_convertexceltemplateCX
     If gl_bOptionOnlyPrintNotSave <> True Then ExcelWBk.Save()
 
     Exit Function
-' Same cleanup as the normal end, after the error is logged and gl_dontcopySourcefile is set. The
-' return value stays 0.
+' Same cleanup as the normal end, after the error is logged and gl_dontcopySourcefile is set. 1 is
+' returned.
 L0:
+    fkt_CXconvertXLSTPLALML = 1
     Dim ErrLogOutput As New Text.StringBuilder
     ErrLogOutput.Append("mod_convertexceltemplateCX.fkt_CXconvertXLSTPLALML").AppendLine()
     ErrLogOutput.Append("Error " & CStr(Err.Number) & ": " & Err.Description).AppendLine()

@@ -757,8 +757,8 @@ Module mod_convertexceltemplateDX
     ''' Alarm-only variant. It writes file info and header fields, then hands alarms and events to
     ''' fkt_DXconvertXLSALML without checking the insert flags itself. It creates its own Excel
     ''' instance and returns it through the ByRef ExcelApp. It also sets the list separator to ";".
-    ''' The result is 1 for a CRC error when bManuel is False and 0 otherwise, including after a
-    ''' runtime error. Errors are not logged here.
+    ''' The result is 1 for a CRC error when bManuel is False or after a runtime error, and 0
+    ''' otherwise. Errors are not logged here.
     ''' </summary>
     Function fkt_DXconvertXLSTPLALML(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, ByRef ExcelWS As Microsoft.Office.Interop.Excel.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Int16
 10:
@@ -890,8 +890,9 @@ Module mod_convertexceltemplateDX
         End If
 1170:   Exit Function
 ' Any runtime error jumps here. Whatever was written so far is saved unless the option is
-' print-only, and the handle is closed. The result keeps the value set before the fault.
+' print-only, and the handle is closed. The result is 1.
 LZ:
+        fkt_DXconvertXLSTPLALML = 1
 1190:   If gl_bOptionOnlyPrintNotSave = False AndAlso ExcelWBk IsNot Nothing Then
             ExcelWBk.Save()
         End If

@@ -249,11 +249,11 @@ Module mod_convertexceltemplateDXP
     ''' <summary>
     ''' Opens the target workbook (sTargetFile plus gl_sFileExtStr), fills its named cells from the
     ''' recorder file sSourceFile, and saves unless gl_bOptionOnlyPrintNotSave is set. It returns 0
-    ''' normally and 1 when a CRC error rejects the file.
+    ''' normally and 1 when a CRC error rejects the file or after an error.
     ''' </summary>
     Function fkt_DXPconvertXLSTPL(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, ByRef ExcelWS As Microsoft.Office.Interop.Excel.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
         ' False converts to 0 as a Short. The caller sees 0 for a finished conversion and 1 for a
-        ' file rejected on CRC.
+        ' file rejected on CRC or a failure.
         fkt_DXPconvertXLSTPL = False
         Dim bWBkOpened As Boolean = False
         Dim sbStack As New System.Text.StringBuilder
@@ -1026,6 +1026,7 @@ Module mod_convertexceltemplateDXP
 2260:
             ' Set on any failure so the source file is not copied afterwards.
             gl_dontcopySourcefile = True
+            fkt_DXPconvertXLSTPL = 1
 
 
 2270:
@@ -1259,6 +1260,7 @@ Module mod_convertexceltemplateDXP
 
 
             gl_dontcopySourcefile = True
+            fkt_DXPconvertXLSTPLALML = 1
 
 
         End Try

@@ -232,7 +232,7 @@ Module mod_convertexceltemplateMX
     ''' names, units, scale data, timestamps and per-channel values. If enabled, it also writes
     ''' alarms and events, then closes the source file and saves. ExcelWBk and ExcelWS are replaced
     ''' with the opened workbook and its first sheet and handed back to the caller. Returns 1 when
-    ''' the file has a CRC error and bManuel is False, otherwise 0.
+    ''' the file has a CRC error and bManuel is False or after an error, otherwise 0.
     ''' </summary>
     Public Function fkt_MXconvertXLSTPL(ByRef ExcelApp As Microsoft.Office.Interop.Excel.Application, ByRef ExcelWBk As Microsoft.Office.Interop.Excel.Workbook, ByRef ExcelWS As Microsoft.Office.Interop.Excel.Worksheet, ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Int16
         Dim sb As New System.Text.StringBuilder
@@ -668,6 +668,7 @@ Module mod_convertexceltemplateMX
                 ExcelWBk.Save()
             End If
 2800:       gl_dontcopySourcefile = True
+            fkt_MXconvertXLSTPL = 1
 
             ' With the numeric line labels in this method, Err.Erl gives the last label reached
             ' before the exception, which places the failure in the log.
@@ -829,8 +830,9 @@ Schluss:
 1520:   Exit Function
 
 ' Runtime errors land here. The source file is closed and the workbook saved as in Schluss, and
-' the return value stays 0.
+' 1 is returned.
 RUNERR:
+        fkt_MXconvertXLSTPLALML = 1
         gl_dontcopySourcefile = True
         Dim sbErr As New System.Text.StringBuilder
         sbErr.Append("mod_convertexceltemplateMX.fkt_MXconvertXLSTPLALML").AppendLine()

@@ -139,6 +139,12 @@ Public Class ExcelReportTests
         Assert.NotEqual(0, fkt_convertmain(sDamaged))
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("next" & Path.GetExtension(sName))))
         Assert.True(File.Exists(Path.Combine(sDone, "next" & Path.GetExtension(sName))))
+        ' A CX or MX file without samples fails its report, and is not reported as converted either.
+        If sName = "cx.cds" OrElse sName = "mx.mxd" Then
+            Dim sEmpty As String = WriteRecorderFile("empty" & Path.GetExtension(sName))
+            File.WriteAllText(sEmpty, Text.RegularExpressions.Regex.Replace(File.ReadAllText(sEmpty), "(?<=\[Data\]\nDate;Time;Msec;1;2\n)[^\[]*", ""))
+            Assert.NotEqual(0, fkt_convertmain(sEmpty))
+        End If
     End Sub
 
     <Theory>
