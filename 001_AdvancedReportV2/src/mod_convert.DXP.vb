@@ -744,7 +744,7 @@ Partial Module mod_convert
                                     If dy_bool = True Then Exit For
                                 Next
                             End If
-                            If dy_bool = False Then Call fkt_convertsetvalue(dy_format, 0, 0, "", True)
+                            If dy_bool = False And bWriteData = True Then Call fkt_convertsetvalue(dy_format, 0, 0, "", True)
                         Next
                     End If
 

@@ -1092,8 +1092,8 @@ Module mod_convert_CX
                                 End If
                             Next
                         End If
-                        ' Ends the row when the last channel was never reached while writing it.
-                        If dy_bool = False Then
+                        ' Ends a written row when the last channel was never reached while writing it.
+                        If dy_bool = False And bWriteData Then
                             fkt_convertsetvalue(dy_format, 0, 0, "", True)
                         End If
                     Next i

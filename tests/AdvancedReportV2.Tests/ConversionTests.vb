@@ -142,6 +142,14 @@ Public Class ConversionTests
         Assert.True(fkt_ReadConversionElement(sProject))
         Assert.Equal(0, fkt_convertmain(WriteRecorderFile("cx.cds")))
         AssertReport("cx.cds")
+        ' In an event file (CX, DXP) a row before the window leaves no empty line below the column heads.
+        For Each sName As String In {"cxevent.cev", "dxpevent.dbe"}
+            Dim sEvent As String = WriteRecorderFile(sName)
+            File.WriteAllText(sEvent, Text.RegularExpressions.Regex.Replace(File.ReadAllText(sEvent).Replace("DISPLAY FILE", "EVENT FILE").Replace(";10:00:00;", ";09:59:59;"), "(?<=\d\.\d)/[0-9.]+", ""))
+            Assert.Equal(0, fkt_convertmain(sEvent))
+            Dim sLines As List(Of String) = File.ReadAllLines(Path.Combine(sOut, Path.GetFileNameWithoutExtension(sName) & ".csv")).ToList
+            Assert.StartsWith("2024/03/01" & gl_sListSeparator & "10:00:01", sLines(sLines.FindIndex(Function(l) l.StartsWith("date" & gl_sListSeparator)) + 1))
+        Next
         ' Twelve o'clock opens its half of the day.
         Dim bWrite As Boolean
         sub_CompStartStopTime("12:30 PM", "12:00 PM", "1:00 PM", bWrite)
