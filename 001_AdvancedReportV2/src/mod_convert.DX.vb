@@ -1096,9 +1096,8 @@ Partial Module mod_convert
                 iLineErl = 3870
                 'Zeitpunkte bekommen
                 iLineErl = 3880
-                ' If cDXGetMeasDataEx returns no values, lc_listdistinct is empty and this index
-                ' throws. The outer Catch logs the error, and the target file is then not written.
-                iChannel = Convert.ToInt32(lc_listdistinct(0))
+                ' If cDXGetMeasDataEx returns no values, lc_listdistinct is empty and no rows follow.
+                If lc_listdistinct.Count > 0 Then iChannel = Convert.ToInt32(lc_listdistinct(0))
                 iLineErl = 3890
 
                 ' All timestamps come from the first channel in lc_listdistinct, which is the

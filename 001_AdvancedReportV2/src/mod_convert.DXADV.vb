@@ -28,8 +28,7 @@ Partial Module mod_convert
     ''' Converts one recorder data file into rows of a delimited report. The report holds header
     ''' details, signatures, alarms, events, batch data, audit trail and the measured values. For
     ''' format 0 the rows go into gl_sbCSVFileData and are written to sTargetFile &amp; ".tmp".
-    ''' Outside the CRC branch no return value is assigned, so a completed run and a caught
-    ''' exception both return 0.
+    ''' A completed run returns 0; a CRC error (unless bManuel) and a caught exception return 1.
     ''' </summary>
     Function fkt_DXADVconvertCSVXLS(ByRef sSourceFile As String, ByRef sTargetFile As String, Optional ByRef bManuel As Boolean = False) As Short
 10:
@@ -1417,9 +1416,8 @@ Partial Module mod_convert
 4420:
                 ' The date and time columns come from the first channel found in the measurement
                 ' list. Every other channel is laid against that channel's row count. An empty
-                ' measurement list makes this index throw. The outer Catch then logs the error,
-                ' and no report file is written.
-                dy_IntDX = Convert.ToInt32(listchannelinfo_(0))
+                ' measurement list gives no rows.
+                If listchannelinfo_.Count > 0 Then dy_IntDX = Convert.ToInt32(listchannelinfo_(0))
 
 4430:
                 listMeasurementvalue = gl_ListMeasurementValueFile.FindAll(Function(x) x.Channel = dy_IntDX)
@@ -1582,6 +1580,7 @@ Partial Module mod_convert
 4880:
             clsLog.Eventlog(dy_myExp, cls_Nlog.EventFunction.Events0Main, EventLogEntryType.Error, True)
 4890:
+            fkt_DXADVconvertCSVXLS = 1
 
         End Try
     End Function

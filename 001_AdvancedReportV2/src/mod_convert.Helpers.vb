@@ -115,7 +115,7 @@ Partial Module mod_convert
 
 90:         Dim dy_sDelimiterValue As String = ""
 
-100:        If Not IsNothing(sArrayZiel(0)) Then
+100:        If sArrayZiel.Count > 0 AndAlso Not IsNothing(sArrayZiel(0)) Then
 110:            dy_sDelimiterValue = gl_sListSeparator
 120:
             End If
@@ -163,7 +163,7 @@ Partial Module mod_convert
 
 90:         Dim dy_sDelimiterValue As String = ""
 
-100:        If Not IsNothing(sArrayZiel(0)) Then
+100:        If sArrayZiel.Count > 0 AndAlso Not IsNothing(sArrayZiel(0)) Then
 110:            dy_sDelimiterValue = gl_sListSeparator
 120:
             End If

@@ -1145,8 +1145,8 @@ Module mod_convert_GX
 
                     ' The row count of the measurement block, taken from the samples of the first
                     ' channel that appears in gl_ListMeasurementValueFile. If that channel has
-                    ' 3600 samples, dataArray gets 3600 rows indexed 0 to 3599. If the list is
-                    ' empty, list_channel(0) throws and the call returns 100.
+                    ' 3600 samples, dataArray gets 3600 rows indexed 0 to 3599. An empty list
+                    ' gives no rows.
                     Dim lDatenanzahl As Integer
 
                     '// Liste bereitstellen für die kanäle, die geprüfet werden müssen, um später die 
@@ -1169,7 +1169,7 @@ Module mod_convert_GX
 4910:               Next
 
                     '// Kanal wird deklariert, um anschließend die die Daten nach Kanal gefiltert zu extrahieren und aufzuzeiichnen
-4930:               assign_ch = Convert.ToInt32(list_channel(0))
+4930:               If list_channel.Count > 0 Then assign_ch = Convert.ToInt32(list_channel(0))
 
                     '//-------------------------------- End of Array channelno
 

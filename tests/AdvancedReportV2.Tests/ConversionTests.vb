@@ -126,6 +126,14 @@ Public Class ConversionTests
         Assert.True(File.Exists(Path.Combine(sDone, sName)))
         ' CX reports the alarm's acknowledgement user flag in its last column.
         If sName = "cx.cds" Then Assert.Contains(File.ReadAllLines(Path.Combine(sOut, "cx.csv")), Function(l) l.Contains(gl_sListSeparator & "High limit" & gl_sListSeparator) AndAlso l.EndsWith(gl_sListSeparator & "1"))
+        ' A file of the family without samples still gets its report, and no error is logged (DX, DXADV, GX).
+        If {"dx.dev", "dxadv.dae", "gx.gds"}.Contains(sName) Then
+            Dim sEmpty As String = WriteRecorderFile("empty" & sName)
+            File.WriteAllText(sEmpty, Text.RegularExpressions.Regex.Replace(File.ReadAllText(sEmpty).Replace("lBatchNo=17", "lBatchNo=17" & vbLf & "sStartTime=2024/03/01 10:00:00"), "(?m)^2024/03/01;10:00:0\d;0;.*\n", ""))
+            Assert.Equal(0, fkt_convertmain(sEmpty))
+            Assert.True(File.Exists(Path.Combine(sOut, "empty" & Path.GetFileNameWithoutExtension(sName) & ".csv")))
+            Assert.DoesNotContain("Exception", oFiles.LogAdded())
+        End If
         ' A CX file after it whose sample rate has a fraction gets the times with milliseconds.
         If sName = "cx.cds" Then
             Dim sFraction As String = WriteRecorderFile("cxfraction.cds")
