@@ -813,13 +813,16 @@ Public Class frm_mdic_prgsetting
 160:
             Dim arrEv() As String = gl_sEventlogRate.Split(CChar("|"))
 170:
-            ' Item 0 is always on and is never stored as its own entry.
+            ' Item 0 is always on and is never stored as its own entry; the others are cleared
+            ' first, so only the stored items stay ticked.
             clb_eventlograte.SetItemChecked(0, True)
+            For i As Integer = 1 To clb_eventlograte.Items.Count - 1
+                clb_eventlograte.SetItemChecked(i, False)
+            Next
 180:
             Dim lst = Enumerable.Count(arrEv) - 1
             ' Starting at 1 skips the leading "0", and a plain "0" runs no loop. An index past the
-            ' last list item throws. Items are only checked here, never cleared, so boxes ticked
-            ' before the read stay ticked.
+            ' last list item throws.
             For i As Integer = 1 To lst
 190:
                 clb_eventlograte.SetItemChecked(CInt(arrEv(i)), True)
@@ -927,8 +930,7 @@ Public Class frm_mdic_prgsetting
     End Sub
 
     Private Sub tsb_undo_Click(sender As System.Object, e As System.EventArgs) Handles tsb_undo.Click
-        ' Reloads from the INI. Ticked event-log items stay ticked, because the read never
-        ' unchecks.
+        ' Reloads from the INI.
         fkt_readinistettings()
     End Sub
 

@@ -267,8 +267,11 @@ Public Class PrgSettingTests
         Assert.Equal("0|2|4", clsFU.INIRead(gl_sIniFile, "Settings", "EventlogRateBit", ""))
         Assert.Equal("1", clsFU.INIRead(gl_sIniFile, "Settings", "savetogglesvc", ""))
         frm.txt_ErrorCountMAXService.Value = 44
+        frm.clb_eventlograte.SetItemChecked(3, True)
         frm.tsb_undo.PerformClick()
         Assert.Equal(33D, frm.txt_ErrorCountMAXService.Value)
+        Assert.False(frm.clb_eventlograte.GetItemChecked(3))
+        Assert.True(frm.clb_eventlograte.GetItemChecked(2))
     End Sub
 
     <Fact>
