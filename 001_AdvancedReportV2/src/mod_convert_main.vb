@@ -331,8 +331,7 @@ Module mod_convert_main
 810:                    Select Case gl_sSourceFileExt.ToUpper()
                             ' These extension groups are repeated in every Select of this module
                             ' and in fkt_convertfilename. An extension added in one place only
-                            ' either gets no conversion there or makes fkt_convertfilename fail
-                            ' and keep the tag values of the previous file.
+                            ' either gets no conversion there or no tags from fkt_convertfilename.
                             Case "DEV", "DDS" ''CORRECT
                                 iReturn = fkt_DXconvertCSVXLS(sFile, sTargetFile, bManualopen)
 
@@ -1177,7 +1176,7 @@ Module mod_convert_main
 
     ''' <summary>
     ''' Fills the ti_ tag values used to build target file names from the source file. Returns False
-    ''' and logs when reading fails; any tag value not reached keeps what the previous file left.
+    ''' and logs when reading fails; a tag value not read keeps its placeholder.
     ''' </summary>
     Function fkt_convertfilename(ByVal sOrgFileNamePath As String) As Boolean
 
@@ -1195,6 +1194,14 @@ Module mod_convert_main
 50:         Dim sOrgFileName As String = clsFU.GetFileNameOnly(sOrgFileNamePath, False)
 
 60:         Dim FileExtention As String = clsFU.GetFileExtension(sOrgFileNamePath)
+
+            ' A tag the file doesn't give keeps its placeholder, as at the program's start, not
+            ' the value of the file before.
+            ti_O = "O" : ti_B = "B" : ti_C = "C" : ti_C1 = "C1" : ti_C2 = "C2" : ti_C3 = "C3" : ti_L = "L" : ti_LL = "LL" : ti_LLL = "LLL" : ti_LLLL = "LLLL" : ti_F = "F" : ti_R = "R"
+            ti_DD = "DD" : ti_MM = "MM" : ti_YY = "YY" : ti_YYYY = "YYYY" : ti_HH = "HH" : ti__mm = "mm" : ti_SS = "SS" : ti_S = "S"
+            ti_1 = "1" : ti_2 = "2" : ti_3 = "3" : ti_4 = "4" : ti_5 = "5" : ti_6 = "6" : ti_7 = "7" : ti_8 = "8" : ti_9 = "9" : ti_10 = "10" : ti_11 = "11" : ti_12 = "12"
+            ti_13 = "13" : ti_14 = "14" : ti_15 = "15" : ti_16 = "16" : ti_17 = "17" : ti_18 = "18" : ti_19 = "19" : ti_20 = "20" : ti_21 = "21" : ti_22 = "22" : ti_23 = "23" : ti_24 = "24"
+            ti_25 = "25" : ti_26 = "26" : ti_27 = "27" : ti_28 = "28" : ti_29 = "29" : ti_30 = "30" : ti_31 = "31" : ti_32 = "32" : ti_33 = "33" : ti_34 = "34" : ti_35 = "35" : ti_36 = "36"
 
             ' Defineing the TAGS
             Select Case (UCase(FileExtention))
