@@ -1264,16 +1264,18 @@ Public Class cls_FileUtilities
     End Function
 
     Public Sub SaveSerializedObject(ByVal mPath As String, ByVal obj As Object)
+        ' Serialized in memory first: an object that can't be serialized throws and the old file stays.
+        Dim binFormatter As New BinaryFormatter
+        Dim mBuffer As New MemoryStream
+        binFormatter.Serialize(mBuffer, obj)
         If File.Exists(mPath) Then DeleteFile(mPath)
 
-        Dim binFormatter As New BinaryFormatter
         Dim fs As New FileStream(mPath, FileMode.Create, FileAccess.ReadWrite)
         Try
-            binFormatter.Serialize(fs, obj)
-        Catch ex As Exception
-            'Do nothing
+            mBuffer.WriteTo(fs)
+        Finally
+            fs.Close()
         End Try
-        fs.Close()
     End Sub
 
 #End Region

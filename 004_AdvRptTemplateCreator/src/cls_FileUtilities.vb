@@ -1078,9 +1078,9 @@ Public Class cls_FileUtilities
         Dim mStream As New IO.FileStream(mPath, IO.FileMode.Create, IO.FileAccess.ReadWrite)
         Try
             mBuffer.WriteTo(mStream)
-        Catch ex As Exception
+        Finally
+            mStream.Close()
         End Try
-        mStream.Close()
     End Sub
 
 #End Region

@@ -182,6 +182,14 @@ Public Class AdvRptEnableTests
         Assert.True(bShown)
     End Sub
 
+    <Fact>
+    Public Sub SavingAnObjectThatCannotBeSerializedFailsAndKeepsTheSavedFile()
+        Dim sFile As String = sDir & "saved.bin"
+        clsFU.SaveSerializedObject(sFile, "kept")
+        Assert.ThrowsAny(Of Exception)(Sub() clsFU.SaveSerializedObject(sFile, New Object))
+        Assert.Equal("kept", clsFU.LoadSerializedObject(sFile))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f In oForms
             f.Dispose()
