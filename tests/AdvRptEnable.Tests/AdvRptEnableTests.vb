@@ -186,7 +186,7 @@ Public Class AdvRptEnableTests
     Public Sub SavingAnObjectThatCannotBeSerializedFailsAndKeepsTheSavedFile()
         Dim sFile As String = sDir & "saved.bin"
         clsFU.SaveSerializedObject(sFile, "kept")
-        Assert.ThrowsAny(Of Exception)(Sub() clsFU.SaveSerializedObject(sFile, New Object))
+        Assert.ThrowsAny(Of Exception)(Sub() clsFU.SaveSerializedObject(sFile, New Threading.ManualResetEvent(False)))
         Assert.Equal("kept", clsFU.LoadSerializedObject(sFile))
     End Sub
 
